@@ -305,7 +305,7 @@ namespace ARC2MCF
                             }
                         }
                         //Delete temporary directory
-                        if (Directory.Exists(Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName))
+                        if (strBaseFileName != "" && Directory.Exists(Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName))
                         {
                             try
                             {

@@ -195,8 +195,8 @@ namespace ARC2MCF
 
 
 
-            //**************Renbelia OEM***************
-            if (strOEMName == "Renbelia")
+            //**************Chiron OEM***************
+            if (strOEMName == "Chiron")
             {
                 // The machine type is written as a quoted string literal. If no radio button is
                 // checked, the variable is written with no DefaultValue.
@@ -204,15 +204,15 @@ namespace ARC2MCF
                 xmlow.WriteStartElement("Variable");
                 xmlow.WriteAttributeString("Accessibility", "Editable");
                 xmlow.WriteElementString("Name", "GV_strMachineType");
-                if (Renbelia.RadioButton1.Checked)
+                if (Chiron.RadioButton1.Checked)
                 {
                     xmlow.WriteElementString("DefaultValue", "\"FZ\"");
                 }
-                if (Renbelia.RadioButton2.Checked)
+                if (Chiron.RadioButton2.Checked)
                 {
                     xmlow.WriteElementString("DefaultValue", "\"DZ\"");
                 }
-                if (Renbelia.RadioButton3.Checked)
+                if (Chiron.RadioButton3.Checked)
                 {
                     xmlow.WriteElementString("DefaultValue", "\"MT\"");
                 }
@@ -221,18 +221,18 @@ namespace ARC2MCF
 
                 // The two distance variables exist only for the third machine type. The text box
                 // contents are wrapped in quotes unchanged.
-                if (Renbelia.RadioButton3.Checked)
+                if (Chiron.RadioButton3.Checked)
                 {
                     xmlow.WriteStartElement("Variable");
                     xmlow.WriteAttributeString("Accessibility", "Editable");
                     xmlow.WriteElementString("Name", "GV_dDistanceX");
-                    xmlow.WriteElementString("DefaultValue", "\"" + Renbelia.TextBox1.Text + "\"");
+                    xmlow.WriteElementString("DefaultValue", "\"" + Chiron.TextBox1.Text + "\"");
                     xmlow.WriteEndElement();
 
                     xmlow.WriteStartElement("Variable");
                     xmlow.WriteAttributeString("Accessibility", "Editable");
                     xmlow.WriteElementString("Name", "GV_dDistanceZ");
-                    xmlow.WriteElementString("DefaultValue", "\"" + Renbelia.TextBox2.Text + "\"");
+                    xmlow.WriteElementString("DefaultValue", "\"" + Chiron.TextBox2.Text + "\"");
                     xmlow.WriteEndElement();
                 }
                 xmlow.WriteEndElement();
@@ -582,8 +582,8 @@ namespace ARC2MCF
                 }
 
             }
-           //*****************Caltara OEM***********
-            if (strOEMName == "Caltara")
+           //*****************Weisser OEM***********
+            if (strOEMName == "Weisser")
             {
                 xmlow.WriteStartElement("GlobalVariables");
                 
@@ -592,19 +592,19 @@ namespace ARC2MCF
                 xmlow.WriteElementString("Name", "GV_strMachineType");
                 // If the radio button is not checked, the machine type variable is written with no
                 // DefaultValue. The value ARTERY is written unquoted.
-                if (Caltara.RadioButton.Checked)
+                if (Weisser.RadioButton.Checked)
                 {
                     xmlow.WriteElementString("DefaultValue", "ARTERY");
                 }
                
                 xmlow.WriteEndElement();
 
-                if (Caltara.cbToolCarrierLength.Checked == true)
+                if (Weisser.cbToolCarrierLength.Checked == true)
                 {
                     xmlow.WriteStartElement("Variable");
                     xmlow.WriteAttributeString("Accessibility", "Editable");
                     xmlow.WriteElementString("Name", "GV_ToolCarrierLength");
-                    xmlow.WriteElementString("DefaultValue", Caltara.tbToolCarrierLength.Text);
+                    xmlow.WriteElementString("DefaultValue", Weisser.tbToolCarrierLength.Text);
                     xmlow.WriteEndElement();
                 }
 

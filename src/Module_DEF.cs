@@ -768,7 +768,7 @@ namespace ARC2MCF
             }
 
 
-            if ((OEMForm.SMACPGUD_Version.SelectedItem.ToString() == "04.04.23 (NX11.0, NX10.0)"))
+            if ((OEMForm.SMACPGUD_Version.SelectedItem.ToString() == "04.04.23 (NX8.5 to NX11.0)"))
             {
                 PGUD.PGUD_040423();
                 m = MachineDlg.nPGUD040423Count;

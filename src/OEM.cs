@@ -112,6 +112,7 @@ namespace ARC2MCF
                 Hide();
                 Chiron chiron = new Chiron();
                 chiron.Text = "ARC2MCF - Chiron";
+                MachineDlg.Chiron = chiron;
                 chiron.ShowDialog();
             }
 
@@ -140,6 +141,15 @@ namespace ARC2MCF
                 Index index = new Index();
                 index.Text = "ARC2MCF - Index";
                 index.ShowDialog();
+            }
+
+            if (MachineToolBuilder.SelectedItem.ToString() == "Weisser")
+            {
+                MachineDlg.strOEMName = "Weisser";
+                Hide();
+                w.Text = "ARC2MCF - Weisser";
+                MachineDlg.Weisser = w;
+                w.ShowDialog();
             }
         }
 
