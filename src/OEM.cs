@@ -163,11 +163,11 @@ namespace ARC2MCF
             List<string> list = new List<string>(Directory.EnumerateDirectories(StartAppPath + "\\cfg"));
 
             // Folders are added in reverse enumeration order, so the last folder returned becomes
-            // the default selection. Each entry is the text after the last backslash, e.g.
-            // "...\cfg\NX12" gives "NX12".
+            // the default selection. Each entry is the folder's own name, e.g. "...\cfg\NX12"
+            // gives "NX12".
             for (int num = list.Count; num > 0; num--)
             {
-                NXVersionList.Items.Add(list[num - 1].Substring(list[num - 1].LastIndexOf('\\') + 1));
+                NXVersionList.Items.Add(Path.GetFileName(list[num - 1]));
                 Console.WriteLine(list[num - 1].Substring(list[num - 1].LastIndexOf('\\') + 1));
             }
 

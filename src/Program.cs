@@ -14,7 +14,23 @@ namespace ARC2MCF
         {
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
-            Application.Run(new OEM());
+
+            OEM oem = new OEM();
+            ApplicationContext context = new ApplicationContext(oem);
+
+            // Under Mono a message box shown after OEM_Load has closed the form (the version check
+            // after a refused licence) takes the quit message with it, and Application.Run would
+            // not return: once the start dialog is gone, the program ends.
+            Application.Idle += (s, e) =>
+            {
+                if (oem.IsDisposed && context.MainForm != null)
+                {
+                    context.MainForm = null;
+                    context.ExitThread();
+                }
+            };
+
+            Application.Run(context);
         }
     }
 }
