@@ -1,0 +1,79 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using Xunit;
+
+namespace ARC2MCF.Tests
+{
+    /// <summary>
+    /// MachineDlg with the Default builder: Browse loads an archive, Create converts it.
+    /// </summary>
+    public class MachineDlgTests
+    {
+        /// <summary>
+        /// A copy of the test archive data/name in a folder of the run's own.
+        /// </summary>
+        public static string Archive(ProgramRun run, string name)
+        {
+            string folder = run.Folder + "archive";
+            Directory.CreateDirectory(folder);
+            File.Copy(Path.Combine(Application.StartupPath, "data", name), Path.Combine(folder, name));
+            return Path.Combine(folder, name);
+        }
+
+        /// <summary>
+        /// OK on the start dialog, then Browse with archive in MachineDlg.
+        /// </summary>
+        public static ProgramRun Load(ProgramRun run, string archive)
+        {
+            return run.Click(() => run.Oem.btOK)
+                .WaitFor<MachineDlg>()
+                .Click(() => ProgramRun.Open<MachineDlg>().btBrowse)
+                .ChooseFile(archive);
+        }
+
+        [Fact]
+        public void BrowseAndCreateConvertTheArchive()
+        {
+            ProgramRun.InNewProgram(BrowseAndCreate);
+        }
+
+        static void BrowseAndCreate()
+        {
+            ProgramRun run = new ProgramRun();
+            string archive = Archive(run, "TWOCHAN.ini");
+            MachineDlg dlg = null;
+            Load(run, archive)
+                .Then(() => (dlg = ProgramRun.Open<MachineDlg>()).gbAvailableAxes.Visible)
+                .Do(() =>
+                {
+                    // One row per channel, one box per used axis.
+                    Assert.NotNull(MachineDlg.cbChannel[1]);
+                    Assert.NotNull(MachineDlg.cbChannel[2]);
+                    Assert.Null(MachineDlg.cbChannel[3]);
+                    Assert.Equal("X1", MachineDlg.MN_AXCONF_MACHAX_NAME[1]);
+                    Assert.Equal("inf_rotational", MachineDlg.strJointType[5]);
+                    dlg.tbMachineName.Text = "M1";
+                })
+                .Click(() => dlg.btCreate)
+                .WaitForMessage("Execution was")
+                .Click(() => dlg.btExit);
+            run.Run("Default", 120);
+
+            Assert.Equal(new[] { "Execution was successful!" }, run.Messages);
+            string folder = Path.GetDirectoryName(archive) + "/";
+            // The stand-in encrypter copies the XML into the MCF unchanged.
+            string xml = File.ReadAllText(folder + "M1.MCF");
+            Assert.Contains("<MachineName>M1</MachineName>", xml);
+            Assert.Contains("<Name>X1</Name><Type>linear</Type><Number>1</Number><LimitHardMin>-500</LimitHardMin><LimitHardMax>500</LimitHardMax><LimitSoftMin>-490</LimitSoftMin><LimitSoftMax>490</LimitSoftMax>", xml);
+            Assert.Contains("<MaxSpeed>500.016666666667</MaxSpeed>", xml);
+            Assert.Contains("<Name>C1</Name><Type>inf_rotational</Type>", xml);
+            Assert.Contains("<Name>Z2</Name>", xml);
+            Assert.Contains("N20070 $MC_AXCONF_MACHAX_USED[5]=6", File.ReadAllText(folder + "subprog/CHANDATA_1.SPF"));
+            Assert.Contains("N20070 $MC_AXCONF_MACHAX_USED[1]=8", File.ReadAllText(folder + "subprog/CHANDATA_2.SPF"));
+            Assert.True(File.Exists(folder + "M1-1.ini"));
+            Assert.True(File.Exists(folder + "M1-2.ini"));
+        }
+    }
+}
