@@ -1,9 +1,11 @@
+using System.Collections.Generic;
+
 namespace ARC2MCF
 {
     /// <summary>
     /// Built-in GUD definition lines of the SMAC/PGUD cycles versions that
     /// Module_DEF.ExpandVariablesList loads. The versions' real tables are not in these files: each
-    /// method holds a few lines in the definition-file format ExpandVariablesList reads (';' lines
+    /// version holds a few lines in the definition-file format ExpandVariablesList reads (';' lines
     /// are skipped, a line is cut at '=').
     /// </summary>
     public static class PGUD
@@ -13,55 +15,38 @@ namespace ARC2MCF
         /// </summary>
         public static void PGUD_040762()
         {
-            MachineDlg.strPGUD_040762.Clear();
-            MachineDlg.strPGUD_040762.Add("; SMAC/PGUD 04.07.62");
-            MachineDlg.strPGUD_040762.Add("DEF NCK INT _PGUD040762_VERSION=40762");
-            MachineDlg.strPGUD_040762.Add("DEF NCK REAL _PGUD040762_POS[3]");
-            MachineDlg.strPGUD_040762.Add("DEF CHAN INT _PGUD040762_TAB[4,2]");
-            MachineDlg.strPGUD_040762.Add("DEF CHAN STRING[32] _PGUD040762_NAME");
-            MachineDlg.nPGUD040762Count = MachineDlg.strPGUD_040762.Count;
+            MachineDlg.nPGUD040762Count = Fill(MachineDlg.strPGUD_040762, "04.07.62");
         }
 
-        /// <summary>
-        /// Refills MachineDlg.strPGUD_040565 and sets nPGUD040565Count to its line count.
-        /// </summary>
         public static void PGUD_040565()
         {
-            MachineDlg.strPGUD_040565.Clear();
-            MachineDlg.strPGUD_040565.Add("; SMAC/PGUD 04.05.65");
-            MachineDlg.strPGUD_040565.Add("DEF NCK INT _PGUD040565_VERSION=40565");
-            MachineDlg.strPGUD_040565.Add("DEF NCK REAL _PGUD040565_POS[3]");
-            MachineDlg.strPGUD_040565.Add("DEF CHAN INT _PGUD040565_TAB[4,2]");
-            MachineDlg.strPGUD_040565.Add("DEF CHAN STRING[32] _PGUD040565_NAME");
-            MachineDlg.nPGUD040565Count = MachineDlg.strPGUD_040565.Count;
+            MachineDlg.nPGUD040565Count = Fill(MachineDlg.strPGUD_040565, "04.05.65");
         }
 
-        /// <summary>
-        /// Refills MachineDlg.strPGUD_040423 and sets nPGUD040423Count to its line count.
-        /// </summary>
         public static void PGUD_040423()
         {
-            MachineDlg.strPGUD_040423.Clear();
-            MachineDlg.strPGUD_040423.Add("; SMAC/PGUD 04.04.23");
-            MachineDlg.strPGUD_040423.Add("DEF NCK INT _PGUD040423_VERSION=40423");
-            MachineDlg.strPGUD_040423.Add("DEF NCK REAL _PGUD040423_POS[3]");
-            MachineDlg.strPGUD_040423.Add("DEF CHAN INT _PGUD040423_TAB[4,2]");
-            MachineDlg.strPGUD_040423.Add("DEF CHAN STRING[32] _PGUD040423_NAME");
-            MachineDlg.nPGUD040423Count = MachineDlg.strPGUD_040423.Count;
+            MachineDlg.nPGUD040423Count = Fill(MachineDlg.strPGUD_040423, "04.04.23");
+        }
+
+        public static void PGUD_020657()
+        {
+            MachineDlg.nPGUD020657Count = Fill(MachineDlg.strPGUD_020657, "02.06.57");
         }
 
         /// <summary>
-        /// Refills MachineDlg.strPGUD_020657 and sets nPGUD020657Count to its line count.
+        /// The lines of one version, e.g. "04.07.62" gives the names _PGUD040762_VERSION,
+        /// _PGUD040762_POS, _PGUD040762_TAB and _PGUD040762_NAME.
         /// </summary>
-        public static void PGUD_020657()
+        static int Fill(List<string> lines, string version)
         {
-            MachineDlg.strPGUD_020657.Clear();
-            MachineDlg.strPGUD_020657.Add("; SMAC/PGUD 02.06.57");
-            MachineDlg.strPGUD_020657.Add("DEF NCK INT _PGUD020657_VERSION=20657");
-            MachineDlg.strPGUD_020657.Add("DEF NCK REAL _PGUD020657_POS[3]");
-            MachineDlg.strPGUD_020657.Add("DEF CHAN INT _PGUD020657_TAB[4,2]");
-            MachineDlg.strPGUD_020657.Add("DEF CHAN STRING[32] _PGUD020657_NAME");
-            MachineDlg.nPGUD020657Count = MachineDlg.strPGUD_020657.Count;
+            string id = version.Replace(".", "");
+            lines.Clear();
+            lines.Add("; SMAC/PGUD " + version);
+            lines.Add("DEF NCK INT _PGUD" + id + "_VERSION=" + int.Parse(id));
+            lines.Add("DEF NCK REAL _PGUD" + id + "_POS[3]");
+            lines.Add("DEF CHAN INT _PGUD" + id + "_TAB[4,2]");
+            lines.Add("DEF CHAN STRING[32] _PGUD" + id + "_NAME");
+            return lines.Count;
         }
     }
 }
