@@ -13,6 +13,19 @@ namespace ARC2MCF
 	{
 		
 		public static OEM OEM = System.Windows.Forms.Application.OpenForms[0] as OEM;
+
+		/// <summary>
+		/// The tool carrier types of ComboBox1 to ComboBox4, as ReadArchive_for_SPF compares them.
+		/// </summary>
+		public static object[] strToolCarrierTypes = {
+			"Motorized Milling Spindle with Joint B",
+			"Motorized Milling Spindle with Joint B && Toolbar",
+			"Motorized Milling Spindle with Joint B && Turret",
+			"Motorized Milling Spindle with Joints AB",
+			"MFU with Turret && Joint B",
+			"Turret XZ",
+			"Turret XYZ",
+			"Turret XYZB"};
 		
 		public Label Label1;
 		
@@ -162,15 +175,7 @@ namespace ARC2MCF
 			//
 			this.ComboBox1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
 			this.ComboBox1.FormattingEnabled = true;
-			this.ComboBox1.Items.AddRange(new object[] {
-			"Motorized Milling Spindle with Joint B",
-			"Motorized Milling Spindle with Joint B && Toolbar",
-			"Motorized Milling Spindle with Joint B && Turret",
-			"Motorized Milling Spindle with Joints AB",
-			"MFU with Turret && Joint B",
-			"Turret XZ",
-			"Turret XYZ",
-			"Turret XYZB"});
+			this.ComboBox1.Items.AddRange(strToolCarrierTypes);
 			this.ComboBox1.Location = new System.Drawing.Point(100, 12);
 			this.ComboBox1.Name = "ComboBox1";
 			this.ComboBox1.Size = new System.Drawing.Size(300, 21);
@@ -216,15 +221,7 @@ namespace ARC2MCF
 			//
 			this.ComboBox2.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
 			this.ComboBox2.FormattingEnabled = true;
-			this.ComboBox2.Items.AddRange(new object[] {
-			"Motorized Milling Spindle with Joint B",
-			"Motorized Milling Spindle with Joint B && Toolbar",
-			"Motorized Milling Spindle with Joint B && Turret",
-			"Motorized Milling Spindle with Joints AB",
-			"MFU with Turret && Joint B",
-			"Turret XZ",
-			"Turret XYZ",
-			"Turret XYZB"});
+			this.ComboBox2.Items.AddRange(strToolCarrierTypes);
 			this.ComboBox2.Location = new System.Drawing.Point(100, 47);
 			this.ComboBox2.Name = "ComboBox2";
 			this.ComboBox2.Size = new System.Drawing.Size(300, 21);
@@ -270,15 +267,7 @@ namespace ARC2MCF
 			//
 			this.ComboBox3.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
 			this.ComboBox3.FormattingEnabled = true;
-			this.ComboBox3.Items.AddRange(new object[] {
-			"Motorized Milling Spindle with Joint B",
-			"Motorized Milling Spindle with Joint B && Toolbar",
-			"Motorized Milling Spindle with Joint B && Turret",
-			"Motorized Milling Spindle with Joints AB",
-			"MFU with Turret && Joint B",
-			"Turret XZ",
-			"Turret XYZ",
-			"Turret XYZB"});
+			this.ComboBox3.Items.AddRange(strToolCarrierTypes);
 			this.ComboBox3.Location = new System.Drawing.Point(100, 82);
 			this.ComboBox3.Name = "ComboBox3";
 			this.ComboBox3.Size = new System.Drawing.Size(300, 21);
@@ -324,15 +313,7 @@ namespace ARC2MCF
 			//
 			this.ComboBox4.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
 			this.ComboBox4.FormattingEnabled = true;
-			this.ComboBox4.Items.AddRange(new object[] {
-			"Motorized Milling Spindle with Joint B",
-			"Motorized Milling Spindle with Joint B && Toolbar",
-			"Motorized Milling Spindle with Joint B && Turret",
-			"Motorized Milling Spindle with Joints AB",
-			"MFU with Turret && Joint B",
-			"Turret XZ",
-			"Turret XYZ",
-			"Turret XYZB"});
+			this.ComboBox4.Items.AddRange(strToolCarrierTypes);
 			this.ComboBox4.Location = new System.Drawing.Point(100, 117);
 			this.ComboBox4.Name = "ComboBox4";
 			this.ComboBox4.Size = new System.Drawing.Size(300, 21);
