@@ -89,17 +89,16 @@ namespace ARC2MCF
                 if (cbCopyCCF.Checked)
                 {
                     // Each selected CCF file is copied once. A file that already exists in the
-                    // target folder is kept, not overwritten. The loop runs over the list box
-                    // count and indexes strCCFList, so strCCFList must have at least as many
-                    // entries as the list box.
+                    // target folder is kept, not overwritten. The paths come from the list box,
+                    // since strCCFList keeps removed files as empty entries.
                     n = 0;
                     a = listBox1.Items.Count;
                     m = 0;
                     while (m < a) //Mehrere CCF
                     {
-                        if (!File.Exists(strTargetPath.ToString() + "\\" + Path.GetFileName((strCCFList[m]))))
+                        if (!File.Exists(strTargetPath.ToString() + "\\" + Path.GetFileName((listBox1.Items[m].ToString()))))
                         {
-                            File.Copy(strCCFList[m], strTargetPath.ToString() + "\\" + Path.GetFileName((strCCFList[m])));
+                            File.Copy(listBox1.Items[m].ToString(), strTargetPath.ToString() + "\\" + Path.GetFileName((listBox1.Items[m].ToString())));
                         }
                         m++;
                     }

@@ -69,7 +69,7 @@ namespace ARC2MCF
         public static bool bError = false;
         public static string strNCKVersion = "";
         public static string strBRARIVEL_CTX_TC_Name = "";
-        public static string strLicenseOption = "";
+        public static string strLicenseOption = null;
         public static int nDeltaHeight = 0;
         public static int nCheckBoxOfChannel;
 

@@ -28,7 +28,6 @@ namespace ARC2MCF.Tests
             ProgramRun run = new ProgramRun();
             string[] x1 = null, c1 = null, unnamed = null;
             MachineDlgTests.Load(run, MachineDlgTests.Archive(run, "TWOCHAN.ini"))
-                .Then(() => ProgramRun.Open<MachineDlg>().gbAvailableAxes.Visible)
                 .Later(() => MachineDlg.buttonArray[1].PerformClick())
                 .WaitFor<AxisInformation>()
                 .Do(() => x1 = Values(ProgramRun.Open<AxisInformation>()))
@@ -75,14 +74,8 @@ namespace ARC2MCF.Tests
             string prefix = Environment.GetEnvironmentVariable("TEST_PGUD_PREFIX") ?? "";
             ProgramRun run = new ProgramRun();
             string archive = MachineDlgTests.Archive(run, "TWOCHAN.ini");
-            MachineDlg dlg = null;
             run.Do(() => run.Oem.SMACPGUD_Version.SelectedItem = Environment.GetEnvironmentVariable("TEST_PGUD_VERSION"));
-            MachineDlgTests.Load(run, archive)
-                .Then(() => (dlg = ProgramRun.Open<MachineDlg>()).gbAvailableAxes.Visible)
-                .Do(() => dlg.tbMachineName.Text = "M1")
-                .Click(() => dlg.btCreate)
-                .WaitForMessage("Execution was")
-                .Click(() => dlg.btExit);
+            MachineDlgTests.End(MachineDlgTests.Create(MachineDlgTests.Load(run, archive), "M1"));
             run.Run("Default", 120);
 
             Assert.Contains("Execution was successful!", run.Messages);

@@ -20,19 +20,12 @@ namespace ARC2MCF.Tests
         static string Create<T>(ProgramRun run, Action<T> choose, string name) where T : Form
         {
             string archive = MachineDlgTests.Archive(run, "TWOCHAN.ini");
-            MachineDlg dlg = null;
             run.Click(() => run.Oem.btOK)
                 .WaitFor<T>()
                 .Do(() => choose(ProgramRun.Open<T>()))
                 .Click(() => (Button)ProgramRun.Open<T>().Controls.Find("Button1", true)[0])
-                .WaitFor<MachineDlg>()
-                .Click(() => ProgramRun.Open<MachineDlg>().btBrowse)
-                .ChooseFile(archive)
-                .Then(() => (dlg = ProgramRun.Open<MachineDlg>()).gbAvailableAxes.Visible)
-                .Do(() => dlg.tbMachineName.Text = name)
-                .Click(() => dlg.btCreate)
-                .WaitForMessage("Execution was")
-                .Click(() => dlg.btExit);
+                .WaitFor<MachineDlg>();
+            MachineDlgTests.End(MachineDlgTests.Create(MachineDlgTests.Browse(run, archive), name));
             return Path.GetDirectoryName(archive) + "/";
         }
 

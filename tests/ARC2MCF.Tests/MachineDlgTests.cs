@@ -27,10 +27,37 @@ namespace ARC2MCF.Tests
         /// </summary>
         public static ProgramRun Load(ProgramRun run, string archive)
         {
-            return run.Click(() => run.Oem.btOK)
-                .WaitFor<MachineDlg>()
-                .Click(() => ProgramRun.Open<MachineDlg>().btBrowse)
-                .ChooseFile(archive);
+            return Browse(run.Click(() => run.Oem.btOK).WaitFor<MachineDlg>(), archive);
+        }
+
+        /// <summary>
+        /// Browse with archive in the open MachineDlg; done when the archive's axes are shown.
+        /// </summary>
+        public static ProgramRun Browse(ProgramRun run, string archive)
+        {
+            return run.Click(() => ProgramRun.Open<MachineDlg>().btBrowse)
+                .ChooseFile(archive)
+                .Then(() => ProgramRun.Open<MachineDlg>().gbAvailableAxes.Visible);
+        }
+
+        /// <summary>
+        /// Names the machine and clicks Create; done when Create has answered.
+        /// </summary>
+        public static ProgramRun Create(ProgramRun run, string machine)
+        {
+            int answered = 0;
+            return run.Do(() => { answered = run.Messages.Count; ProgramRun.Open<MachineDlg>().tbMachineName.Text = machine; })
+                .Click(() => ProgramRun.Open<MachineDlg>().btCreate)
+                .Then(() => run.Messages.Count > answered);
+        }
+
+        /// <summary>
+        /// Exit in MachineDlg, as the program is ended (under Mono the run's own end need not leave
+        /// MachineDlg's modal loop).
+        /// </summary>
+        public static ProgramRun End(ProgramRun run)
+        {
+            return run.Click(() => ProgramRun.Open<MachineDlg>().btExit);
         }
 
         [Fact]
@@ -43,9 +70,7 @@ namespace ARC2MCF.Tests
         {
             ProgramRun run = new ProgramRun();
             string archive = Archive(run, "TWOCHAN.ini");
-            MachineDlg dlg = null;
             Load(run, archive)
-                .Then(() => (dlg = ProgramRun.Open<MachineDlg>()).gbAvailableAxes.Visible)
                 .Do(() =>
                 {
                     // One row per channel, one box per used axis.
@@ -54,11 +79,8 @@ namespace ARC2MCF.Tests
                     Assert.Null(MachineDlg.cbChannel[3]);
                     Assert.Equal("X1", MachineDlg.MN_AXCONF_MACHAX_NAME[1]);
                     Assert.Equal("inf_rotational", MachineDlg.strJointType[5]);
-                    dlg.tbMachineName.Text = "M1";
-                })
-                .Click(() => dlg.btCreate)
-                .WaitForMessage("Execution was")
-                .Click(() => dlg.btExit);
+                });
+            End(Create(run, "M1"));
             run.Run("Default", 120);
 
             Assert.Equal(new[] { "Execution was successful!" }, run.Messages);
