@@ -1,7 +1,6 @@
 using System;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using Xunit;
 
@@ -23,9 +22,7 @@ namespace ARC2MCF.Tests
             ProgramRun run = new ProgramRun();
             // The program's own start; the timer only reads and closes the message boxes.
             System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 50 };
-            timer.Tick += (s, e) => run.Messages.AddRange(Application.OpenForms.Cast<Form>()
-                .Where(f => f.GetType().Name == "MessageBoxForm" && f.Visible).ToList()
-                .Select(f => { string t = (string)f.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(f); f.Close(); return t; }));
+            timer.Tick += (s, e) => run.CloseMessageBoxes();
             timer.Start();
             typeof(OEM).Assembly.EntryPoint.Invoke(null, null);
             timer.Stop();
