@@ -31,7 +31,7 @@ namespace ARC2MCF
             if (Path.GetExtension(tbARC_FILE.Text) == ".arc" || Path.GetExtension(tbARC_FILE.Text) == ".ini") controllerType = "Sinumerik 840D";
             if (Path.GetExtension(tbARC_FILE.Text) == ".dxf") controllerType = "Sinumerik ONE";
 
-            BRARIVEL brarivel = new BRARIVEL();
+            BRARIVEL brarivel = BRARIVEL;
 
             if (strARCFile == "" && !File.Exists(strARCFile))
             {

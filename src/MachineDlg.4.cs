@@ -18,8 +18,8 @@ namespace ARC2MCF
         public void ReadArchive_for_SPF()
         {
             Grob grobForm = new Grob();
-            BRARIVEL brarivelForm = new BRARIVEL();
-            Index indexForm = new Index();
+            BRARIVEL brarivelForm = BRARIVEL;
+            Index indexForm = Index;
 
             Console.WriteLine("nChannelNumber = " + nChannelNumber);
 

@@ -709,9 +709,8 @@ namespace ARC2MCF
         /// </summary>
         public void CopySourceFiles()
         {
-            // This is a new BRARIVEL form, so its checkboxes and radio buttons hold their
-            // constructor defaults, not what an open dialog shows.
-            BRARIVEL BRARIVEL4 = new BRARIVEL();
+            // The BRARIVEL dialog that OEM showed, with the user's choices.
+            BRARIVEL BRARIVEL4 = BRARIVEL;
             string strTargetPath = Directory.GetParent(tbARC_FILE.Text).ToString();
             if (Directory.Exists(strAppPath + @"\source"))
             {

@@ -17,6 +17,10 @@ namespace ARC2MCF
         /// </summary>
         public static Chiron Chiron = Application.OpenForms[0] as Chiron;
 
+        public static BRARIVEL BRARIVEL = Application.OpenForms[0] as BRARIVEL;
+
+        public static Index Index = Application.OpenForms[0] as Index;
+
         public static Weisser Weisser = Application.OpenForms[0] as Weisser;
 
         public static List<string> lChannel1 = new List<string>();

@@ -18,8 +18,6 @@ namespace ARC2MCF
         /// </summary>
         public void Write_XML()
         {
-            BRARIVEL BRARIVEL = new BRARIVEL();
-
             int j = 1;
             nArrayIndex = 1;
             double limitCoarse;

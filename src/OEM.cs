@@ -122,6 +122,7 @@ namespace ARC2MCF
                 Hide();
                 BRARIVEL brariVel = new BRARIVEL();
                 brariVel.Text = "ARC2MCF - BRARIVEL";
+                MachineDlg.BRARIVEL = brariVel;
                 brariVel.ShowDialog();
             }
 
@@ -140,6 +141,7 @@ namespace ARC2MCF
                 Hide();
                 Index index = new Index();
                 index.Text = "ARC2MCF - Index";
+                MachineDlg.Index = index;
                 index.ShowDialog();
             }
 

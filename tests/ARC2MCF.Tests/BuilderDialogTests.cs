@@ -38,15 +38,22 @@ namespace ARC2MCF.Tests
         static void IndexCreate()
         {
             ProgramRun run = new ProgramRun();
-            string folder = Create<Index>(run, index => { }, "I1");
+            string folder = Create<Index>(run, index =>
+            {
+                index.ComboBox1.SelectedItem = "Turret XYZ";
+                index.RadioButton2.Checked = true;
+                index.ComboBox2.SelectedItem = "Motorized Milling Spindle with Joints AB";
+            }, "I1");
             run.Run("Index", 120);
 
             Assert.Contains("Execution was successful!", run.Messages);
-            // ReadArchive_for_SPF reads a new Index, so its first items are written.
+            // The shown dialog's choices; the boxes left alone keep their first item.
             string spf = File.ReadAllText(folder + "subprog/CHANDATA_1.SPF");
             Assert.Contains("$NX_MACHINE_LINE=\"\"", spf);
-            for (int n = 1; n <= 4; n++)
-                Assert.Contains("$NX_TCTYPE" + n + "=\"MMS_B\"", spf);
+            Assert.Contains("$NX_TCTYPE1=\"TURRET_XYZ\"", spf);
+            Assert.Contains("$NX_TCTYPE1_ORIENTATION=\"RIGHT\"", spf);
+            Assert.Contains("$NX_TCTYPE2=\"MMS_AB\"", spf);
+            Assert.Contains("$NX_TCTYPE3=\"MMS_B\"", spf);
         }
 
         [Fact]
@@ -132,17 +139,21 @@ namespace ARC2MCF.Tests
         static void BrarivelCreate()
         {
             ProgramRun run = new ProgramRun();
-            string folder = Create<BRARIVEL>(run, brarivel => { }, "B1");
+            string folder = Create<BRARIVEL>(run, brarivel =>
+            {
+                brarivel.rbCTX_NTX.Checked = true;
+                brarivel.TRAORI_Supported.Checked = false;
+            }, "B1");
             run.Run("BRARIVEL", 120);
 
             Assert.Contains("Execution was successful!", run.Messages);
             string spf = File.ReadAllText(folder + "subprog/CHANDATA_1.SPF");
-            Assert.Contains("$NX_TRAORI=True", spf);
+            Assert.Contains("$NX_TRAORI=False", spf);
             Assert.Contains("$NX_TRANSMIT=True", spf);
-            Assert.Contains("$A_DBB[70]=1", spf);
+            // The default Duoblock HTxC's lines are gone.
+            Assert.DoesNotContain("$A_DBB[70]=1", spf);
             string xml = File.ReadAllText(folder + "B1.MCF");
-            Assert.Contains("<Name>GV_MachineType</Name><DefaultValue>\"dB_HTxC\"</DefaultValue>", xml);
-            Assert.Contains("<Trafo><Name>TRANSMIT_xTxC</Name>", xml);
+            Assert.Contains("<Name>GV_MachineType</Name><DefaultValue>\"CTX\"</DefaultValue>", xml);
         }
 
         [Fact]
