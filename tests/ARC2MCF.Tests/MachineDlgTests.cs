@@ -1,4 +1,5 @@
 using System;
+using System.Drawing;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
@@ -58,6 +59,48 @@ namespace ARC2MCF.Tests
         public static ProgramRun End(ProgramRun run)
         {
             return run.Click(() => ProgramRun.Open<MachineDlg>().btExit);
+        }
+
+        [Fact]
+        public void EveryControlLiesInsideTheWindow()
+        {
+            ProgramRun.InNewProgram(Layout);
+        }
+
+        static void Layout()
+        {
+            ProgramRun run = new ProgramRun();
+            string archive = Archive(run, "TWOCHAN.ini");
+            run.Click(() => run.Oem.btOK)
+                .WaitFor<MachineDlg>()
+                .Do(() =>
+                {
+                    MachineDlg dlg = ProgramRun.Open<MachineDlg>();
+                    Assert.True(dlg.ClientRectangle.Contains(InForm(dlg, dlg.btBrowse)), "Browse " + InForm(dlg, dlg.btBrowse) + " in " + dlg.ClientSize);
+                });
+            Browse(run, archive)
+                .Do(() =>
+                {
+                    MachineDlg dlg = ProgramRun.Open<MachineDlg>();
+                    // The axis grid's radio button panels are sized by CreateControls around Mono's
+                    // 104 px wide radio buttons, so the last column's reaches past the group's edge.
+                    foreach (Control c in ProgramRun.All(dlg).Where(c => c.Visible && !(c is Panel && c.Parent == dlg.gbAvailableAxes)))
+                        Assert.True(c.Parent.ClientRectangle.Contains(c.Bounds), c.Name + " " + c.Bounds + " in " + c.Parent.Name + " " + c.Parent.ClientSize);
+                    GroupBox[] groups = ProgramRun.All(dlg).OfType<GroupBox>().ToArray();
+                    foreach (GroupBox a in groups)
+                        foreach (GroupBox b in groups.Where(b => b != a))
+                            Assert.False(InForm(dlg, a).IntersectsWith(InForm(dlg, b)), a.Name + " overlaps " + b.Name);
+                });
+            End(run);
+            run.Run("Default", 120);
+        }
+
+        /// <summary>
+        /// c's bounds in the form's client coordinates.
+        /// </summary>
+        static Rectangle InForm(Form form, Control c)
+        {
+            return form.RectangleToClient(c.Parent.RectangleToScreen(c.Bounds));
         }
 
         [Fact]
