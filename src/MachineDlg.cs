@@ -266,7 +266,7 @@ namespace ARC2MCF
                 arcFile = new StreamReader(strARCFile, System.Text.Encoding.Default);
             }
             // init the content of the INI
-            if (strARCFile.Substring(strARCFile.IndexOf(".") + 1).ToUpper() == "INI" || tbARC_FILE.Text.Substring(tbARC_FILE.Text.IndexOf(".") + 1).ToUpper() == "INF"
+            if (strARCFile.Substring(strARCFile.LastIndexOf(".") + 1).ToUpper() == "INI" || tbARC_FILE.Text.Substring(tbARC_FILE.Text.LastIndexOf(".") + 1).ToUpper() == "INF"
                 || strARCFile.ToUpper().Contains(".INF"))
             {
                 // INI/INF input is read whole. Text from " '" onward is removed as a trailing

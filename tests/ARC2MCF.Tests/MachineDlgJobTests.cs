@@ -139,7 +139,7 @@ namespace ARC2MCF.Tests
             run.Run("Default", 120);
 
             Assert.Equal(new[] { "This archive does not contain nc data!", "Machine name is not defined!" }, run.Messages);
-            Assert.Empty(Directory.GetFiles(run.Folder + "archive", "*.MCF"));
+            Assert.Empty(Directory.GetFiles(Path.GetDirectoryName(archive), "*.MCF"));
         }
 
         [Fact]
@@ -171,11 +171,11 @@ namespace ARC2MCF.Tests
             Assert.Contains("createAxis(\"XA\")", xml);
             Assert.DoesNotContain("<Name>B1</Name>", xml);
             Assert.DoesNotContain("createAxis(\"B1\")", xml);
-            string spf = File.ReadAllText(run.Folder + "archive/subprog/CHANDATA_1.SPF");
+            string spf = File.ReadAllText(Path.GetDirectoryName(archive) + "/subprog/CHANDATA_1.SPF");
             Assert.Contains("$MN_AXCONF_MACHAX_NAME_TAB[0]=\"XA\"", spf);
             Assert.DoesNotContain("\"B1\"", spf);
-            Assert.True(File.Exists(run.Folder + "archive/M1-1.ini"));
-            Assert.False(File.Exists(run.Folder + "archive/M1-2.ini"));
+            Assert.True(File.Exists(Path.GetDirectoryName(archive) + "/M1-1.ini"));
+            Assert.False(File.Exists(Path.GetDirectoryName(archive) + "/M1-2.ini"));
         }
 
         [Fact]
@@ -209,7 +209,7 @@ namespace ARC2MCF.Tests
             Assert.Equal(new[] { "Execution was successful!" }, run.Messages);
             // Under Mono the dialog's paths hold '/', which the program does not cut off.
             Assert.Equal(new[] { "C.CCF", "B.CCF" }, Regex.Matches(Mcf(archive, "M1"), "<DATFileName>(.*?)</DATFileName>").Cast<Match>().Select(m => Path.GetFileName(m.Groups[1].Value)));
-            Assert.Equal(new[] { "B.CCF", "C.CCF" }, Directory.GetFiles(run.Folder + "archive", "*.CCF").Select(Path.GetFileName).OrderBy(f => f));
+            Assert.Equal(new[] { "B.CCF", "C.CCF" }, Directory.GetFiles(Path.GetDirectoryName(archive), "*.CCF").Select(Path.GetFileName).OrderBy(f => f));
         }
 
         [Fact]

@@ -13,11 +13,12 @@ namespace ARC2MCF.Tests
     public class MachineDlgTests
     {
         /// <summary>
-        /// A copy of the test archive data/name in a folder of the run's own.
+        /// A copy of the test archive data/name in a folder of the run's own, under a folder
+        /// whose name holds a dot, as a user's folder (first.last) may.
         /// </summary>
         public static string Archive(ProgramRun run, string name)
         {
-            string folder = run.Folder + "archive";
+            string folder = run.Folder + "user.name/archive";
             Directory.CreateDirectory(folder);
             File.Copy(Path.Combine(Application.StartupPath, "data", name), Path.Combine(folder, name));
             return Path.Combine(folder, name);
