@@ -171,11 +171,12 @@ namespace ARC2MCF.Tests
             Assert.Contains("createAxis(\"XA\")", xml);
             Assert.DoesNotContain("<Name>B1</Name>", xml);
             Assert.DoesNotContain("createAxis(\"B1\")", xml);
-            string spf = File.ReadAllText(Path.GetDirectoryName(archive) + "/subprog/CHANDATA_1.SPF");
+            string folder = Path.GetDirectoryName(archive);
+            string spf = File.ReadAllText(folder + "/subprog/CHANDATA_1.SPF");
             Assert.Contains("$MN_AXCONF_MACHAX_NAME_TAB[0]=\"XA\"", spf);
             Assert.DoesNotContain("\"B1\"", spf);
-            Assert.True(File.Exists(Path.GetDirectoryName(archive) + "/M1-1.ini"));
-            Assert.False(File.Exists(Path.GetDirectoryName(archive) + "/M1-2.ini"));
+            Assert.True(File.Exists(folder + "/M1-1.ini"));
+            Assert.False(File.Exists(folder + "/M1-2.ini"));
         }
 
         [Fact]
