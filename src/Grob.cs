@@ -108,6 +108,8 @@ namespace ARC2MCF
 		
 		internal Panel Panel2;
 		
+		internal Panel Panel4;
+		
 		internal RadioButton DBNCI_typGx0xxSx;
 		
 		internal RadioButton DBNCI_typGx0xx2x;
@@ -129,8 +131,8 @@ namespace ARC2MCF
 		public Button Button1;
 		
 		/// <summary>
-		/// Set only by Cancel. It tells Grob_FormClosed whether to show OEM again or close it.
-		/// Nothing shown here resets it, so after one Cancel every later close also shows OEM.
+		/// Set by Cancel and cleared when the dialog loads. It tells Grob_FormClosed whether to
+		/// show OEM again or close it.
 		/// </summary>
 		public static bool flag;
 		
@@ -164,21 +166,40 @@ namespace ARC2MCF
 
 		/// <summary>
 		/// Closing any other way (for example the window's close box) leaves the flag false, and
-		/// the handler then closes OEM.
+		/// the handler then closes OEM once this dialog's modal loop has ended: until then OEM is
+		/// disabled, and Mono ignores a close of a disabled form.
 		/// </summary>
 		public void Grob_FormClosed(System.Object sender, System.Windows.Forms.FormClosedEventArgs e)
 		{
 			if (flag) {
                 OEM.Show();
 			} else {
-                OEM.Close();
+                OEM.BeginInvoke(new MethodInvoker(OEM.Close));
 			}
-			Close();
 		}
 
+		/// <summary>
+		/// A new dialog shows the designer's choices, so the stored ones are taken from them.
+		/// </summary>
 		public void Grob_Load(System.Object sender, System.EventArgs e)
 		{
-			
+			flag = false;
+			bDBNCI_typGxxxAxx = DBNCI_typGxxxAxx.Checked;
+			bDBNCI_typGxxxBxx = DBNCI_typGxxxBxx.Checked;
+			bDBNCI_typGxxxABxx = DBNCI_typGxxxABxx.Checked;
+			bDBNCI_typGxxx2Bxx = DBNCI_typGxxx2Bxx.Checked;
+			bDBNCI_typGxxxA2Bxx = DBNCI_typGxxxA2Bxx.Checked;
+			bDBNCI_typGx0xx1x = DBNCI_typGx0xx1x.Checked;
+			bDBNCI_typGx0xx2x = DBNCI_typGx0xx2x.Checked;
+			bDBNCI_typGx0xxSx = DBNCI_typGx0xxSx.Checked;
+			bDBNCI_typGx2xx2x = DBNCI_typGx2xx2x.Checked;
+			bDBNCI_typGx2xx4x = DBNCI_typGx2xx4x.Checked;
+			bDBNCI_typGx2xxSx = DBNCI_typGx2xxSx.Checked;
+			bDBNCI_TYPG35X = DBNCI_TYPG35X.Checked;
+			bDBNCI_TYPG55X = DBNCI_TYPG55X.Checked;
+			bDBNCI_TYPG75X = DBNCI_TYPG75X.Checked;
+			bDBNCI_typGxxxA_Limitswitch = DBNCI_typGxxxA_Limitswitch.Checked;
+			bDBNCI_typGxxxB_Limitswitch = DBNCI_typGxxxB_Limitswitch.Checked;
 		}
 
 		/// <summary>
@@ -288,8 +309,8 @@ namespace ARC2MCF
 		}
 
 		/// <summary>
-		/// Panel2 holds the spindle/Z-axis buttons and the series buttons together. They form one
-		/// exclusive group, so checking a series clears the Gx0/Gx2 choice, and the reverse.
+		/// The series buttons sit in Panel4 inside Panel2: a group of their own, apart from the
+		/// Gx0/Gx2 spindle/Z-axis buttons.
 		/// </summary>
 		private void DBNCI_TYPG35X_CheckedChanged(System.Object sender, System.EventArgs e)
 		{
@@ -416,6 +437,7 @@ namespace ARC2MCF
 			this.Label30 = new Label();
 			this.Label29 = new Label();
 			this.Panel2 = new Panel();
+			this.Panel4 = new Panel();
 			this.DBNCI_typGx0xxSx = new RadioButton();
 			this.DBNCI_typGx0xxSx.CheckedChanged += new System.EventHandler(this.DBNCI_typGx0xxSx_CheckedChanged);
 			this.DBNCI_typGx0xx2x = new RadioButton();
@@ -610,7 +632,7 @@ namespace ARC2MCF
 			//DBNCI_TYPG75X
 			//
 			this.DBNCI_TYPG75X.AutoSize = true;
-			this.DBNCI_TYPG75X.Location = new System.Drawing.Point(169, 223);
+			this.DBNCI_TYPG75X.Location = new System.Drawing.Point(0, 50);
 			this.DBNCI_TYPG75X.Name = "DBNCI_TYPG75X";
 			this.DBNCI_TYPG75X.Size = new System.Drawing.Size(55, 17);
 			this.DBNCI_TYPG75X.TabIndex = 23;
@@ -619,7 +641,7 @@ namespace ARC2MCF
 			//DBNCI_TYPG55X
 			//
 			this.DBNCI_TYPG55X.AutoSize = true;
-			this.DBNCI_TYPG55X.Location = new System.Drawing.Point(169, 198);
+			this.DBNCI_TYPG55X.Location = new System.Drawing.Point(0, 25);
 			this.DBNCI_TYPG55X.Name = "DBNCI_TYPG55X";
 			this.DBNCI_TYPG55X.Size = new System.Drawing.Size(55, 17);
 			this.DBNCI_TYPG55X.TabIndex = 22;
@@ -628,7 +650,7 @@ namespace ARC2MCF
 			//DBNCI_TYPG35X
 			//
 			this.DBNCI_TYPG35X.AutoSize = true;
-			this.DBNCI_TYPG35X.Location = new System.Drawing.Point(169, 173);
+			this.DBNCI_TYPG35X.Location = new System.Drawing.Point(0, 0);
 			this.DBNCI_TYPG35X.Name = "DBNCI_TYPG35X";
 			this.DBNCI_TYPG35X.Size = new System.Drawing.Size(55, 17);
 			this.DBNCI_TYPG35X.TabIndex = 21;
@@ -821,9 +843,7 @@ namespace ARC2MCF
 			this.Panel2.Controls.Add(this.Label28);
 			this.Panel2.Controls.Add(this.Label27);
 			this.Panel2.Controls.Add(this.Label26);
-			this.Panel2.Controls.Add(this.DBNCI_TYPG75X);
-			this.Panel2.Controls.Add(this.DBNCI_TYPG55X);
-			this.Panel2.Controls.Add(this.DBNCI_TYPG35X);
+			this.Panel2.Controls.Add(this.Panel4);
 			this.Panel2.Controls.Add(this.Label25);
 			this.Panel2.Controls.Add(this.Label24);
 			this.Panel2.Controls.Add(this.Label23);
@@ -849,6 +869,15 @@ namespace ARC2MCF
 			this.Panel2.Name = "Panel2";
 			this.Panel2.Size = new System.Drawing.Size(578, 253);
 			this.Panel2.TabIndex = 18;
+			//Panel4
+			//
+			this.Panel4.Controls.Add(this.DBNCI_TYPG75X);
+			this.Panel4.Controls.Add(this.DBNCI_TYPG55X);
+			this.Panel4.Controls.Add(this.DBNCI_TYPG35X);
+			this.Panel4.Location = new System.Drawing.Point(169, 173);
+			this.Panel4.Name = "Panel4";
+			this.Panel4.Size = new System.Drawing.Size(80, 67);
+			this.Panel4.TabIndex = 21;
 			//DBNCI_typGx0xxSx
 			//
 			this.DBNCI_typGx0xxSx.AutoSize = true;
@@ -962,9 +991,8 @@ namespace ARC2MCF
 			this.ResumeLayout(false);
 		}
 		/// <summary>
-		/// The defaults mirror the designer's initial Checked states. The form never writes these
-		/// values back into the controls, so a new instance shows the designer defaults whatever
-		/// the fields hold.
+		/// The defaults mirror the designer's initial Checked states. Grob_Load takes them again
+		/// from a new dialog's controls, so they hold what the dialog shows.
 		/// </summary>
 		public static bool bDBNCI_typGxxxAxx = true;
 		public static bool bDBNCI_typGxxxBxx = false;

@@ -118,16 +118,65 @@ namespace ARC2MCF.Tests
             // The option boxes are internal to the program: found by name as on screen.
             string folder = Create<Grob>(run, grob =>
             {
-                ((RadioButton)grob.Controls.Find("DBNCI_typGxxxABxx", true)[0]).Checked = true;
-                ((RadioButton)grob.Controls.Find("DBNCI_TYPG55X", true)[0]).Checked = true;
+                Check(grob, "DBNCI_typGxxxABxx");
+                Check(grob, "DBNCI_TYPG55X");
+                Check(grob, "DBNCI_typGx2xx4x");
                 ((CheckBox)grob.Controls.Find("DBNCI_typGxxxB_Limitswitch", true)[0]).Checked = true;
             }, "G1");
             run.Run("Grob", 120);
 
             Assert.Contains("Execution was successful!", run.Messages);
-            string[] options = File.ReadAllLines(folder + "subprog/CHANDATA_1.SPF").Where(l => l.StartsWith("DBNCI_")).ToArray();
-            // The radio buttons of a panel leave only the last choice, the first ones' defaults cleared.
-            Assert.Equal(new[] { "DBNCI_typGxxxABxx=True", "DBNCI_TYPG55X=True", "DBNCI_typGxxxB_Limitswitch=True" }, options);
+            // A series and a spindle/Z-axis layout are chosen apart: both stay.
+            Assert.Equal(new[] { "DBNCI_typGxxxABxx=True", "DBNCI_typGx2xx4x=True", "DBNCI_TYPG55X=True", "DBNCI_typGxxxB_Limitswitch=True" }, GrobOptions(folder));
+        }
+
+        static void Check(Grob grob, string name)
+        {
+            ((RadioButton)grob.Controls.Find(name, true)[0]).Checked = true;
+        }
+
+        static string[] GrobOptions(string folder)
+        {
+            return File.ReadAllLines(folder + "subprog/CHANDATA_1.SPF").Where(l => l.StartsWith("DBNCI_")).ToArray();
+        }
+
+        [Fact]
+        public void GrobOpenedAgainAfterCancelWritesWhatItShows()
+        {
+            ProgramRun.InNewProgram(GrobAgainAfterCancel);
+        }
+
+        static void GrobAgainAfterCancel()
+        {
+            ProgramRun run = new ProgramRun();
+            run.Click(() => run.Oem.btOK)
+                .WaitFor<Grob>()
+                .Do(() => Check(ProgramRun.Open<Grob>(), "DBNCI_typGxxxBxx"))
+                .Click(() => ProgramRun.Open<Grob>().Button2)
+                .Then(() => run.Oem.Visible && ProgramRun.Open<Grob>() == null);
+            // The new dialog shows its first choices again and is left so.
+            string folder = Create<Grob>(run, grob => Assert.True(((RadioButton)grob.Controls.Find("DBNCI_typGxxxAxx", true)[0]).Checked), "G2");
+            run.Run("Grob", 120);
+
+            Assert.Contains("Execution was successful!", run.Messages);
+            Assert.Equal(new[] { "DBNCI_typGxxxAxx=True", "DBNCI_typGx0xx1x=True" }, GrobOptions(folder));
+        }
+
+        [Fact]
+        public void ClosingGrobEndsTheProgram()
+        {
+            ProgramRun.InNewProgram(CloseGrob);
+        }
+
+        static void CloseGrob()
+        {
+            ProgramRun run = new ProgramRun();
+            // Close as the window's close box does.
+            run.Click(() => run.Oem.btOK)
+                .WaitFor<Grob>()
+                .Later(() => ProgramRun.Open<Grob>().Close())
+                .Then(() => run.Oem.IsDisposed);
+            run.Run("Grob", 20);
         }
 
         [Fact]
