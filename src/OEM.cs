@@ -382,8 +382,8 @@ namespace ARC2MCF
         public void CheckVersion()
         {
             string strNewVersion = "";
-            int iServerVersion = 0;
-            int iLocalVersion = int.Parse(Application.ProductVersion.ToString().Replace(".", ""));
+            Version iServerVersion = null;
+            Version iLocalVersion = new Version(Application.ProductVersion.ToString());
 
             WebClient downloadClient = new WebClient();
 
@@ -392,14 +392,15 @@ namespace ARC2MCF
                 // The ping runs first so a host that answers is the only case that triggers a
                 // download; a reply that is not Success skips the check silently, while any
                 // exception from ping, download or parsing shows the failure message.
-                Ping ping = new Ping();
-                PingReply pingreply = ping.Send("arc2mcf.example");
+                PingReply pingreply;
+                using (Ping ping = new Ping())
+                    pingreply = ping.Send("arc2mcf.example");
 
                 if (pingreply.Status == IPStatus.Success)
                 {
                     strNewVersion = downloadClient.DownloadString("http://arc2mcf.example/ARC2MCF_Version.txt");
 
-                    iServerVersion = int.Parse(strNewVersion.Replace(".", "").Trim());
+                    iServerVersion = new Version(strNewVersion.Trim());
 
                     if (iServerVersion > iLocalVersion)
                         MessageBox.Show("A new version of ARC2MCF is available on https://arc2mcf.example!", "ARC2MCF", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
@@ -408,6 +409,10 @@ namespace ARC2MCF
             catch (Exception)
             {
                 MessageBox.Show("The check for a newer version of ARC2MCF failed!", "ARC2MCF", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            }
+            finally
+            {
+                downloadClient.Dispose();
             }
         }
 
