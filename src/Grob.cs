@@ -876,7 +876,7 @@ namespace ARC2MCF
 			this.Panel4.Controls.Add(this.DBNCI_TYPG35X);
 			this.Panel4.Location = new System.Drawing.Point(169, 173);
 			this.Panel4.Name = "Panel4";
-			this.Panel4.Size = new System.Drawing.Size(80, 67);
+			this.Panel4.Size = new System.Drawing.Size(80, 70);
 			this.Panel4.TabIndex = 21;
 			//DBNCI_typGx0xxSx
 			//
