@@ -2019,6 +2019,7 @@ namespace ARC2MCF
                             nIndex = words[1];
                             if (int.Parse(nIndex) < 30)
                             {
+                                n = int.Parse(words[2]);
                                 if (TOOLCARRIERTYPE[int.Parse(nIndex)] == "TURRET")
                                 {
                                     if (n > 20)
@@ -2249,7 +2250,7 @@ namespace ARC2MCF
                     {
                         StreamReader streamReader = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\NCVariables.txt");
                         strZeile = streamReader.ReadLine().ToUpper();
-                        while (!streamReader.EndOfStream && strZeile != "M17")
+                        while (strZeile != null && strZeile != "M17")
                         {
                             if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                             {
@@ -2287,7 +2288,7 @@ namespace ARC2MCF
                                 strZeile = "";
                                 value2 = "";
                             }
-                            strZeile = streamReader.ReadLine().ToUpper();
+                            strZeile = streamReader.ReadLine()?.ToUpper();
                         }
                         streamReader.Close();
                     }
@@ -2295,7 +2296,7 @@ namespace ARC2MCF
                     {
                         StreamReader streamReader2 = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\GlobalNCVariables.txt");
                         strZeile = streamReader2.ReadLine().ToUpper();
-                        while (!streamReader2.EndOfStream && strZeile != "M17")
+                        while (strZeile != null && strZeile != "M17")
                         {
                             if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                             {
@@ -2329,7 +2330,7 @@ namespace ARC2MCF
                                 strZeile = "";
                                 value4 = "";
                             }
-                            strZeile = streamReader2.ReadLine().ToUpper();
+                            strZeile = streamReader2.ReadLine()?.ToUpper();
                         }
                         streamReader2.Close();
                     }
@@ -3244,7 +3245,7 @@ namespace ARC2MCF
                     bError = true;
                     return;
                 }
-                while (!streamReader.EndOfStream)
+                while (strZeile != null)
                 {
                     if (strZeile.IndexOf(";") != 0)
                     {
@@ -3260,13 +3261,13 @@ namespace ARC2MCF
             {
                 StreamReader streamReader2 = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\UnusedVariables.txt");
                 strZeile = streamReader2.ReadLine().ToUpper();
-                while (!streamReader2.EndOfStream)
+                while (strZeile != null)
                 {
                     if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                     {
                         strUV.Add(strZeile);
                     }
-                    strZeile = streamReader2.ReadLine().ToUpper();
+                    strZeile = streamReader2.ReadLine()?.ToUpper();
                 }
                 nUVCount = strUV.Count();
                 streamReader2.Close();
@@ -3278,7 +3279,7 @@ namespace ARC2MCF
             {
                 StreamReader streamReader3 = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\AdditionalVariables.txt");
                 strZeile = streamReader3.ReadLine().ToUpper();
-                while (!streamReader3.EndOfStream)
+                while (strZeile != null)
                 {
                     if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                     {
@@ -3294,9 +3295,9 @@ namespace ARC2MCF
                             }
                             else
                             {
-                                a = strZeile.IndexOf(",");
-                                nGUDArrayVariables[num2, 1] = int.Parse(strZeile.Substring(0, a));
-                                nGUDArrayVariables[num2, 2] = int.Parse(strZeile.Substring(a + 1));
+                                a = strTemp.IndexOf(",");
+                                nGUDArrayVariables[num2, 1] = int.Parse(strTemp.Substring(0, a));
+                                nGUDArrayVariables[num2, 2] = int.Parse(strTemp.Substring(a + 1));
                             }
                         }
                         else
@@ -3305,7 +3306,7 @@ namespace ARC2MCF
                         }
                         num2 = checked(num2 + 1);
                     }
-                    strZeile = streamReader3.ReadLine().ToUpper();
+                    strZeile = streamReader3.ReadLine()?.ToUpper();
                 }
                 streamReader3.Close();
                 nGUDVariables = num2;
@@ -3516,14 +3517,14 @@ namespace ARC2MCF
                                         // following the same +1 shift used when parsing. It is
                                         // rewritten only when that axis is included.
                                         num3 = strZeile.IndexOf("]");
-                                        num = int.Parse(strZeile.Substring(34, num3 - 34));
-                                        if (bResult[num + 1])
+                                        num6 = int.Parse(strZeile.Substring(34, num3 - 34));
+                                        if (bResult[num6 + 1])
                                         {
                                             num3 = strZeile.IndexOf("= ");
                                             num8 = strZeile.LastIndexOf("\"");
                                             text3 = strZeile.Substring(num3 + 2, num8 - num3 - 2);
                                             strZeile = strZeile.Substring(0, num8);
-                                            Module_DEF.WriteChannel(num5, "N10000 $MN_AXCONF_MACHAX_NAME_TAB[" + num + "]=\"" + MN_AXCONF_MACHAX_NAME[num + 1] + "\"");
+                                            Module_DEF.WriteChannel(num5, "N10000 $MN_AXCONF_MACHAX_NAME_TAB[" + num6 + "]=\"" + MN_AXCONF_MACHAX_NAME[num6 + 1] + "\"");
                                         }
                                     }
                                 }
@@ -3536,10 +3537,10 @@ namespace ARC2MCF
                                     a = strZeile.IndexOf("[");
                                     b = strZeile.IndexOf("]");
                                     num3 = int.Parse(strZeile.Substring(a + 1, b - a - 1).Trim());
-                                    num4 = MC_AXCONF_MACHAX_USED[num5, num3];
+                                    num6 = MC_AXCONF_MACHAX_USED[num5, num3];
                                     if (bResult[checked(num3 + 1)] && tbArray[checked(1 + GetChannelIndex(num5) * 100)].Visible)
                                     {
-                                        Module_DEF.WriteChannel(num5, "N20080 $MC_AXCONF_CHANAX_NAME_TAB[" + num3 + "]=\"" + MN_AXCONF_MACHAX_NAME[num4] + "\"");
+                                        Module_DEF.WriteChannel(num5, "N20080 $MC_AXCONF_CHANAX_NAME_TAB[" + num3 + "]=\"" + MN_AXCONF_MACHAX_NAME[num6] + "\"");
                                     }
                                 }
                             }
@@ -4058,7 +4059,7 @@ namespace ARC2MCF
                         {
                             k++;
                         }
-                        if (k >= 31)
+                        if (k < 31)
                         {
                             Module_DEF.WriteChannel(1, "DEF NCK STRING[32] $NX_TOOLCARRIER");
                             Module_DEF.WriteChannel(1, "$NX_TOOLCARRIER=\"" + MN_AXCONF_MACHAX_NAME[k] + "\"");
