@@ -1123,7 +1123,7 @@ namespace ARC2MCF
                 }
                 // Names edited in the grid replace the archive names for each axis whose radio
                 // button is set in an included row. An empty text box keeps the archive name.
-                int num = checked(unchecked(nChannelNumber) - 1);
+                int num = nChannelNumber;
                 for (int i = 1; i <= num; i = checked(i + 1))
                 {
                     if (cbChannel[i].Checked)
@@ -1512,7 +1512,7 @@ namespace ARC2MCF
                     {
                         while (num3 > 0)
                         {
-                            if (MC_AXCONF_MACHAX_USED[num3, num2] == num4)
+                            if (MC_AXCONF_MACHAX_USED[nChannelName[num3 - 1], num2] == num4)
                             {
                                 rbArray[num3, num4].Checked = true;
                             }
@@ -2999,7 +2999,7 @@ namespace ARC2MCF
                     if (cbChannel[num2].Checked)
                     {
                         xmlWriter.WriteStartElement("Channel");
-                        int num4 = 0;
+                        int num4 = nChannelName[checked(num2 - 1)];
                         xmlWriter.WriteElementString("Name", nChannelName[checked(num2 - 1)].ToString());
                         num = 1;
                         while (num < 32)
@@ -3015,17 +3015,17 @@ namespace ARC2MCF
                         // nGeoAxes holds a 1-based slot, so −1 indexes MC_AXCONF_MACHAX_USED,
                         // whose value is the machine axis whose name is written. A slot value of 1
                         // mapping to axis 1 writes MN_AXCONF_MACHAX_NAME[1].
-                        if (nGeoAxes[num2, 0] != 0)
+                        if (nGeoAxes[num4, 0] != 0)
                         {
-                            xmlWriter.WriteElementString("GeoXAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num2, checked(nGeoAxes[num2, 0] - 1)]]);
+                            xmlWriter.WriteElementString("GeoXAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num4, checked(nGeoAxes[num4, 0] - 1)]]);
                         }
-                        if (nGeoAxes[num2, 1] != 0)
+                        if (nGeoAxes[num4, 1] != 0)
                         {
-                            xmlWriter.WriteElementString("GeoYAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num2, checked(nGeoAxes[num2, 1] - 1)]]);
+                            xmlWriter.WriteElementString("GeoYAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num4, checked(nGeoAxes[num4, 1] - 1)]]);
                         }
-                        if (nGeoAxes[num2, 2] != 0)
+                        if (nGeoAxes[num4, 2] != 0)
                         {
-                            xmlWriter.WriteElementString("GeoZAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num2, checked(nGeoAxes[num2, 2] - 1)]]);
+                            xmlWriter.WriteElementString("GeoZAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num4, checked(nGeoAxes[num4, 2] - 1)]]);
                         }
                         num = 0;
                         while (num <= 31)
@@ -3035,7 +3035,7 @@ namespace ARC2MCF
                                 // The for loop stops at the slot holding the spindle axis, or at
                                 // 32 when the channel does not use it. Only a found axis is
                                 // written as SpindleName.
-                                for (a = 0; a <= 31 && MC_AXCONF_MACHAX_USED[num2, a] != num; a = checked(a + 1))
+                                for (a = 0; a <= 31 && MC_AXCONF_MACHAX_USED[num4, a] != num; a = checked(a + 1))
                                 {
                                 }
                                 if (a != 32)
@@ -3049,7 +3049,7 @@ namespace ARC2MCF
                         // equals the channel's master spindle. Without a match n stops at 31, and
                         // axis 31's text box, possibly empty, is written.
                         n = 1;
-                        while (n < 31 && nAxisIsSpindle[n] != nMainspindle[num2])
+                        while (n < 31 && nAxisIsSpindle[n] != nMainspindle[num4])
                         {
                             n++;
                         }
@@ -3189,16 +3189,17 @@ namespace ARC2MCF
                     streamWriter.WriteLine("   CALL \"TO_INI-" + nChannelName[checked(num5 - 1)].ToString() + "\"");
                     streamWriter.WriteLine("ENDIF");
                     streamWriter.WriteLine("");
+                    num = 0;
                     while (num < 400)
                     {
                         // An entry at an even index and the one after it give two MD lines plus
                         // "DEFINE <odd entry> AS <even entry>". [0] = "M100" and [1] = "MYCODE"
                         // give "DEFINE MYCODE AS M100".
-                        if (MN_NC_USER_CODE_CONF_NAME_TAB[num5, num] != null)
+                        if (MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], num] != null)
                         {
-                            streamWriter.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + num + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[num5, num] + "\"");
-                            streamWriter.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + checked(num + 1) + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[num5, checked(num + 1)] + "\"");
-                            streamWriter.WriteLine("DEFINE " + MN_NC_USER_CODE_CONF_NAME_TAB[num5, checked(num + 1)] + " AS " + MN_NC_USER_CODE_CONF_NAME_TAB[num5, num]);
+                            streamWriter.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + num + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], num] + "\"");
+                            streamWriter.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + checked(num + 1) + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], checked(num + 1)] + "\"");
+                            streamWriter.WriteLine("DEFINE " + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], checked(num + 1)] + " AS " + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], num]);
                             streamWriter.WriteLine("");
                         }
                         num = checked(num + 2);
