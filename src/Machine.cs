@@ -496,6 +496,7 @@ namespace ARC2MCF
             Graphics graphics = CreateGraphics();
             dpiX = graphics.DpiX;
             dpiY = graphics.DpiY;
+            graphics.Dispose();
             if (96f == dpiX)
             {
                 GV_Factor = 1.0;
@@ -635,6 +636,7 @@ namespace ARC2MCF
         {
             string text = "";
             StreamReader streamReader = null;
+            INIContent.Clear();
             if (tbARC_FILE.Text.ToLower().Contains(".arc") || tbARC_FILE.Text.ToLower().Contains(".ini") || tbARC_FILE.Text.ToLower().Contains(".inf"))
             {
                 streamReader = new StreamReader(tbARC_FILE.Text, Encoding.Default);
@@ -643,7 +645,7 @@ namespace ARC2MCF
             {
                 streamReader = new StreamReader(strARCFile, Encoding.Default);
             }
-            if (strARCFile.Substring(strARCFile.IndexOf(".") + 1).ToUpper() == "INI" || tbARC_FILE.Text.Substring(tbARC_FILE.Text.IndexOf(".") + 1).ToUpper() == "INF" || strARCFile.ToUpper().Contains(".INF"))
+            if (strARCFile.Substring(strARCFile.LastIndexOf(".") + 1).ToUpper() == "INI" || tbARC_FILE.Text.Substring(tbARC_FILE.Text.LastIndexOf(".") + 1).ToUpper() == "INF" || strARCFile.ToUpper().Contains(".INF"))
             {
                 text = streamReader.ReadLine();
                 while (!streamReader.EndOfStream)
@@ -1062,9 +1064,9 @@ namespace ARC2MCF
                     a = listBox1.Items.Count;
                     for (m = 0; m < a; m = checked(m + 1))
                     {
-                        if (!System.IO.File.Exists(strTargetPath.ToString() + "\\" + Path.GetFileName(strCCFList[m])))
+                        if (!System.IO.File.Exists(strTargetPath.ToString() + "\\" + Path.GetFileName(listBox1.Items[m].ToString())))
                         {
-                            System.IO.File.Copy(strCCFList[m], strTargetPath.ToString() + "\\" + Path.GetFileName(strCCFList[m]));
+                            System.IO.File.Copy(listBox1.Items[m].ToString(), strTargetPath.ToString() + "\\" + Path.GetFileName(listBox1.Items[m].ToString()));
                         }
                     }
                 }
@@ -1259,8 +1261,9 @@ namespace ARC2MCF
                         System.IO.File.Delete(Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName + ".zip");
                     }
                 }
-                // bError is raised by ReadArchive_for_SPF when UsedMD.txt is rejected. Here it
-                // only suppresses the success message, and it is reset for the next run.
+                // bError is raised by ReadArchive_for_SPF when UsedMD.txt is rejected and by
+                // EncodeXML when no MCF was made. Here it only suppresses the success message, and
+                // it is reset for the next run.
                 if (!bError)
                 {
                     MessageBox.Show("Execution was successful!", "ARC2MCF");
@@ -4440,7 +4443,7 @@ namespace ARC2MCF
                         num4 = 0;
                         while (num4 < num)
                         {
-                            if (!listBox1.Items.Contains(strCCFFilename))
+                            if (!listBox1.Items.Contains(strCCFFiles[num5]))
                             {
                                 num4 = checked(num4 + 1);
                                 continue;
@@ -4592,6 +4595,7 @@ namespace ARC2MCF
                     num++;
                 }
                 streamWriter.Close();
+                machine.Dispose();
             }
         }
 
@@ -4671,9 +4675,9 @@ namespace ARC2MCF
 
         /// <summary>
         /// Passes the XML in %TEMP% to each encoder present next to the executable, with "-eMCF
-        /// &lt;xml&gt;". The encoders are not waited for; the fixed 3-second pause below is all the
-        /// time they get. If no &lt;machine&gt;.MCF exists in %TEMP% after that, nothing is copied
-        /// and no message is shown.
+        /// &lt;xml&gt;", and waits for each to exit. If no &lt;machine&gt;.MCF exists in %TEMP% after
+        /// that, nothing is copied, a message says so and bError keeps Create from reporting
+        /// success.
         /// </summary>
         public void EncodeXML()
         {
@@ -4689,8 +4693,8 @@ namespace ARC2MCF
             Process process = new Process();
             try
             {
-                // A failure to start an encoder is caught and ignored, and the run continues to
-                // the wait below.
+                // A failure to start an encoder is caught, and the run continues to the MCF check
+                // below.
                 if (System.IO.File.Exists(strXMLCryptFile_NX))
                 {
                     Console.WriteLine("Encrypt_NX");
@@ -4698,6 +4702,7 @@ namespace ARC2MCF
                     process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + "\\" + text + "\"";
                     process.StartInfo.WindowStyle = ProcessWindowStyle.Minimized;
                     process.Start();
+                    process.WaitForExit();
                 }
             }
             catch (Exception)
@@ -4712,12 +4717,13 @@ namespace ARC2MCF
                     process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + "\\" + text + "\"";
                     process.StartInfo.WindowStyle = ProcessWindowStyle.Minimized;
                     process.Start();
+                    process.WaitForExit();
                 }
             }
             catch (Exception)
             {
             }
-            // Fixed pause for the encoders started above, which are not waited on.
+            // Fixed pause after the encoders started above have exited.
             Thread.Sleep(3000);
             if (System.IO.File.Exists(strTempFolder + "\\" + strMachineName + ".MCF"))
             {
@@ -4725,6 +4731,11 @@ namespace ARC2MCF
                 // the previous <machine>.MCF beforehand, and that is what lets this copy succeed
                 // on a repeated run.
                 System.IO.File.Copy(strTempFolder + "\\" + strMachineName + ".MCF", Directory.GetParent(tbARC_FILE.Text)?.ToString() + "\\" + strMachineName + ".MCF");
+            }
+            else
+            {
+                MessageBox.Show("MCF file was not created!", "ARC2MCF", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                bError = true;
             }
         }
 
