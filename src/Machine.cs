@@ -496,6 +496,7 @@ namespace ARC2MCF
             Graphics graphics = CreateGraphics();
             dpiX = graphics.DpiX;
             dpiY = graphics.DpiY;
+            graphics.Dispose();
             if (96f == dpiX)
             {
                 GV_Factor = 1.0;
@@ -635,6 +636,7 @@ namespace ARC2MCF
         {
             string text = "";
             StreamReader streamReader = null;
+            INIContent.Clear();
             if (tbARC_FILE.Text.ToLower().Contains(".arc") || tbARC_FILE.Text.ToLower().Contains(".ini") || tbARC_FILE.Text.ToLower().Contains(".inf"))
             {
                 streamReader = new StreamReader(tbARC_FILE.Text, Encoding.Default);
@@ -643,7 +645,7 @@ namespace ARC2MCF
             {
                 streamReader = new StreamReader(strARCFile, Encoding.Default);
             }
-            if (strARCFile.Substring(strARCFile.IndexOf(".") + 1).ToUpper() == "INI" || tbARC_FILE.Text.Substring(tbARC_FILE.Text.IndexOf(".") + 1).ToUpper() == "INF" || strARCFile.ToUpper().Contains(".INF"))
+            if (strARCFile.Substring(strARCFile.LastIndexOf(".") + 1).ToUpper() == "INI" || tbARC_FILE.Text.Substring(tbARC_FILE.Text.LastIndexOf(".") + 1).ToUpper() == "INF" || strARCFile.ToUpper().Contains(".INF"))
             {
                 text = streamReader.ReadLine();
                 while (!streamReader.EndOfStream)
@@ -1062,9 +1064,9 @@ namespace ARC2MCF
                     a = listBox1.Items.Count;
                     for (m = 0; m < a; m = checked(m + 1))
                     {
-                        if (!System.IO.File.Exists(strTargetPath.ToString() + "\\" + Path.GetFileName(strCCFList[m])))
+                        if (!System.IO.File.Exists(strTargetPath.ToString() + "\\" + Path.GetFileName(listBox1.Items[m].ToString())))
                         {
-                            System.IO.File.Copy(strCCFList[m], strTargetPath.ToString() + "\\" + Path.GetFileName(strCCFList[m]));
+                            System.IO.File.Copy(listBox1.Items[m].ToString(), strTargetPath.ToString() + "\\" + Path.GetFileName(listBox1.Items[m].ToString()));
                         }
                     }
                 }
@@ -1123,7 +1125,7 @@ namespace ARC2MCF
                 }
                 // Names edited in the grid replace the archive names for each axis whose radio
                 // button is set in an included row. An empty text box keeps the archive name.
-                int num = checked(unchecked(nChannelNumber) - 1);
+                int num = nChannelNumber;
                 for (int i = 1; i <= num; i = checked(i + 1))
                 {
                     if (cbChannel[i].Checked)
@@ -1259,8 +1261,9 @@ namespace ARC2MCF
                         System.IO.File.Delete(Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName + ".zip");
                     }
                 }
-                // bError is raised by ReadArchive_for_SPF when UsedMD.txt is rejected. Here it
-                // only suppresses the success message, and it is reset for the next run.
+                // bError is raised by ReadArchive_for_SPF when UsedMD.txt is rejected and by
+                // EncodeXML when no MCF was made. Here it only suppresses the success message, and
+                // it is reset for the next run.
                 if (!bError)
                 {
                     MessageBox.Show("Execution was successful!", "ARC2MCF");
@@ -1512,7 +1515,7 @@ namespace ARC2MCF
                     {
                         while (num3 > 0)
                         {
-                            if (MC_AXCONF_MACHAX_USED[num3, num2] == num4)
+                            if (MC_AXCONF_MACHAX_USED[nChannelName[num3 - 1], num2] == num4)
                             {
                                 rbArray[num3, num4].Checked = true;
                             }
@@ -2019,6 +2022,7 @@ namespace ARC2MCF
                             nIndex = words[1];
                             if (int.Parse(nIndex) < 30)
                             {
+                                n = int.Parse(words[2]);
                                 if (TOOLCARRIERTYPE[int.Parse(nIndex)] == "TURRET")
                                 {
                                     if (n > 20)
@@ -2249,7 +2253,7 @@ namespace ARC2MCF
                     {
                         StreamReader streamReader = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\NCVariables.txt");
                         strZeile = streamReader.ReadLine().ToUpper();
-                        while (!streamReader.EndOfStream && strZeile != "M17")
+                        while (strZeile != null && strZeile != "M17")
                         {
                             if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                             {
@@ -2287,7 +2291,7 @@ namespace ARC2MCF
                                 strZeile = "";
                                 value2 = "";
                             }
-                            strZeile = streamReader.ReadLine().ToUpper();
+                            strZeile = streamReader.ReadLine()?.ToUpper();
                         }
                         streamReader.Close();
                     }
@@ -2295,7 +2299,7 @@ namespace ARC2MCF
                     {
                         StreamReader streamReader2 = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\GlobalNCVariables.txt");
                         strZeile = streamReader2.ReadLine().ToUpper();
-                        while (!streamReader2.EndOfStream && strZeile != "M17")
+                        while (strZeile != null && strZeile != "M17")
                         {
                             if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                             {
@@ -2329,7 +2333,7 @@ namespace ARC2MCF
                                 strZeile = "";
                                 value4 = "";
                             }
-                            strZeile = streamReader2.ReadLine().ToUpper();
+                            strZeile = streamReader2.ReadLine()?.ToUpper();
                         }
                         streamReader2.Close();
                     }
@@ -2998,7 +3002,7 @@ namespace ARC2MCF
                     if (cbChannel[num2].Checked)
                     {
                         xmlWriter.WriteStartElement("Channel");
-                        int num4 = 0;
+                        int num4 = nChannelName[checked(num2 - 1)];
                         xmlWriter.WriteElementString("Name", nChannelName[checked(num2 - 1)].ToString());
                         num = 1;
                         while (num < 32)
@@ -3014,17 +3018,17 @@ namespace ARC2MCF
                         // nGeoAxes holds a 1-based slot, so −1 indexes MC_AXCONF_MACHAX_USED,
                         // whose value is the machine axis whose name is written. A slot value of 1
                         // mapping to axis 1 writes MN_AXCONF_MACHAX_NAME[1].
-                        if (nGeoAxes[num2, 0] != 0)
+                        if (nGeoAxes[num4, 0] != 0)
                         {
-                            xmlWriter.WriteElementString("GeoXAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num2, checked(nGeoAxes[num2, 0] - 1)]]);
+                            xmlWriter.WriteElementString("GeoXAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num4, checked(nGeoAxes[num4, 0] - 1)]]);
                         }
-                        if (nGeoAxes[num2, 1] != 0)
+                        if (nGeoAxes[num4, 1] != 0)
                         {
-                            xmlWriter.WriteElementString("GeoYAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num2, checked(nGeoAxes[num2, 1] - 1)]]);
+                            xmlWriter.WriteElementString("GeoYAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num4, checked(nGeoAxes[num4, 1] - 1)]]);
                         }
-                        if (nGeoAxes[num2, 2] != 0)
+                        if (nGeoAxes[num4, 2] != 0)
                         {
-                            xmlWriter.WriteElementString("GeoZAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num2, checked(nGeoAxes[num2, 2] - 1)]]);
+                            xmlWriter.WriteElementString("GeoZAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num4, checked(nGeoAxes[num4, 2] - 1)]]);
                         }
                         num = 0;
                         while (num <= 31)
@@ -3034,7 +3038,7 @@ namespace ARC2MCF
                                 // The for loop stops at the slot holding the spindle axis, or at
                                 // 32 when the channel does not use it. Only a found axis is
                                 // written as SpindleName.
-                                for (a = 0; a <= 31 && MC_AXCONF_MACHAX_USED[num2, a] != num; a = checked(a + 1))
+                                for (a = 0; a <= 31 && MC_AXCONF_MACHAX_USED[num4, a] != num; a = checked(a + 1))
                                 {
                                 }
                                 if (a != 32)
@@ -3048,7 +3052,7 @@ namespace ARC2MCF
                         // equals the channel's master spindle. Without a match n stops at 31, and
                         // axis 31's text box, possibly empty, is written.
                         n = 1;
-                        while (n < 31 && nAxisIsSpindle[n] != nMainspindle[num2])
+                        while (n < 31 && nAxisIsSpindle[n] != nMainspindle[num4])
                         {
                             n++;
                         }
@@ -3188,16 +3192,17 @@ namespace ARC2MCF
                     streamWriter.WriteLine("   CALL \"TO_INI-" + nChannelName[checked(num5 - 1)].ToString() + "\"");
                     streamWriter.WriteLine("ENDIF");
                     streamWriter.WriteLine("");
+                    num = 0;
                     while (num < 400)
                     {
                         // An entry at an even index and the one after it give two MD lines plus
                         // "DEFINE <odd entry> AS <even entry>". [0] = "M100" and [1] = "MYCODE"
                         // give "DEFINE MYCODE AS M100".
-                        if (MN_NC_USER_CODE_CONF_NAME_TAB[num5, num] != null)
+                        if (MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], num] != null)
                         {
-                            streamWriter.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + num + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[num5, num] + "\"");
-                            streamWriter.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + checked(num + 1) + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[num5, checked(num + 1)] + "\"");
-                            streamWriter.WriteLine("DEFINE " + MN_NC_USER_CODE_CONF_NAME_TAB[num5, checked(num + 1)] + " AS " + MN_NC_USER_CODE_CONF_NAME_TAB[num5, num]);
+                            streamWriter.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + num + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], num] + "\"");
+                            streamWriter.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + checked(num + 1) + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], checked(num + 1)] + "\"");
+                            streamWriter.WriteLine("DEFINE " + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], checked(num + 1)] + " AS " + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], num]);
                             streamWriter.WriteLine("");
                         }
                         num = checked(num + 2);
@@ -3244,7 +3249,7 @@ namespace ARC2MCF
                     bError = true;
                     return;
                 }
-                while (!streamReader.EndOfStream)
+                while (strZeile != null)
                 {
                     if (strZeile.IndexOf(";") != 0)
                     {
@@ -3260,13 +3265,13 @@ namespace ARC2MCF
             {
                 StreamReader streamReader2 = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\UnusedVariables.txt");
                 strZeile = streamReader2.ReadLine().ToUpper();
-                while (!streamReader2.EndOfStream)
+                while (strZeile != null)
                 {
                     if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                     {
                         strUV.Add(strZeile);
                     }
-                    strZeile = streamReader2.ReadLine().ToUpper();
+                    strZeile = streamReader2.ReadLine()?.ToUpper();
                 }
                 nUVCount = strUV.Count();
                 streamReader2.Close();
@@ -3278,7 +3283,7 @@ namespace ARC2MCF
             {
                 StreamReader streamReader3 = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\AdditionalVariables.txt");
                 strZeile = streamReader3.ReadLine().ToUpper();
-                while (!streamReader3.EndOfStream)
+                while (strZeile != null)
                 {
                     if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                     {
@@ -3294,9 +3299,9 @@ namespace ARC2MCF
                             }
                             else
                             {
-                                a = strZeile.IndexOf(",");
-                                nGUDArrayVariables[num2, 1] = int.Parse(strZeile.Substring(0, a));
-                                nGUDArrayVariables[num2, 2] = int.Parse(strZeile.Substring(a + 1));
+                                a = strTemp.IndexOf(",");
+                                nGUDArrayVariables[num2, 1] = int.Parse(strTemp.Substring(0, a));
+                                nGUDArrayVariables[num2, 2] = int.Parse(strTemp.Substring(a + 1));
                             }
                         }
                         else
@@ -3305,7 +3310,7 @@ namespace ARC2MCF
                         }
                         num2 = checked(num2 + 1);
                     }
-                    strZeile = streamReader3.ReadLine().ToUpper();
+                    strZeile = streamReader3.ReadLine()?.ToUpper();
                 }
                 streamReader3.Close();
                 nGUDVariables = num2;
@@ -3516,14 +3521,14 @@ namespace ARC2MCF
                                         // following the same +1 shift used when parsing. It is
                                         // rewritten only when that axis is included.
                                         num3 = strZeile.IndexOf("]");
-                                        num = int.Parse(strZeile.Substring(34, num3 - 34));
-                                        if (bResult[num + 1])
+                                        num6 = int.Parse(strZeile.Substring(34, num3 - 34));
+                                        if (bResult[num6 + 1])
                                         {
                                             num3 = strZeile.IndexOf("= ");
                                             num8 = strZeile.LastIndexOf("\"");
                                             text3 = strZeile.Substring(num3 + 2, num8 - num3 - 2);
                                             strZeile = strZeile.Substring(0, num8);
-                                            Module_DEF.WriteChannel(num5, "N10000 $MN_AXCONF_MACHAX_NAME_TAB[" + num + "]=\"" + MN_AXCONF_MACHAX_NAME[num + 1] + "\"");
+                                            Module_DEF.WriteChannel(num5, "N10000 $MN_AXCONF_MACHAX_NAME_TAB[" + num6 + "]=\"" + MN_AXCONF_MACHAX_NAME[num6 + 1] + "\"");
                                         }
                                     }
                                 }
@@ -3536,10 +3541,10 @@ namespace ARC2MCF
                                     a = strZeile.IndexOf("[");
                                     b = strZeile.IndexOf("]");
                                     num3 = int.Parse(strZeile.Substring(a + 1, b - a - 1).Trim());
-                                    num4 = MC_AXCONF_MACHAX_USED[num5, num3];
+                                    num6 = MC_AXCONF_MACHAX_USED[num5, num3];
                                     if (bResult[checked(num3 + 1)] && tbArray[checked(1 + GetChannelIndex(num5) * 100)].Visible)
                                     {
-                                        Module_DEF.WriteChannel(num5, "N20080 $MC_AXCONF_CHANAX_NAME_TAB[" + num3 + "]=\"" + MN_AXCONF_MACHAX_NAME[num4] + "\"");
+                                        Module_DEF.WriteChannel(num5, "N20080 $MC_AXCONF_CHANAX_NAME_TAB[" + num3 + "]=\"" + MN_AXCONF_MACHAX_NAME[num6] + "\"");
                                     }
                                 }
                             }
@@ -4058,7 +4063,7 @@ namespace ARC2MCF
                         {
                             k++;
                         }
-                        if (k >= 31)
+                        if (k < 31)
                         {
                             Module_DEF.WriteChannel(1, "DEF NCK STRING[32] $NX_TOOLCARRIER");
                             Module_DEF.WriteChannel(1, "$NX_TOOLCARRIER=\"" + MN_AXCONF_MACHAX_NAME[k] + "\"");
@@ -4438,7 +4443,7 @@ namespace ARC2MCF
                         num4 = 0;
                         while (num4 < num)
                         {
-                            if (!listBox1.Items.Contains(strCCFFilename))
+                            if (!listBox1.Items.Contains(strCCFFiles[num5]))
                             {
                                 num4 = checked(num4 + 1);
                                 continue;
@@ -4590,6 +4595,7 @@ namespace ARC2MCF
                     num++;
                 }
                 streamWriter.Close();
+                machine.Dispose();
             }
         }
 
@@ -4669,9 +4675,9 @@ namespace ARC2MCF
 
         /// <summary>
         /// Passes the XML in %TEMP% to each encoder present next to the executable, with "-eMCF
-        /// &lt;xml&gt;". The encoders are not waited for; the fixed 3-second pause below is all the
-        /// time they get. If no &lt;machine&gt;.MCF exists in %TEMP% after that, nothing is copied
-        /// and no message is shown.
+        /// &lt;xml&gt;", and waits for each to exit. If no &lt;machine&gt;.MCF exists in %TEMP% after
+        /// that, nothing is copied, a message says so and bError keeps Create from reporting
+        /// success.
         /// </summary>
         public void EncodeXML()
         {
@@ -4687,8 +4693,8 @@ namespace ARC2MCF
             Process process = new Process();
             try
             {
-                // A failure to start an encoder is caught and ignored, and the run continues to
-                // the wait below.
+                // A failure to start an encoder is caught, and the run continues to the MCF check
+                // below.
                 if (System.IO.File.Exists(strXMLCryptFile_NX))
                 {
                     Console.WriteLine("Encrypt_NX");
@@ -4696,6 +4702,7 @@ namespace ARC2MCF
                     process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + "\\" + text + "\"";
                     process.StartInfo.WindowStyle = ProcessWindowStyle.Minimized;
                     process.Start();
+                    process.WaitForExit();
                 }
             }
             catch (Exception)
@@ -4710,12 +4717,13 @@ namespace ARC2MCF
                     process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + "\\" + text + "\"";
                     process.StartInfo.WindowStyle = ProcessWindowStyle.Minimized;
                     process.Start();
+                    process.WaitForExit();
                 }
             }
             catch (Exception)
             {
             }
-            // Fixed pause for the encoders started above, which are not waited on.
+            // Fixed pause after the encoders started above have exited.
             Thread.Sleep(3000);
             if (System.IO.File.Exists(strTempFolder + "\\" + strMachineName + ".MCF"))
             {
@@ -4723,6 +4731,11 @@ namespace ARC2MCF
                 // the previous <machine>.MCF beforehand, and that is what lets this copy succeed
                 // on a repeated run.
                 System.IO.File.Copy(strTempFolder + "\\" + strMachineName + ".MCF", Directory.GetParent(tbARC_FILE.Text)?.ToString() + "\\" + strMachineName + ".MCF");
+            }
+            else
+            {
+                MessageBox.Show("MCF file was not created!", "ARC2MCF", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                bError = true;
             }
         }
 
