@@ -40,10 +40,11 @@ namespace ARC2MCF
                     MessageBox.Show("The format Of " + strAppPath + "\\cfg\\" + strNXVersion + "\\UsedMD.txt Is Not correct!");
                     MessageBox.Show("The execution will be interrupted!");
                     bError = true;
+                    objReader.Close();
                     return;
                 }
 
-                while (!objReader.EndOfStream)
+                while (strZeile != null)
                 {
                     // Lines starting with ';' are comments and are never added to the machine data
                     // list.
@@ -65,15 +66,15 @@ namespace ARC2MCF
                 StreamReader objReader = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\UnusedVariables.txt");
                 // Entries are upper-cased because they are later matched by substring against INI
                 // lines, and a case difference would keep a variable that should be dropped.
-                strZeile = objReader.ReadLine().ToUpper();
-                while (!objReader.EndOfStream)
+                strZeile = objReader.ReadLine()?.ToUpper();
+                while (strZeile != null)
                 {
                     // Empty lines and ';' comment lines are skipped so they never enter strUV.
                     if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                     {
                         strUV.Add(strZeile);
                     }
-                    strZeile = objReader.ReadLine().ToUpper();
+                    strZeile = objReader.ReadLine()?.ToUpper();
                 }
                 nUVCount = strUV.Count();
                 objReader.Close();
@@ -85,8 +86,8 @@ namespace ARC2MCF
             if (File.Exists(strAppPath + "\\cfg\\" + strNXVersion + "\\AdditionalVariables.txt"))
             {
                 StreamReader objReader = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\AdditionalVariables.txt");
-                strZeile = objReader.ReadLine().ToUpper();
-                while (!objReader.EndOfStream)
+                strZeile = objReader.ReadLine()?.ToUpper();
+                while (strZeile != null)
                 {
                     if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                     {
@@ -109,9 +110,9 @@ namespace ARC2MCF
                             {
                                 // With a comma the declaration is two-dimensional, and both column
                                 // 1 and column 2 are filled.
-                                a = strZeile.IndexOf(",");
-                                nGUDArrayVariables[i, 1] = int.Parse(strZeile.Substring(0, a));
-                                nGUDArrayVariables[i, 2] = int.Parse(strZeile.Substring(a + 1));
+                                a = strTemp.IndexOf(",");
+                                nGUDArrayVariables[i, 1] = int.Parse(strTemp.Substring(0, a));
+                                nGUDArrayVariables[i, 2] = int.Parse(strTemp.Substring(a + 1));
                             }
                         }
                         else
@@ -120,7 +121,7 @@ namespace ARC2MCF
                         }
                         i++;
                     }
-                    strZeile = objReader.ReadLine().ToUpper();
+                    strZeile = objReader.ReadLine()?.ToUpper();
                 }
                 objReader.Close();
                 // The count covers both the earlier and the appended variables, and every later
@@ -644,7 +645,7 @@ namespace ARC2MCF
                         Module_DEF.WriteChannel(1, "$P_GG[22]=2");              // assignment to equip revision level -> Implementation for 70, PI_106
                         Module_DEF.WriteChannel(1, "$P_GG[53]=1");              // G422/G420 only using chamfer modal, Implementation for 70, PI_105
                         Module_DEF.WriteChannel(1, "$P_CUTMOD_ERR=//H0//");     // error number in case of programming with active radius offset, Implementation for 70, PI_111
-                        Module_DEF.WriteChannel(1, "$P_Lif (TFAST=0");          // .spf tool selection with $P_TFAST=0, Spindle stop with speed not equal zero, Implementation for 70, PI_112
+                        Module_DEF.WriteChannel(1, "$P_TFAST=0");               // .spf tool selection with $P_TFAST=0, Spindle stop with speed not equal zero, Implementation for 70, PI_112
                     }
                 }
 

@@ -65,11 +65,11 @@ namespace ARC2MCF
                     if ((line.Contains("INITIAL.INI")) && (line.Contains("_N_INITIAL_INI")))
                     {
                         // Reads the block body up to and including the first line that starts with
-                        // M17. If the file ends before that, ReadLine returns null and
-                        // line.Contains throws a NullReferenceException.
+                        // M17. If the file ends before that, the block ends there.
                         do
                         {                         
                             line = sr.ReadLine();  
+                            if (line == null) break;
                             // Strips a trailing comment that starts with space and single quote,
                             // then trims the rest. A quote without a preceding space is kept.
                             if (line.Contains(" '"))
@@ -119,10 +119,9 @@ namespace ARC2MCF
             {
                 do
                 {
-                    // If MN_AXCONF_MACHAX_NAME[nJointNumber] is null, the condition is false right
-                    // away and the first channel in the list is returned. An unnamed joint
-                    // therefore never reaches the fallback of 0.
-                    if (!(MC_AXCONF_MACHAX_USED[nChannelNameList[nChannelNumber], nAxisNoOfChannel] == nJointNumber) && MN_AXCONF_MACHAX_NAME[nJointNumber] != null)
+                    // An unnamed joint (MN_AXCONF_MACHAX_NAME[nJointNumber] is null) matches no
+                    // slot, so it reaches the fallback of 0.
+                    if (!(MC_AXCONF_MACHAX_USED[nChannelNameList[nChannelNumber], nAxisNoOfChannel] == nJointNumber) || MN_AXCONF_MACHAX_NAME[nJointNumber] == null)
                     {
                         nAxisNoOfChannel++;
                     }
@@ -298,8 +297,8 @@ namespace ARC2MCF
             }
         }
         /// <summary>
-        /// Adds the selected CCF files to strCCFList and listBox1. A file is skipped if its name,
-        /// taken after the first backslash, is already in the list box.
+        /// Adds the selected CCF files to strCCFList and listBox1. A file is skipped if its path is
+        /// already in the list box.
         /// </summary>
         public void BtAddCCF_Click(object sender, EventArgs e)
         {
@@ -351,9 +350,8 @@ namespace ARC2MCF
                     // is checked, so duplicates are only caught once the list has entries.
                     while (nCCFExists < nFiles)
                     {
-                        // The list box holds full paths while file has its drive prefix removed,
-                        // so a full-path entry only matches if the two strings are equal.
-                        if (listBox1.Items.Contains(file))
+                        // The list box holds full paths, so the full path is looked for.
+                        if (listBox1.Items.Contains(strCCFFiles[i]))
                         {
                             MessageBox.Show(file + " still exists in list!", "ARC2MCF", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                             bExists = true;
@@ -374,12 +372,13 @@ namespace ARC2MCF
         }
         /// <summary>
         /// Removed entries are blanked to "" rather than deleted, so indices into strCCFList stay
-        /// stable and BtAddCCF_Click can count the live entries. With nothing selected,
-        /// SelectedItem is null and ToString throws.
+        /// stable and BtAddCCF_Click can count the live entries. With nothing selected, nothing
+        /// is removed.
         /// </summary>
         public void BtRemoveCFF_Click(object sender, EventArgs e)
         {
             int n = 0;
+            if (listBox1.SelectedItem == null) return;
             while (n < strCCFList.Count)
             {
                 if (listBox1.SelectedItem.ToString() == strCCFList[n])
@@ -559,13 +558,13 @@ namespace ARC2MCF
         }
         /// <summary>
         /// The local nChannelNameList hides the static list of the same name. Here it is only a
-        /// counter from 0 to 7, compared as text with strChannelName at index nIndex-1. nIndex must
+        /// counter from 0 to 8, compared as text with strChannelName at index nIndex-1. nIndex must
         /// be at least 1. A name of "0" and no match both return 0.
         /// </summary>
         public static int GetChannelNameFromIndex(int nIndex)
         {
             int nChannelNameList = 0;
-            while (nChannelNameList < 8)
+            while (nChannelNameList < 9)
             {
                 if (strChannelName[nIndex - 1] == nChannelNameList.ToString())
                 {
@@ -595,6 +594,7 @@ namespace ARC2MCF
 
             // The TX encrypter is only tried when the NX executable exists and did not produce the
             // MCF. If the NX file is missing, nothing runs.
+            bMCFFileWasCreated = false;
             try
             {
                 if (File.Exists(strXMLCryptFile_NX))
@@ -602,18 +602,17 @@ namespace ARC2MCF
                     Console.WriteLine("Encrypt_NX");
 
                     process.StartInfo.FileName = strXMLCryptFile_NX;
-                    process.StartInfo.Arguments = @"-eMCF " + strTempFolder + @"\" + strXMLFile;
+                    process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + @"\" + strXMLFile + "\"";
                     process.StartInfo.UseShellExecute = false;
                     process.StartInfo.RedirectStandardOutput = true;
                     process.StartInfo.WindowStyle = ProcessWindowStyle.Hidden;
                     process.StartInfo.CreateNoWindow = true;
                     process.Start();
-                    // WaitForExit comes before ReadToEnd on redirected output. If the child writes
-                    // more than the pipe buffer holds, both processes can block.
-                    process.WaitForExit();
+                    // The redirected output is read to its end before WaitForExit, so a child that
+                    // writes more than the pipe buffer holds does not block.
                     output = process.StandardOutput.ReadToEnd();
-                    // bMCFFileWasCreated is only ever set to true here, never reset. A true value
-                    // from an earlier run skips the TX attempt.
+                    process.WaitForExit();
+                    // bMCFFileWasCreated starts false on each run and is set once the MCF exists.
                     if (File.Exists(strTempFolder + @"\" + strXMLFile.Replace(".xml", ".MCF")))
                     {
                         bMCFFileWasCreated = true;
@@ -621,14 +620,14 @@ namespace ARC2MCF
                     if (bMCFFileWasCreated == false)
                     {
                         process.StartInfo.FileName = strXMLCryptFile_TX;
-                        process.StartInfo.Arguments = @"-eMCF " + strTempFolder + @"\" + strXMLFile;
+                        process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + @"\" + strXMLFile + "\"";
                         process.StartInfo.UseShellExecute = false;
                         process.StartInfo.RedirectStandardOutput = true;
                         process.StartInfo.WindowStyle = ProcessWindowStyle.Hidden;
                         process.StartInfo.CreateNoWindow = true;
                         process.Start();
-                        process.WaitForExit();
                         output = process.StandardOutput.ReadToEnd();
+                        process.WaitForExit();
                         if (File.Exists(strTempFolder + @"\" + strXMLFile.Replace(".xml", ".MCF")))
                         {
                             bMCFFileWasCreated = true;

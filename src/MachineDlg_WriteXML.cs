@@ -85,8 +85,8 @@ namespace ARC2MCF
                     // The first line is read before the loop, and each pass reads the next one at
                     // its end. Reading stops at a line equal to "M17" or at the end of the stream.
                     // Lines are upper-cased first, so "m17" also ends the list.
-                    strZeile = file7.ReadLine().ToUpper();
-                    while (file7.EndOfStream == false && strZeile != "M17")
+                    strZeile = file7.ReadLine()?.ToUpper();
+                    while (strZeile != null && strZeile != "M17")
                     {
                         // Lines that start with ";" are comments and are skipped, and so are empty
                         // lines.
@@ -133,7 +133,7 @@ namespace ARC2MCF
                             strVariable = "";
                             strVarType = "";
                         }
-                        strZeile = file7.ReadLine().ToUpper();
+                        strZeile = file7.ReadLine()?.ToUpper();
                     }
                     file7.Close();
                 }
@@ -143,8 +143,8 @@ namespace ARC2MCF
                     StreamReader file8 = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\GlobalNCVariables.txt");
                     // This file is parsed the same way as NCVariables.txt. Its entries are written
                     // as GlobalVariable instead of Variable.
-                    strZeile = file8.ReadLine().ToUpper();
-                    while (file8.EndOfStream == false && strZeile != "M17")
+                    strZeile = file8.ReadLine()?.ToUpper();
+                    while (strZeile != null && strZeile != "M17")
                     {
                         if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                         {
@@ -180,7 +180,7 @@ namespace ARC2MCF
                             strVariable = "";
                             strVarType = "";
                         }
-                        strZeile = file8.ReadLine().ToUpper();
+                        strZeile = file8.ReadLine()?.ToUpper();
                     }
                     file8.Close();
                 }
@@ -481,11 +481,11 @@ namespace ARC2MCF
                     // TRACYL maps the angle to arc length on the radius held in
                     // CALLAVIK_dTRACYLRadius. For example, a radius of 50 and C=90 give Y of about
                     // 78.54. The C joint applies the inverse, Y*180/(PI*r).
-                    xmlow.WriteElementString("MachineToPiece", "PI*getVariable(\"CALLAVIK_dTRACYLRadius\");*C/180.0");
+                    xmlow.WriteElementString("MachineToPiece", "PI*getVariable(\"CALLAVIK_dTRACYLRadius\")*C/180.0");
                     xmlow.WriteEndElement();
                     xmlow.WriteStartElement("Joint");
                     xmlow.WriteElementString("Name", "C");
-                    xmlow.WriteElementString("PieceToMachine", "Y*180.0/(PI*getVariable(\"CALLAVIK_dTRACYLRadius\");)");
+                    xmlow.WriteElementString("PieceToMachine", "Y*180.0/(PI*getVariable(\"CALLAVIK_dTRACYLRadius\"))");
                     xmlow.WriteElementString("MachineToPiece", "0.0");
                     xmlow.WriteEndElement();
                     xmlow.WriteEndElement();
@@ -769,11 +769,12 @@ namespace ARC2MCF
                 }
 
 
-                // Precision is the smaller of the fine and coarse values. A fine value of zero
-                // falls back to 0.01, even when a coarse value exists.
+                // Precision is the smaller of the fine and coarse values, or the fine value when
+                // no coarse value is set. A fine value of zero falls back to 0.01, even when a
+                // coarse value exists.
                 if (axisData.finePrecision != 0)
                 {
-                    if (axisData.finePrecision < axisData.coarsePrecision)
+                    if (axisData.finePrecision < axisData.coarsePrecision || axisData.coarsePrecision == 0)
                     {
                         xmlow.WriteElementString("Precision", axisData.finePrecision.ToString());
                     }
@@ -1158,7 +1159,7 @@ namespace ARC2MCF
 
 
                         file2.WriteLine("; Initial state of the machine");
-                        strInitialState = Module_G_Gruppen.getInitialState(nChannelNumber);
+                        strInitialState = Module_G_Gruppen.getInitialState(nChannelNameList[ch - 1]);
                     
                       
                         file2.WriteLine(strInitialState);

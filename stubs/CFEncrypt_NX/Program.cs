@@ -11,15 +11,15 @@ namespace CFEncrypt_NX
     {
         static int Main(string[] args)
         {
-            if (args.Length < 2 || args[0] != "-eMCF")
+            if (args.Length != 2 || args[0] != "-eMCF")
             {
                 Console.WriteLine("Usage: CFEncrypt_NX -eMCF <file>.xml");
                 return 1;
             }
 
-            // An unquoted path with spaces arrives as several arguments, so the rest is joined again.
+            // The path is one argument (quoted where it holds spaces).
             // The caller builds the path with '\'; on Unix that separator is '/'.
-            string strXMLFile = string.Join(" ", args, 1, args.Length - 1);
+            string strXMLFile = args[1];
             if (Path.DirectorySeparatorChar == '/') strXMLFile = strXMLFile.Replace('\\', '/');
 
             if (!File.Exists(strXMLFile))

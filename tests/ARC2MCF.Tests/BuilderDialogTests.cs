@@ -154,6 +154,28 @@ namespace ARC2MCF.Tests
             Assert.DoesNotContain("$A_DBB[70]=1", spf);
             string xml = File.ReadAllText(folder + "B1.MCF");
             Assert.Contains("<Name>GV_MachineType</Name><DefaultValue>\"CTX\"</DefaultValue>", xml);
+            Assert.Contains("<MachineToPiece>PI*getVariable(\"CALLAVIK_dTRACYLRadius\")*C/180.0</MachineToPiece>", xml);
+            Assert.Contains("<PieceToMachine>Y*180.0/(PI*getVariable(\"CALLAVIK_dTRACYLRadius\"))</PieceToMachine>", xml);
+        }
+
+        [Fact]
+        public void BrarivelYAxisTurningCycleWritesToolSelection()
+        {
+            ProgramRun.InNewProgram(BrarivelTurnCycle);
+        }
+
+        static void BrarivelTurnCycle()
+        {
+            ProgramRun run = new ProgramRun();
+            string folder = Create<BRARIVEL>(run, brarivel =>
+            {
+                Assert.True(brarivel.rbDuoblockHTxC.Checked);
+                brarivel.TurnCycle800.Checked = true;
+            }, "B1");
+            run.Run("BRARIVEL", 120);
+
+            Assert.Contains("Execution was successful!", run.Messages);
+            Assert.Contains("$P_TFAST=0", File.ReadAllLines(folder + "subprog/CHANDATA_1.SPF"));
         }
 
         [Fact]

@@ -141,5 +141,104 @@ namespace ARC2MCF.Tests
             Assert.True(File.Exists(folder + "M1-1.ini"));
             Assert.True(File.Exists(folder + "M1-2.ini"));
         }
+
+        /// <summary>
+        /// data/TWOCHAN.ini in the run's archive folder, each pair's first string (a whole line)
+        /// replaced by the lines of its second ('\n' between them; none when it is empty).
+        /// </summary>
+        static string Edited(ProgramRun run, params string[] replace)
+        {
+            string archive = Archive(run, "TWOCHAN.ini");
+            string[] lines = File.ReadAllLines(archive);
+            for (int i = 0; i < replace.Length; i += 2)
+                lines = lines.SelectMany(l => l == replace[i] ? replace[i + 1].Split(new[] { '\n' }, StringSplitOptions.RemoveEmptyEntries) : new[] { l }).ToArray();
+            File.WriteAllText(archive, string.Join("\r\n", lines) + "\r\n");
+            return archive;
+        }
+
+        [Fact]
+        public void CreateWritesEachChannelsStateAndTheFinePrecisionAlone()
+        {
+            ProgramRun.InNewProgram(ChannelsAndAxes);
+        }
+
+        static void ChannelsAndAxes()
+        {
+            ProgramRun run = new ProgramRun();
+            // Channel 1 starts in G0, channel 2 keeps the default G1; axis 2 has no coarse limit.
+            string archive = Edited(run,
+                "N20090 $MC_SPIND_DEF_MASTER_SPIND=1", "N20090 $MC_SPIND_DEF_MASTER_SPIND=1\nN20150 $MC_GCODE_RESET_VALUES[0]=1",
+                "N36000 $MA_STOP_LIMIT_COARSE[AX2]=0.04", "",
+                "N36010 $MA_STOP_LIMIT_FINE[AX2]=0.01", "N36010 $MA_STOP_LIMIT_FINE[AX2]=0.02");
+            File.WriteAllText(run.Folder + "A.CCF", "A");
+            Load(run, archive)
+                .Click(() => ProgramRun.Open<MachineDlg>().btAddCCF)
+                .ChooseFile(run.Folder + "A.CCF")
+                .Then(() => ProgramRun.Open<MachineDlg>().listBox1.Items.Count == 1)
+                // Remove with no entry selected.
+                .Do(() => ProgramRun.Open<MachineDlg>().btRemoveCFF.PerformClick())
+                .Do(() => Assert.Single(ProgramRun.Open<MachineDlg>().listBox1.Items));
+            // A machine name with a space: the encrypter gets the XML's path as one argument.
+            End(Create(run, "M 1").WaitForMessage("Execution was"));
+            run.Run("Default", 120);
+
+            Assert.Equal(new[] { "Execution was successful!" }, run.Messages);
+            string folder = Path.GetDirectoryName(archive) + "/";
+            Assert.Contains("<Precision>0.02</Precision><CoarsePrecision>0.05</CoarsePrecision>", File.ReadAllText(folder + "M 1.MCF"));
+            Assert.StartsWith("G0 ", InitialState(folder + "M 1-1.ini"));
+            Assert.StartsWith("G1 ", InitialState(folder + "M 1-2.ini"));
+        }
+
+        /// <summary>
+        /// The line after "; Initial state of the machine" in a channel's start-up file.
+        /// </summary>
+        static string InitialState(string ini)
+        {
+            string[] lines = File.ReadAllLines(ini);
+            return lines[Array.IndexOf(lines, "; Initial state of the machine") + 1];
+        }
+
+        [Fact]
+        public void CreateReadsEachCfgListToItsLastLine()
+        {
+            ProgramRun.InNewProgram(CfgLists);
+        }
+
+        static void CfgLists()
+        {
+            // An NX version whose lists end with an entry, not a comment line.
+            string version = Path.Combine(Application.StartupPath, "cfg", "NX T");
+            Directory.CreateDirectory(version);
+            File.WriteAllText(Path.Combine(version, "UsedMD.txt"), "; Machine data\nN20070 $MC_AXCONF_MACHAX_USED");
+            File.WriteAllText(Path.Combine(version, "UnusedVariables.txt"), "; Unused\n_TESTB\n");
+            File.WriteAllText(Path.Combine(version, "AdditionalVariables.txt"), "; Additional\n_TESTA\n_TESTB\n_TESTM[2,3]\n");
+            File.WriteAllText(Path.Combine(version, "NCVariables.txt"), "; NC variables\n$AC_TEST,REAL");
+            File.WriteAllText(Path.Combine(version, "GlobalNCVariables.txt"), "; Global NC variables\n$GV_TEST,BOOL");
+            ProgramRun run = new ProgramRun();
+            string archive = Edited(run, "N10240 $MN_SCALING_SYSTEM_IS_METRIC=1",
+                "N10240 $MN_SCALING_SYSTEM_IS_METRIC=1\n_TESTA=1\n_TESTB=2\n_TESTM[1,2]=3\n_TESTM[2,0]=4");
+            run.Do(() => run.Oem.NXVersionList.SelectedItem = "NX T");
+            End(Create(Load(run, archive), "M1"));
+            try
+            {
+                run.Run("Default", 120);
+            }
+            finally
+            {
+                Directory.Delete(version, true);
+            }
+
+            Assert.Equal(new[] { "Execution was successful!" }, run.Messages);
+            string folder = Path.GetDirectoryName(archive) + "/";
+            string[] spf = File.ReadAllLines(folder + "subprog/CHANDATA_1.SPF");
+            Assert.Contains("N20070 $MC_AXCONF_MACHAX_USED[5]=6", spf);
+            Assert.Contains("_TESTA=1", spf);
+            Assert.DoesNotContain("_TESTB=2", spf);
+            Assert.Contains("_TESTM[1,2]=3", spf);
+            Assert.DoesNotContain("_TESTM[2,0]=4", spf);
+            string xml = File.ReadAllText(folder + "M1.MCF");
+            Assert.Contains("<Variable Accessibility=\"Visible\"><Name>$AC_TEST</Name><Type><BasicType>REAL</BasicType></Type></Variable>", xml);
+            Assert.Contains("<GlobalVariable Accessibility=\"Visible\"><Name>$GV_TEST</Name><Type><BasicType>BOOL</BasicType></Type></GlobalVariable>", xml);
+        }
     }
 }
