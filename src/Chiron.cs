@@ -60,14 +60,18 @@ namespace ARC2MCF
 			OEM.Show();
 		}
 
+		/// <summary>
+		/// Closing any other way leaves the flag false, and the handler then closes OEM once this
+		/// dialog's modal loop has ended: until then OEM is disabled, and Mono ignores a close of a
+		/// disabled form.
+		/// </summary>
 		public void Chiron_FormClosed(System.Object sender, System.Windows.Forms.FormClosedEventArgs e)
 		{
 			if (flag) {
                 OEM.Show();
 			} else {
-                OEM.Close();
+                OEM.BeginInvoke(new MethodInvoker(OEM.Close));
 			}
-			Close();
 		}
 		//Form overrides dispose to clean up the component list.
 		
