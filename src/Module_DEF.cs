@@ -79,7 +79,7 @@ namespace ARC2MCF
             sReader.Close();
             srIgnoreExpression = new StreamReader(MachineDlg.strARCFile, System.Text.Encoding.Default);
             m = 0;
-            while (!(strGUDFiles.Count < m))
+            while (strGUDFiles.Count > m && !srIgnoreExpression.EndOfStream)
             {
                 strLine = srIgnoreExpression.ReadLine();
                 if (strLine != null)
@@ -123,6 +123,12 @@ namespace ARC2MCF
                         while (true)
                         {
                             strLine = srIgnoreExpression.ReadLine();
+                            // An archive that ends inside a block, without an end marker, ends it.
+                            if (strLine == null)
+                            {
+                                sw.Close();
+                                break;
+                            }
                             tn = 0;
                             while (tn < IgnoreKeywordDEF.Count && IgnoreKeywordDEF[tn] != "")
                             {
@@ -157,7 +163,7 @@ namespace ARC2MCF
                                                 sw.WriteLine(" ");
                                                 sw.Close();
                                                 m++;
-                                                return;
+                                                break;
                                             }
                                             else
                                             {
@@ -179,7 +185,7 @@ namespace ARC2MCF
                                                 sw.Close();
 
                                                 m++;
-                                                return;
+                                                break;
                                             }
                                             else
                                             {
@@ -195,7 +201,7 @@ namespace ARC2MCF
                                                 sw.WriteLine(" ");
                                                 sw.Close();
                                                 m++;
-                                                return;
+                                                break;
                                             }
                                             else
                                             {
@@ -212,7 +218,7 @@ namespace ARC2MCF
                                                 sw.WriteLine(" ");
                                                 sw.Close();
                                                 m++;
-                                                return;
+                                                break;
                                             }
                                             else
                                             {
@@ -230,6 +236,7 @@ namespace ARC2MCF
                                                     sw.WriteLine(" ");
                                                     sw.Close();
                                                     m++;
+                                                    break;
                                                 }
                                                 else
                                                 {
@@ -294,10 +301,10 @@ namespace ARC2MCF
                                         {
                                             if (BRARIVELForm.rbCTX_NTX.Checked)
                                             {
-                                                if (strLine.ToUpper().IndexOf("DEFINE TC AS ") != -1)
+                                                if (strLine.ToUpper().IndexOf("DEFINE TC AS ") != -1 && strLine.ToUpper().IndexOf("TC_") != -1)
                                                 {
 
-                                                    MachineDlg.strBRARIVEL_CTX_TC_Name = strLine.Substring(strLine.IndexOf("TC_")).Trim();
+                                                    MachineDlg.strBRARIVEL_CTX_TC_Name = strLine.Substring(strLine.ToUpper().IndexOf("TC_")).Trim();
                                                 }
                                             }
 
@@ -411,6 +418,8 @@ namespace ARC2MCF
                         // Lines inside a block are copied without the ignore-keyword removal that
                         // the outer loop applies.
                         strLine = sReader.ReadLine();
+                        // An archive that ends inside a block, without an end marker, ends it.
+                        if (strLine == null) break;
 
                         // Any line containing one of these tokens anywhere, even inside a name or
                         // comment, is copied unchanged and skips the OEM-specific handling below.
@@ -528,16 +537,16 @@ namespace ARC2MCF
                                 sw.WriteLine(strLine);
                                 // For this OEM with the radio button checked, the last "DEFINE TC
                                 // AS " line seen sets strBRARIVEL_CTX_TC_Name. The line must also
-                                // contain "TC_". The name is everything from the first "TC_" to
-                                // the end, so "DEFINE TC AS TC_A" gives "TC_A".
+                                // contain "TC_", in any case. The name is everything from the
+                                // first "TC_" to the end, so "DEFINE TC AS TC_A" gives "TC_A".
                                 if (MachineDlg.strOEMName == "BRARIVEL")
                                 {
                                     if (BRARIVELForm.rbCTX_NTX.Checked)
                                     {
-                                        if (strLine.ToUpper().IndexOf("DEFINE TC AS ") != -1)
+                                        if (strLine.ToUpper().IndexOf("DEFINE TC AS ") != -1 && strLine.ToUpper().IndexOf("TC_") != -1)
                                         {
 
-                                            MachineDlg.strBRARIVEL_CTX_TC_Name = strLine.Substring(strLine.IndexOf("TC_")).Trim();
+                                            MachineDlg.strBRARIVEL_CTX_TC_Name = strLine.Substring(strLine.ToUpper().IndexOf("TC_")).Trim();
                                         }
                                     }
 
@@ -711,15 +720,15 @@ namespace ARC2MCF
                 // with Encoding.Default, the system ANSI code page.
                 StreamReader sReader = new StreamReader(strDEFFiles[m]);
                 strLine = sReader.ReadLine();
-                while (!sReader.EndOfStream)
+                while (strLine != null)
                 {
 
 
-                    // From a DEF line that is not REDEF, the text from "DEF " up to the first ';',
-                    // then up to the first '=', is kept in upper case. Example: "DEF NCK INT A=5
-                    // ;x" becomes "DEF NCK INT A". Cutting at ';' first means an '=' inside a
-                    // comment has no effect.
-                    if ((strLine.ToUpper().Contains("DEF ") && (-1 == strLine.ToUpper().IndexOf("REDEF "))))
+                    // From a DEF line that is not REDEF nor behind a ';', the text from "DEF " up to
+                    // the first ';', then up to the first '=', is kept in upper case. Example: "DEF
+                    // NCK INT A=5 ;x" becomes "DEF NCK INT A". Cutting at ';' first means an '='
+                    // inside a comment has no effect.
+                    if ((strLine.ToUpper().Contains("DEF ") && (-1 == strLine.ToUpper().IndexOf("REDEF ")) && !strLine.Substring(0, strLine.ToUpper().IndexOf("DEF ")).Contains(";")))
                     {
                         if ((strLine.ToUpper().IndexOf("DEF ") != -1)) strLine = strLine.Substring(strLine.ToUpper().IndexOf("DEF ")).Trim();
                         if (strLine.IndexOf(";") != -1) strLine = strLine.Substring(0, strLine.IndexOf(";")).Trim();
@@ -935,14 +944,23 @@ namespace ARC2MCF
                 if (words.Count() > 3)
                 {
                     // "]," in the first name means several declarations follow, e.g. "A[2],
-                    // B[3,4], C". From word 3 on, text before "]," and any word with "]" is
-                    // treated as an array. Other words are scalars, with a trailing ',' removed.
+                    // B[3, 4], C". From word 3 on, an array's sizes split by spaces are joined
+                    // again, and text before "]," and any word with "]" is treated as an array.
+                    // Other words are scalars, cut at their ','. Text after "]," or that ',' is
+                    // read as the next word, so "A[2],B" gives A and B.
                     if (words[3].Contains("],"))
                     {
                         while (m < words.Count())
                         {
+                            while (words[m].Contains("[") && !words[m].Contains("]") && m + 1 < words.Count())
+                            {
+                                words[m + 1] = words[m] + words[m + 1];
+                                m++;
+                            }
+                            strSubword = "";
                             if (words[m].Contains("],"))
                             {
+                                strSubword = words[m].Substring(words[m].IndexOf("],") + 2);
                                 words[m] = words[m].Substring(0, words[m].IndexOf("],"));
                                 AddGUDArrayVariables(words[m]);
                             }
@@ -956,6 +974,7 @@ namespace ARC2MCF
                                 {
                                     if (words[m].Contains(","))
                                     {
+                                        strSubword = words[m].Substring(words[m].IndexOf(",") + 1);
                                         words[m] = words[m].Substring(0, words[m].IndexOf(","));
                                     }
 
@@ -968,7 +987,8 @@ namespace ARC2MCF
                                 }
 
                             }
-                            m++;
+                            if (strSubword == "") m++;
+                            else words[m] = strSubword;
                         }
                     }
                     else
@@ -988,8 +1008,8 @@ namespace ARC2MCF
                         else
                         {
                             // This handles comma-separated scalars, e.g. "A,B," followed by "C".
-                            // Every name from word 3 and the words after it is stored with ';'
-                            // removed. This path does not check for duplicates.
+                            // Every name from word 3 and the words after it is stored, split at
+                            // ',' and with ';' removed. This path does not check for duplicates.
                             if (words[3].Contains(","))
                             {
                                 wordsPart = words[3].Split(new Char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
@@ -1000,8 +1020,11 @@ namespace ARC2MCF
                                 }
                                 for (int m2 = 4; m2 < words.Length; m2++)
                                 {
-                                    MachineDlg.strGUDVariables[n] = words[m2].Replace(";", "").Trim();
-                                    n++;
+                                    foreach (string strSub in words[m2].Replace(";", "").Split(new Char[] { ',' }, StringSplitOptions.RemoveEmptyEntries))
+                                    {
+                                        MachineDlg.strGUDVariables[n] = strSub.Trim();
+                                        n++;
+                                    }
                                 }
                             }
                             else

@@ -8,7 +8,8 @@ namespace ARC2MCF.Tests
 {
     /// <summary>
     /// MachineDlg's axis buttons open the axis windows; the SMAC/PGUD version chosen on the start
-    /// dialog picks the built-in GUD table that Create adds to the GUD list.
+    /// dialog picks the built-in GUD table that Create adds to the GUD list, and an archive's GUD
+    /// files add theirs.
     /// </summary>
     public class AxisAndPgudTests
     {
@@ -82,6 +83,56 @@ namespace ARC2MCF.Tests
             string[] names = File.ReadAllLines(Path.GetDirectoryName(archive) + "/debug/Variables.log");
             // Cut at '=', arrays end in '[', STRING[32] is read as the type.
             Assert.Equal(prefix == "" ? new string[0] : new[] { prefix + "_VERSION", prefix + "_POS[", prefix + "_TAB[", prefix + "_NAME" }, names);
+        }
+
+        /// <summary>
+        /// An .arc archive whose def.dir lists GUD7.DEF, with that file's block after INITIAL.INI:
+        /// Create (no PGUD version) writes the block to subprog, its definitions make the GUD list
+        /// in debug/Variables.log, and for BRARIVEL CTX/NTX a DEFINE TC AS line names the tool
+        /// change subprogram.
+        /// </summary>
+        [Theory]
+        // Three names with spaces after the commas.
+        [InlineData("Default", "DEF NCK INT A, B, C\nM30\n", "A B C", "")]
+        // The archive ends inside the block, with no end marker.
+        [InlineData("Default", "DEF NCK INT D\n;end\n", "D", "")]
+        // The tool change's name in lower case.
+        [InlineData("BRARIVEL", "define tc as tc_wzw\nM30\n", "", "tc_wzw")]
+        public void CreateReadsTheArchivesGudFile(string builder, string block, string names, string tc)
+        {
+            Environment.SetEnvironmentVariable("TEST_BUILDER", builder);
+            Environment.SetEnvironmentVariable("TEST_GUD_BLOCK", block);
+            Environment.SetEnvironmentVariable("TEST_GUD_NAMES", names);
+            Environment.SetEnvironmentVariable("TEST_TC_NAME", tc);
+            ProgramRun.InNewProgram(CreateWithArchiveGud);
+        }
+
+        static void CreateWithArchiveGud()
+        {
+            string builder = Environment.GetEnvironmentVariable("TEST_BUILDER");
+            string block = Environment.GetEnvironmentVariable("TEST_GUD_BLOCK");
+            ProgramRun run = new ProgramRun();
+            string archive = run.Folder + "archive/MACH.arc";
+            Directory.CreateDirectory(run.Folder + "archive");
+            File.WriteAllText(archive, "\\DEF.DIR\\GUD7.DEF\nINITIAL.INI _N_INITIAL_INI _NC_ACT.DIR\n"
+                + File.ReadAllText(Path.Combine(Application.StartupPath, "data", "TWOCHAN.ini"))
+                + "GUD7.DEF _N_GUD7_DEF _N_DEF_DIR\n" + block);
+            run.Do(() => run.Oem.SMACPGUD_Version.SelectedItem = "None")
+                .Click(() => run.Oem.btOK);
+            if (builder == "BRARIVEL")
+                run.WaitFor<BRARIVEL>()
+                    .Do(() => ProgramRun.Open<BRARIVEL>().rbCTX_NTX.Checked = true)
+                    .Click(() => ProgramRun.Open<BRARIVEL>().Button1);
+            string tc = null;
+            // Read in a step: MachineDlg's statics need the forms open.
+            MachineDlgTests.End(MachineDlgTests.Create(MachineDlgTests.Browse(run.WaitFor<MachineDlg>(), archive), "M1")
+                .Do(() => tc = MachineDlg.strBRARIVEL_CTX_TC_Name));
+            run.Run(builder, 120);
+
+            Assert.Contains("Execution was successful!", run.Messages);
+            Assert.Equal(block.TrimEnd('\n').Split('\n'), File.ReadAllLines(run.Folder + "archive/subprog/GUD7.DEF").Take(block.Count(c => c == '\n')));
+            Assert.Equal((Environment.GetEnvironmentVariable("TEST_GUD_NAMES") ?? "").Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries), File.ReadAllLines(run.Folder + "archive/debug/Variables.log"));
+            Assert.Equal(Environment.GetEnvironmentVariable("TEST_TC_NAME") ?? "", tc);
         }
     }
 }
