@@ -118,9 +118,9 @@ Module Module1
             If Directory.Exists(Directory.GetParent(Machine.tbARC_FILE.Text).ToString + "\AddDEFFiles") = True Then
                 For Each strGUDFiles In My.Computer.FileSystem.GetFiles(Directory.GetParent(Machine.tbARC_FILE.Text).ToString + "\AddDEFFiles")
                     Dim strGUD_File As String = My.Computer.FileSystem.GetName(strGUDFiles)
-                    ' CopyFile is called without overwrite, so a file already present in subprog
-                    ' under the upper-cased name raises an exception.
-                    My.Computer.FileSystem.CopyFile(strGUDFiles, Directory.GetParent(Machine.tbARC_FILE.Text).ToString + "\subprog\" + strGUD_File.ToUpper)
+                    ' A file already present in subprog under the upper-cased name, such as one
+                    ' copied by an earlier run, is replaced.
+                    My.Computer.FileSystem.CopyFile(strGUDFiles, Directory.GetParent(Machine.tbARC_FILE.Text).ToString + "\subprog\" + strGUD_File.ToUpper, True)
                 Next
             End If
             sDefVariables = Directory.GetFiles(Directory.GetParent(Machine.tbARC_FILE.Text).ToString + "\subprog\", "*.DEF")
@@ -142,8 +142,8 @@ Module Module1
                     strLine = reader.ReadLine()
                     While Not strLine Is Nothing
                         ' The keyword test ignores case, but the cut below looks for "DEF " in
-                        ' upper case only.
-                        If InStr(strLine.ToUpper, "DEF ") And InStr(strLine.ToUpper, "REDEF ") = 0 Then
+                        ' upper case only. A DEF behind a ";" is a comment.
+                        If InStr(strLine.ToUpper, "DEF ") And InStr(strLine.ToUpper, "REDEF ") = 0 And InStr(Mid(strLine, 1, InStr(strLine.ToUpper, "DEF ")), ";") = 0 Then
                             If InStr(strLine, "DEF ") Then
                                 strLine = Mid(strLine, InStr(strLine, "DEF ")).Trim
                             End If
@@ -236,17 +236,28 @@ Module Module1
                 ' A first name ending in "]," means several names follow, so every word from index
                 ' 3 on is handled.
                 If words(3).Contains("],") Then
+                    Dim strRest As String
                     While i < words.Count
+                        ' An array whose sizes are split by spaces, such as "B[3," and "4]", is
+                        ' joined again.
+                        While InStr(words(i), "[") > 0 And InStr(words(i), "]") = 0 And i + 1 < words.Count
+                            words(i + 1) = words(i) + words(i + 1)
+                            i += 1
+                        End While
+                        strRest = ""
                         c = InStr(words(i), "],")
                         If c Then
-                            ' Keeps the text up to and including "]", so "A[2],B" becomes "A[2]".
-                            words(i) = Mid(words(i), 1, InStr(words(i), "],"))
+                            ' Keeps the text up to and including "]", so "A[2],B" becomes "A[2]";
+                            ' the text after "]," is read as the next word.
+                            strRest = Mid(words(i), c + 2)
+                            words(i) = Mid(words(i), 1, c)
                             AddGUDArrayVariables(words(i))
                         Else
                             If InStr(words(i), "]") Then
                                 AddGUDArrayVariables(words(i))
                             Else
                                 If InStr(words(i), ",") Then
+                                    strRest = Mid(words(i), InStr(words(i), ",") + 1)
                                     words(i) = Mid(words(i), 1, InStr(words(i), ",") - 1)
                                 End If
                                 If VariableExistsInArray(words(i)) = False Then
@@ -256,18 +267,25 @@ Module Module1
                                 End If
                             End If
                         End If
-                        i += 1
+                        If strRest = "" Then i += 1 Else words(i) = strRest
                     End While
                 ElseIf words(3).Contains("[") Then
                     wordsPart = words(3).Split(New String() {",", "[", "]"}, StringSplitOptions.RemoveEmptyEntries)
                     AddGUDArrayVariables(words(3))
                 Else
                     If InStr(words(3), ",") Then
-                        ' Names in a comma list are added without the duplicate check.
+                        ' Names in a comma list are added without the duplicate check. The names
+                        ' after words(3) are split at "," too, with ";" removed.
                         wordsPart = words(3).Split(New String() {","}, StringSplitOptions.RemoveEmptyEntries)
                         For Each newWord In wordsPart
                             Machine.strGUDVariables(n) = newWord.Trim
                             n += 1
+                        Next
+                        For j As Integer = 4 To words.Length - 1
+                            For Each newWord In words(j).Replace(";", "").Split(New String() {","}, StringSplitOptions.RemoveEmptyEntries)
+                                Machine.strGUDVariables(n) = newWord.Trim
+                                n += 1
+                            Next
                         Next
                     Else
                         If VariableExistsInArray(words(3)) = False Then
