@@ -171,7 +171,7 @@ namespace ARC2MCF
                     // channel and selected axis. Empty text boxes keep the name from the archive.
                     // Text boxes are keyed as channel * 100 + axis, so channel 2, axis 5 is
                     // tbArray[205].
-                    for (int i = 1;  i < nChannelNumber; i++)
+                    for (int i = 1; i < nChannelNumber + 1; i++)
                     {
                         if (cbChannel[i].Checked)
                         {    

@@ -17,6 +17,27 @@ namespace ARC2MCF
 		/// </summary>
 		public void ReadArchive_for_XML()
 		{
+			// An archive browsed before in the same session leaves its values in these tables, so
+			// each archive starts from empty ones.
+			myAxisData.Clear();
+			myChannelData.Clear();
+			myChanAXData.Clear();
+			foreach(Array table in new Array[]{MN_AXCONF_MACHAX_NAME,strJointType,strJointTypeIsModulo,strJointIsRotAx,strModuloRange,strModuloStartValue,
+				nAxisIsSpindle,nMasterChan,dAxisLimitMinus,dAxisLimitMinus2,dAxisLimitPlus,dAxisLimitPlus2,dMaxVelo,dMaxAccel,dLimitFine,dLimitCoarse,
+				dStopLimitFactor,dKV,dJerk,dJump,MC_AXCONF_CHANAX_NAME,nGeoAxes,MC_AXCONF_MACHAX_USED,MCS_AXIS_USAGE,MC_GCODE_RESET_VALUES,
+				MN_NC_USER_CODE_CONF_NAME_TAB,nMainspindle,bListInitialized,TOOLCARRIER,TOOLCARRIERTYPE,NUMBEROFSLOTS})
+			{
+				Array.Clear(table,0,table.Length);
+			}
+			dCYCLE_TIME=0;
+			nIPO_TIME_RATIO=0;
+			dIPO_CYCLE_TIME=0;
+			dIPO_CYCLE_TIME_MD=0;
+			dIPO_clock=0;
+			nMotionPrecision=0;
+			nLookAhead=0;
+			dScalingFactor=0;
+			nSCALING_SYSTEM_IS_METRIC=1;
 			setJointNumbersInAxisDataClass();
 			setChannelNumbersInChannelDataClass();
 			Label mainMachineControllerCycleTime=new Label();
@@ -34,8 +55,8 @@ namespace ARC2MCF
 			{
 				nActual_Channel=GetActiveChannel(strZeile);
 			}
-			// Only this first line is trimmed here; the resulting length n is later used as the
-			// slot count for every $TC_MAP7 entry, not the value on that line.
+			// Only this first line is trimmed here; n holds its length until a $TC_MAP7 entry sets
+			// it to that entry's slot count.
 			if(strZeile.Trim().LastIndexOf(" ")!=0)
 			{
 				a=strZeile.LastIndexOf(" ");
@@ -575,6 +596,7 @@ namespace ARC2MCF
 						nIndex=words[1];
 						if(int.Parse(nIndex)<30)
 						{
+							n=int.Parse(words[2]);
 							if(TOOLCARRIERTYPE[int.Parse(nIndex)]=="TURRET")
 							{
 								// Turrets with more than 20 slots are taken as half that count,
@@ -699,6 +721,12 @@ namespace ARC2MCF
 			}
 			
 			
+			// Without a scaling-system entry the values are taken as metric.
+			if(dScalingFactor==0)
+			{
+				dScalingFactor=1;
+			}
+
 			//converting values if in inch
 			for(int k=0;k<32;k++)
 			{
@@ -775,11 +803,6 @@ namespace ARC2MCF
 				}
 				n=0;
 				j=j+1;
-			}
-
-			if(dScalingFactor==0)
-			{
-				dScalingFactor=1;
 			}
 
 			string[] strUnknown_MD=new string[10];

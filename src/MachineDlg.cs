@@ -215,13 +215,13 @@ namespace ARC2MCF
                     }
 
                     System.IO.Compression.ZipFile.ExtractToDirectory(Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName + ".zip", Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName);
-                    // Only the first NCU_* folder is used. If none exists, indexing [0] throws
-                    // before the existence check further down can report the missing data.
+                    // Only the first NCU_* folder is used. If none exists, strARCFile is left
+                    // empty, so the existence check further down reports the missing data.
                     string[] strNCU_Folder = Directory.GetDirectories(Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName + "\\", "NCU_*");
                     // From here on strARCFile points at the extracted ncdata.inf, while tbARC_FILE
                     // still shows the .dsf path. CreateINIContent and BtExit_Click rely on that
                     // difference.
-                    strARCFile = strNCU_Folder[0] + "\\NCK\\info\\ncdata.inf";
+                    strARCFile = strNCU_Folder.Length > 0 ? strNCU_Folder[0] + "\\NCK\\info\\ncdata.inf" : "";
                 }
             }
 
@@ -257,6 +257,8 @@ namespace ARC2MCF
         {
             string strLine = "";
             StreamReader arcFile = null;
+            // A second archive in the same session replaces the first one's content.
+            INIContent.Clear();
             if (tbARC_FILE.Text.ToLower().Contains(".arc") || tbARC_FILE.Text.ToLower().Contains(".ini") || tbARC_FILE.Text.ToLower().Contains(".inf"))
             {
                 arcFile = new StreamReader(tbARC_FILE.Text, System.Text.Encoding.Default);
@@ -325,8 +327,7 @@ namespace ARC2MCF
             if (!System.IO.Directory.Exists(strTargetPath.ToString() + "\\debug"))
                 System.IO.Directory.CreateDirectory(strTargetPath.ToString() + "\\debug");
 
-            // This copy is rewritten on every load. INIContent is not cleared here, so a second
-            // browse appends to the earlier content.
+            // This copy is rewritten on every load.
             StreamWriter debugSW = new StreamWriter(strTargetPath.ToString() + "\\debug\\INITIAL.INI");
             foreach (String strElem in INIContent)
             {
@@ -339,6 +340,9 @@ namespace ARC2MCF
         public void GetChannelNumber()
         {
             string[] strTest = new string[10];
+            strChannelName.Clear();
+            nChannelNameList.Clear();
+            nChannelNumber = 0;
             foreach (string strElem in INIContent)
             {
                 if (strElem.IndexOf("CHANDATA(") == 0)
@@ -389,6 +393,9 @@ namespace ARC2MCF
             // per channel. For example, 2 channels give 116 + 46 + 29 = 191.
             int zstart = 116 + nChannelNumber * rowheight + 29;
             AxisInformation ai = new AxisInformation();
+            // The controls of an archive browsed before are removed first.
+            gbAvailableAxes.Controls.Clear();
+            Array.Clear(cbChannel, 0, cbChannel.Length);
 
             // Create Axis buttons
             for (int i = 1; i < 32; i++)

@@ -114,6 +114,69 @@ namespace ARC2MCF.Tests
             Assert.True(File.Exists(run.Folder + "keep.txt"));
         }
 
+        /// <summary>
+        /// Done when Browse has shown data/ONECHAN.ini's one channel.
+        /// </summary>
+        static ProgramRun OneChannelShown(ProgramRun run)
+        {
+            return run.Then(() => ProgramRun.Open<MachineDlg>().lblAvailableChannels.Text == "1");
+        }
+
+        [Fact]
+        public void SecondArchiveReplacesTheFirst()
+        {
+            ProgramRun.InNewProgram(SecondArchive);
+        }
+
+        static void SecondArchive()
+        {
+            ProgramRun run = new ProgramRun();
+            string first = MachineDlgTests.Archive(run, "TWOCHAN.ini");
+            string second = MachineDlgTests.Archive(run, "ONECHAN.ini");
+            OneChannelShown(MachineDlgTests.Browse(MachineDlgTests.Load(run, first), second))
+                .Do(() =>
+                {
+                    MachineDlg dlg = ProgramRun.Open<MachineDlg>();
+                    Assert.Equal(new[] { "cbChannel1" }, ProgramRun.All(dlg.gbAvailableAxes).Where(c => c.Name.StartsWith("cbChannel")).Select(c => c.Name));
+                    Assert.Equal(new[] { "X1", "Z1", "C1", "", "" }, MachineDlg.LabelArray.Skip(1).Take(5).Select(l => l.Text));
+                });
+            MachineDlgTests.End(MachineDlgTests.Create(run, "M1"));
+            run.Run("Default", 120);
+
+            Assert.Contains("Execution was successful!", run.Messages);
+            string xml = Mcf(second, "M1");
+            Assert.Contains("createAxis(\"C1\")", xml);
+            Assert.DoesNotContain("B1", xml);
+            Assert.DoesNotContain("Z2", xml);
+            Assert.False(File.Exists(Path.GetDirectoryName(second) + "/M1-2.ini"));
+        }
+
+        [Fact]
+        public void ArchiveWithoutScalingSystemKeepsItsLimitsAndTurretPlaces()
+        {
+            ProgramRun.InNewProgram(WithoutScalingSystem);
+        }
+
+        static void WithoutScalingSystem()
+        {
+            ProgramRun run = new ProgramRun();
+            string archive = MachineDlgTests.Archive(run, "ONECHAN.ini");
+            string folder = Path.GetDirectoryName(archive);
+            string log = null;
+            OneChannelShown(MachineDlgTests.Load(run, archive))
+                .Do(() => log = File.ReadAllText(folder + "/debug/KinematicVariables.log"));
+            MachineDlgTests.End(MachineDlgTests.Create(run, "M1"));
+            run.Run("Default", 120);
+
+            // Taken as metric: the values as in the archive, velocity per second.
+            Assert.Contains("SoftLimitMin: -500", log);
+            Assert.Contains("SoftLimitMax: 500", log);
+            Assert.Contains("Velocity:     500.016666666667", log);
+            Assert.Contains("Execution was successful!", run.Messages);
+            // $TC_MAP7[1]=12: the turret's 12 places.
+            Assert.Contains("$NX_NUMBEROFSLOTS=12", File.ReadAllText(folder + "/subprog/CHANDATA_1.SPF"));
+        }
+
         [Fact]
         public void ArchiveWithoutNcDataAndEmptyMachineNameAreRefused()
         {
@@ -125,6 +188,9 @@ namespace ARC2MCF.Tests
             ProgramRun run = new ProgramRun();
             string archive = MachineDlgTests.Archive(run, "TWOCHAN.ini");
             string empty = Dsf(run, "EMPTY.dsf", false);
+            string noNcu = run.Folder + "archive/NONCU.dsf";
+            using (ZipArchive zip = ZipFile.Open(noNcu, ZipArchiveMode.Create))
+                zip.CreateEntry("README.TXT");
             run.Click(() => run.Oem.btOK)
                 .WaitFor<MachineDlg>()
                 .Click(() => ProgramRun.Open<MachineDlg>().btBrowse)
@@ -134,11 +200,16 @@ namespace ARC2MCF.Tests
                 {
                     Assert.Equal("", ProgramRun.Open<MachineDlg>().tbARC_FILE.Text);
                     Assert.False(ProgramRun.Open<MachineDlg>().gbAvailableAxes.Visible);
-                });
+                })
+                // A .dsf without an NCU_ folder.
+                .Click(() => ProgramRun.Open<MachineDlg>().btBrowse)
+                .ChooseFile(noNcu)
+                .Then(() => run.Messages.Count == 2)
+                .Do(() => Assert.Equal("", ProgramRun.Open<MachineDlg>().tbARC_FILE.Text));
             MachineDlgTests.End(MachineDlgTests.Create(MachineDlgTests.Browse(run, archive), ""));
             run.Run("Default", 120);
 
-            Assert.Equal(new[] { "This archive does not contain nc data!", "Machine name is not defined!" }, run.Messages);
+            Assert.Equal(new[] { "This archive does not contain nc data!", "This archive does not contain nc data!", "Machine name is not defined!" }, run.Messages);
             Assert.Empty(Directory.GetFiles(Path.GetDirectoryName(archive), "*.MCF"));
         }
 
@@ -177,6 +248,33 @@ namespace ARC2MCF.Tests
             Assert.DoesNotContain("\"B1\"", spf);
             Assert.True(File.Exists(folder + "/M1-1.ini"));
             Assert.False(File.Exists(folder + "/M1-2.ini"));
+        }
+
+        [Fact]
+        public void AxisNameInTheLastChannelsRowReachesTheMcf()
+        {
+            ProgramRun.InNewProgram(LastChannelsAxisName);
+        }
+
+        static void LastChannelsAxisName()
+        {
+            ProgramRun run = new ProgramRun();
+            string archive = MachineDlgTests.Archive(run, "SEVENCHAN.ini");
+            MachineDlgTests.Load(run, archive)
+                .Do(() =>
+                {
+                    // Axis 7 is channel 7's, in the seventh and last row.
+                    Find("tb_7_707").Text = "XB";
+                    Find("tb_7_707").Focus();
+                    ProgramRun.Open<MachineDlg>().tbMachineName.Focus();
+                });
+            MachineDlgTests.End(MachineDlgTests.Create(run, "M1"));
+            run.Run("Default", 120);
+
+            Assert.Equal(new[] { "Execution was successful!" }, run.Messages);
+            string xml = Mcf(archive, "M1");
+            Assert.Contains("createAxis(\"XB\")", xml);
+            Assert.DoesNotContain("createAxis(\"A7\")", xml);
         }
 
         [Fact]
