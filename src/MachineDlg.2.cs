@@ -33,7 +33,9 @@ namespace ARC2MCF
 
             BRARIVEL brarivel = BRARIVEL;
 
-            if (strARCFile == "" && !File.Exists(strARCFile))
+            // tbARC_FILE holds the archive the user chose. For a DSF, strARCFile points into its
+            // extraction, which an earlier Create removed and the DSF branch below redoes.
+            if (strARCFile == "" || !File.Exists(tbARC_FILE.Text))
             {
                 MessageBox.Show("No INI ||  ARC file selected ||  file does not exist!", "ARC2MCF");
             }
@@ -482,9 +484,9 @@ namespace ARC2MCF
                 //# Read CHAN/DATA **********************************
 
                 lblCycleTime.Text = (dCYCLE_TIME * 1000).ToString();
-                // Times are shown in milliseconds, and the IPO time is the base cycle times the
-                // ratio. For example, 0.002 s * 2 * 1000 = 4.
-                lblIPOCycleTime.Text = (dCYCLE_TIME * nIPO_TIME_RATIO * 1000).ToString();
+                // Times are shown in milliseconds. The IPO time is the one ReadArchive_for_XML
+                // settled on, e.g. the base cycle times the ratio: 0.002 s * 2 * 1000 = 4.
+                lblIPOCycleTime.Text = dIPO_CYCLE_TIME.ToString();
                 // Only 0 and 1 are mapped to a unit; any other value leaves the label unchanged.
                 if (nSCALING_SYSTEM_IS_METRIC == 0)
                     lblMeasuringUnit.Text = "Inch";

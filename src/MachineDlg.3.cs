@@ -40,10 +40,10 @@ namespace ARC2MCF
 			nSCALING_SYSTEM_IS_METRIC=1;
 			setJointNumbersInAxisDataClass();
 			setChannelNumbersInChannelDataClass();
-			Label mainMachineControllerCycleTime=new Label();
-			Label mainMachineIpoCycleTime=new Label();
-			Label mainMachineUnitOfMeasurement=new Label();
-			Label mainMachineMotionPrecision=new Label();
+			Label mainMachineControllerCycleTime=lblCycleTime;
+			Label mainMachineIpoCycleTime=lblIPOCycleTime;
+			Label mainMachineUnitOfMeasurement=lblMeasuringUnit;
+			Label mainMachineMotionPrecision=lblMotionPrecision;
 			Label mainMachineJerkAbility=new Label();
 			int nActual_Channel;
 			int i=0,j=0;
@@ -764,11 +764,11 @@ namespace ARC2MCF
 
 			WriteInternalVariables();
 
-			// When no ratio was read, the directly given IPO time is used unscaled; otherwise the
-			// derived time is shown in ms.
-			if(0==dCYCLE_TIME*nIPO_TIME_RATIO)
+			// The IPO time is kept and shown in ms: a directly given IPO time overrides the one
+			// derived from the ratio.
+			if(0!=dIPO_CYCLE_TIME_MD)
 			{
-				dIPO_CYCLE_TIME=dIPO_CYCLE_TIME_MD;
+				dIPO_CYCLE_TIME=dIPO_CYCLE_TIME_MD*1000;
 				mainMachineIpoCycleTime.Text=dIPO_CYCLE_TIME.ToString();
 			}
 			else
@@ -813,7 +813,7 @@ namespace ARC2MCF
 				strUnknown_MD[nCounter]="Motion Precision (default of 0.01 will be set)";
 				nCounter=nCounter+1;
 			}
-			// Only the local label is tested, and it is created without this text.
+			// The designer's text stays when no N10240 entry was read.
 			if(mainMachineUnitOfMeasurement.Text=="Unknown")
 			{
 				strUnknown_MD[nCounter]="Measuring Unit (default metric will be set)";

@@ -145,7 +145,7 @@ namespace ARC2MCF
         {
             // A DSF archive was unpacked into %TMP%\<name without extension>. That folder is
             // removed on exit so the next run does not find a stale extraction.
-            if (tbARC_FILE.Text.Contains(".dsf"))
+            if (tbARC_FILE.Text.ToLower().Contains(".dsf"))
             {
                 string strPath = Path.GetFileNameWithoutExtension(tbARC_FILE.Text);
                 if (Directory.Exists(Environment.GetEnvironmentVariable("TMP") + "\\" + strPath))
@@ -274,9 +274,8 @@ namespace ARC2MCF
                 // INI/INF input is read whole. Text from " '" onward is removed as a trailing
                 // comment, and empty lines are skipped.
                 strLine = arcFile.ReadLine();
-                // The loop tests EndOfStream before each new line is added, so the final line of
-                // the file is read but only stored if it starts with M17.
-                while (!arcFile.EndOfStream)
+                // ReadLine returns null at the end of the file, after the final line is stored.
+                while (strLine != null)
                 {
                     if (strLine != "")
                     {
@@ -287,10 +286,6 @@ namespace ARC2MCF
                         Console.WriteLine(strLine);
                     }
                     strLine = arcFile.ReadLine();
-                    // ReadLine returns null at end of stream, but EndOfStream is false here, so
-                    // strLine is non-null at this point.
-                    if (strLine.IndexOf("M17") == 0)
-                        INIContent.Add(strLine);
                 }
             }
             else
@@ -306,14 +301,14 @@ namespace ARC2MCF
                         strLine = arcFile.ReadLine();
 
                         // If the archive ends before an M17 line appears, ReadLine returns null
-                        // and IndexOf throws.
-                        while (strLine.IndexOf("M17") != 0)
+                        // and the block ends there.
+                        while (strLine != null && strLine.IndexOf("M17") != 0)
                         {
                             if (strLine.Contains(" '"))
                                 strLine = strLine.Substring(0, strLine.IndexOf(" '")).Trim();
                             INIContent.Add(strLine);
                             strLine = arcFile.ReadLine();
-                            if (strLine.IndexOf("M17") == 0)
+                            if (strLine != null && strLine.IndexOf("M17") == 0)
                                 INIContent.Add(strLine);
                         }
                     }
@@ -675,10 +670,9 @@ namespace ARC2MCF
             {
                 try
                 {
-                    // Other channels' boxes for the same axis are looked up by the channel number
-                    // stored in nChannelNameList. Running past that list throws, and the catch
-                    // ends the loop. Only boxes that already hold text are overwritten.
-                    TextBox textbox2 = this.Controls.Find("tb_" + k.ToString() + "_" + (nChannelNameList[k - 1] * 100 + test2).ToString(), true).FirstOrDefault() as TextBox;
+                    // Other channels' boxes for the same axis are looked up by their row k, as
+                    // CreateControls names them. Only boxes that already hold text are overwritten.
+                    TextBox textbox2 = this.Controls.Find("tb_" + k.ToString() + "_" + (k * 100 + test2).ToString(), true).FirstOrDefault() as TextBox;
                     if (textbox2 != null)
                     {
                         if (textbox2.Text.Trim() != "")
