@@ -145,7 +145,7 @@ namespace ARC2MCF
         {
             // A DSF archive was unpacked into %TMP%\<name without extension>. That folder is
             // removed on exit so the next run does not find a stale extraction.
-            if (tbARC_FILE.Text.Contains(".dsf"))
+            if (tbARC_FILE.Text.ToLower().Contains(".dsf"))
             {
                 string strPath = Path.GetFileNameWithoutExtension(tbARC_FILE.Text);
                 if (Directory.Exists(Environment.GetEnvironmentVariable("TMP") + "\\" + strPath))
@@ -215,13 +215,13 @@ namespace ARC2MCF
                     }
 
                     System.IO.Compression.ZipFile.ExtractToDirectory(Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName + ".zip", Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName);
-                    // Only the first NCU_* folder is used. If none exists, indexing [0] throws
-                    // before the existence check further down can report the missing data.
+                    // Only the first NCU_* folder is used. If none exists, strARCFile is left
+                    // empty, so the existence check further down reports the missing data.
                     string[] strNCU_Folder = Directory.GetDirectories(Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName + "\\", "NCU_*");
                     // From here on strARCFile points at the extracted ncdata.inf, while tbARC_FILE
                     // still shows the .dsf path. CreateINIContent and BtExit_Click rely on that
                     // difference.
-                    strARCFile = strNCU_Folder[0] + "\\NCK\\info\\ncdata.inf";
+                    strARCFile = strNCU_Folder.Length > 0 ? strNCU_Folder[0] + "\\NCK\\info\\ncdata.inf" : "";
                 }
             }
 
@@ -257,6 +257,8 @@ namespace ARC2MCF
         {
             string strLine = "";
             StreamReader arcFile = null;
+            // A second archive in the same session replaces the first one's content.
+            INIContent.Clear();
             if (tbARC_FILE.Text.ToLower().Contains(".arc") || tbARC_FILE.Text.ToLower().Contains(".ini") || tbARC_FILE.Text.ToLower().Contains(".inf"))
             {
                 arcFile = new StreamReader(tbARC_FILE.Text, System.Text.Encoding.Default);
@@ -272,9 +274,8 @@ namespace ARC2MCF
                 // INI/INF input is read whole. Text from " '" onward is removed as a trailing
                 // comment, and empty lines are skipped.
                 strLine = arcFile.ReadLine();
-                // The loop tests EndOfStream before each new line is added, so the final line of
-                // the file is read but only stored if it starts with M17.
-                while (!arcFile.EndOfStream)
+                // ReadLine returns null at the end of the file, after the final line is stored.
+                while (strLine != null)
                 {
                     if (strLine != "")
                     {
@@ -285,10 +286,6 @@ namespace ARC2MCF
                         Console.WriteLine(strLine);
                     }
                     strLine = arcFile.ReadLine();
-                    // ReadLine returns null at end of stream, but EndOfStream is false here, so
-                    // strLine is non-null at this point.
-                    if (strLine.IndexOf("M17") == 0)
-                        INIContent.Add(strLine);
                 }
             }
             else
@@ -304,14 +301,14 @@ namespace ARC2MCF
                         strLine = arcFile.ReadLine();
 
                         // If the archive ends before an M17 line appears, ReadLine returns null
-                        // and IndexOf throws.
-                        while (strLine.IndexOf("M17") != 0)
+                        // and the block ends there.
+                        while (strLine != null && strLine.IndexOf("M17") != 0)
                         {
                             if (strLine.Contains(" '"))
                                 strLine = strLine.Substring(0, strLine.IndexOf(" '")).Trim();
                             INIContent.Add(strLine);
                             strLine = arcFile.ReadLine();
-                            if (strLine.IndexOf("M17") == 0)
+                            if (strLine != null && strLine.IndexOf("M17") == 0)
                                 INIContent.Add(strLine);
                         }
                     }
@@ -325,8 +322,7 @@ namespace ARC2MCF
             if (!System.IO.Directory.Exists(strTargetPath.ToString() + "\\debug"))
                 System.IO.Directory.CreateDirectory(strTargetPath.ToString() + "\\debug");
 
-            // This copy is rewritten on every load. INIContent is not cleared here, so a second
-            // browse appends to the earlier content.
+            // This copy is rewritten on every load.
             StreamWriter debugSW = new StreamWriter(strTargetPath.ToString() + "\\debug\\INITIAL.INI");
             foreach (String strElem in INIContent)
             {
@@ -339,6 +335,9 @@ namespace ARC2MCF
         public void GetChannelNumber()
         {
             string[] strTest = new string[10];
+            strChannelName.Clear();
+            nChannelNameList.Clear();
+            nChannelNumber = 0;
             foreach (string strElem in INIContent)
             {
                 if (strElem.IndexOf("CHANDATA(") == 0)
@@ -389,6 +388,9 @@ namespace ARC2MCF
             // per channel. For example, 2 channels give 116 + 46 + 29 = 191.
             int zstart = 116 + nChannelNumber * rowheight + 29;
             AxisInformation ai = new AxisInformation();
+            // The controls of an archive browsed before are removed first.
+            gbAvailableAxes.Controls.Clear();
+            Array.Clear(cbChannel, 0, cbChannel.Length);
 
             // Create Axis buttons
             for (int i = 1; i < 32; i++)
@@ -668,10 +670,9 @@ namespace ARC2MCF
             {
                 try
                 {
-                    // Other channels' boxes for the same axis are looked up by the channel number
-                    // stored in nChannelNameList. Running past that list throws, and the catch
-                    // ends the loop. Only boxes that already hold text are overwritten.
-                    TextBox textbox2 = this.Controls.Find("tb_" + k.ToString() + "_" + (nChannelNameList[k - 1] * 100 + test2).ToString(), true).FirstOrDefault() as TextBox;
+                    // Other channels' boxes for the same axis are looked up by their row k, as
+                    // CreateControls names them. Only boxes that already hold text are overwritten.
+                    TextBox textbox2 = this.Controls.Find("tb_" + k.ToString() + "_" + (k * 100 + test2).ToString(), true).FirstOrDefault() as TextBox;
                     if (textbox2 != null)
                     {
                         if (textbox2.Text.Trim() != "")
