@@ -185,8 +185,7 @@ namespace ARC2MCF
                 // both copies must stay in step.
                 cc = strZeile.Trim().Length;
             }
-            // The loop stops at the first line that starts with M17. INIContent must contain one,
-            // or j runs past the end.
+            // The loop stops at the first line that starts with M17, or after the last line.
             while (INIContent[j].IndexOf("M17") != 0)
             {
                 if (strZeile.Contains("CHANDATA("))
@@ -496,6 +495,7 @@ namespace ARC2MCF
                 // The next line is loaded before the loop condition tests for M17, so the M17 line
                 // itself is never processed.
                 j++;
+                if (j == INIContent.Count) break;
                 strZeile = INIContent[j];
                 if (strZeile.Trim().Contains(" "))
                 {

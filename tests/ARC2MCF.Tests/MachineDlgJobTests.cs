@@ -84,6 +84,25 @@ namespace ARC2MCF.Tests
         }
 
         [Fact]
+        public void ArcArchiveEndingInsideItsInitialIniBlockIsConverted()
+        {
+            ProgramRun.InNewProgram(ArcArchiveWithoutM17);
+        }
+
+        static void ArcArchiveWithoutM17()
+        {
+            ProgramRun run = new ProgramRun();
+            string archive = run.Folder + "archive/MACH.arc";
+            Directory.CreateDirectory(run.Folder + "archive");
+            File.WriteAllText(archive, "INITIAL.INI _N_INITIAL_INI _NC_ACT.DIR\n" + Ini().Replace("M17", ""));
+            MachineDlgTests.End(MachineDlgTests.Create(MachineDlgTests.Load(run, archive), "M1"));
+            run.Run("Default", 120);
+
+            Assert.Equal(new[] { "Execution was successful!" }, run.Messages);
+            Assert.Contains("N20070 $MC_AXCONF_MACHAX_USED[1]=8", File.ReadAllText(run.Folder + "archive/subprog/CHANDATA_2.SPF"));
+        }
+
+        [Fact]
         public void DsfArchiveIsUnpackedIntoTmpAndOnlyThatFolderIsRemoved()
         {
             ProgramRun.InNewProgram(DsfArchive);
