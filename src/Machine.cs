@@ -3208,7 +3208,7 @@ namespace ARC2MCF
                         num = checked(num + 2);
                     }
                     streamWriter.WriteLine("; Initial state of the machine");
-                    string initialState = Module_G_Gruppen.getInitialState(nChannelNumber);
+                    string initialState = Module_G_Gruppen.getInitialState(nChannelName[checked(num5 - 1)]);
                     streamWriter.WriteLine(initialState);
                     streamWriter.WriteLine("");
                     streamWriter.WriteLine("RET");
@@ -4656,13 +4656,13 @@ namespace ARC2MCF
         }
 
         /// <summary>
-        /// Grid row to channel number, found by comparing strChannelName[row − 1] with "0" to "7".
-        /// Any other name, including "8", yields 0.
+        /// Grid row to channel number, found by comparing strChannelName[row − 1] with "0" to "8".
+        /// Any other name yields 0.
         /// </summary>
         public static int GetChannelNameFromIndex(int nIndex)
         {
             int num = 0;
-            while (num < 8)
+            while (num < 9)
             {
                 if (strChannelName[checked(nIndex - 1)] == checked(num).ToString())
                 {
