@@ -569,11 +569,11 @@ namespace ARC2MCF
                 Refresh();
                 strTargetPath = Directory.GetParent(tbARC_FILE.Text).ToString();
                 string[] files = Directory.GetFiles(strTargetPath, ".ini");
-                foreach (string text in files)
+                foreach (string file in files)
                 {
-                    if (text.ToString() != "INITIAL.INI")
+                    if (file != "INITIAL.INI")
                     {
-                        System.IO.File.Delete(strTargetPath + "\\" + text.ToString());
+                        System.IO.File.Delete(strTargetPath + "\\" + file);
                     }
                 }
             }
@@ -582,8 +582,8 @@ namespace ARC2MCF
                 strTargetPath = Directory.GetParent(tbARC_FILE.Text).ToString();
                 // Cuts off the four characters of ".dsf": "M1.dsf" becomes "M1" and "C:\a\M1.dsf"
                 // becomes "C:\a\M1".
-                strBaseFileName = Path.GetFileName(strARCFile).Substring(0, Path.GetFileName(strARCFile).Length - 4).ToString();
-                strBasePathFileName = strARCFile.Substring(0, strARCFile.Length - 4).ToString();
+                strBaseFileName = Path.GetFileName(strARCFile).Substring(0, Path.GetFileName(strARCFile).Length - 4);
+                strBasePathFileName = strARCFile.Substring(0, strARCFile.Length - 4);
                 // A .dsf is handled as a zip archive. It is copied to %TMP%\<name>.zip and
                 // extracted into %TMP%\<name>.
                 System.IO.File.Copy(strARCFile, Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName + ".zip", overwrite: true);
@@ -634,7 +634,7 @@ namespace ARC2MCF
         /// </summary>
         public void CreateINIContent()
         {
-            string text = "";
+            string strLine = "";
             StreamReader streamReader = null;
             INIContent.Clear();
             if (tbARC_FILE.Text.ToLower().Contains(".arc") || tbARC_FILE.Text.ToLower().Contains(".ini") || tbARC_FILE.Text.ToLower().Contains(".inf"))
@@ -647,24 +647,24 @@ namespace ARC2MCF
             }
             if (strARCFile.Substring(strARCFile.LastIndexOf(".") + 1).ToUpper() == "INI" || tbARC_FILE.Text.Substring(tbARC_FILE.Text.LastIndexOf(".") + 1).ToUpper() == "INF" || strARCFile.ToUpper().Contains(".INF"))
             {
-                text = streamReader.ReadLine();
+                strLine = streamReader.ReadLine();
                 while (!streamReader.EndOfStream)
                 {
-                    if (text != "")
+                    if (strLine != "")
                     {
                         // Text from " '" onwards is a trailing comment, so "N10000 $X=1 'axis"
                         // becomes "N10000 $X=1". A quote not preceded by a space is kept.
-                        if (text.Contains(" '"))
+                        if (strLine.Contains(" '"))
                         {
-                            text = text.Substring(0, text.IndexOf(" '")).Trim();
+                            strLine = strLine.Substring(0, strLine.IndexOf(" '")).Trim();
                         }
-                        INIContent.Add(text);
-                        Console.WriteLine(text);
+                        INIContent.Add(strLine);
+                        Console.WriteLine(strLine);
                     }
-                    text = streamReader.ReadLine();
-                    if (text.IndexOf("M17") == 0)
+                    strLine = streamReader.ReadLine();
+                    if (strLine.IndexOf("M17") == 0)
                     {
-                        INIContent.Add(text);
+                        INIContent.Add(strLine);
                     }
                 }
             }
@@ -676,24 +676,24 @@ namespace ARC2MCF
                     // _NC_ACT.DIR, and ends at the first line containing "M17". That line is kept
                     // only when it starts with "M17". If no such line follows, ReadLine returns
                     // null at end of file and IndexOf throws.
-                    if (text.Contains("INITIAL.INI") && text.Contains("_N_INITIAL_INI") && text.Contains("_NC_ACT.DIR"))
+                    if (strLine.Contains("INITIAL.INI") && strLine.Contains("_N_INITIAL_INI") && strLine.Contains("_NC_ACT.DIR"))
                     {
-                        text = streamReader.ReadLine();
-                        while (text.IndexOf("M17") < 0)
+                        strLine = streamReader.ReadLine();
+                        while (strLine.IndexOf("M17") < 0)
                         {
-                            if (text.Contains(" '"))
+                            if (strLine.Contains(" '"))
                             {
-                                text = text.Substring(0, text.IndexOf(" '")).Trim();
+                                strLine = strLine.Substring(0, strLine.IndexOf(" '")).Trim();
                             }
-                            INIContent.Add(text);
-                            text = streamReader.ReadLine();
-                            if (text.IndexOf("M17") == 0)
+                            INIContent.Add(strLine);
+                            strLine = streamReader.ReadLine();
+                            if (strLine.IndexOf("M17") == 0)
                             {
-                                INIContent.Add(text);
+                                INIContent.Add(strLine);
                             }
                         }
                     }
-                    text = streamReader.ReadLine();
+                    strLine = streamReader.ReadLine();
                 }
             }
             streamReader.Close();
@@ -704,9 +704,9 @@ namespace ARC2MCF
             }
             // The debug folder created here also receives the later logs of this load.
             StreamWriter streamWriter = new StreamWriter(strTargetPath.ToString() + "\\debug\\INITIAL.INI");
-            foreach (string item in INIContent)
+            foreach (string strElem in INIContent)
             {
-                streamWriter.WriteLine(item.ToString());
+                streamWriter.WriteLine(strElem);
             }
             streamWriter.Close();
             streamWriter.Dispose();
@@ -718,17 +718,17 @@ namespace ARC2MCF
         /// </summary>
         public void GetChannelNumber()
         {
-            string[] array = new string[10];
-            foreach (string item in INIContent)
+            string[] strTest = new string[10];
+            foreach (string strElem in INIContent)
             {
-                if (item.IndexOf("CHANDATA(") == 0)
+                if (strElem.IndexOf("CHANDATA(") == 0)
                 {
-                    char[] separator = new char[2] { '(', ')' };
-                    array = item.Split(separator, StringSplitOptions.RemoveEmptyEntries);
-                    if (!strChannelName.Contains(array[1]))
+                    char[] delimiterChars = new char[2] { '(', ')' };
+                    strTest = strElem.Split(delimiterChars, StringSplitOptions.RemoveEmptyEntries);
+                    if (!strChannelName.Contains(strTest[1]))
                     {
-                        strChannelName.Add(array[1].Trim());
-                        nChannelName.Add(int.Parse(array[1].Trim()));
+                        strChannelName.Add(strTest[1].Trim());
+                        nChannelName.Add(int.Parse(strTest[1].Trim()));
                         nChannelNumber++;
                     }
                 }
