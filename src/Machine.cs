@@ -764,15 +764,15 @@ namespace ARC2MCF
         {
             // 981 and 1272 match the designer's fixed form height and width, from which the height
             // is recomputed below.
-            int num = (int)Math.Round(981.0);
-            int num2 = (int)Math.Round(1272.0);
-            int num3 = 40;
-            int num4 = 70;
-            int num5 = 23;
-            int num6 = 29;
+            int ydim = 981;
+            int xdim = 1272;
+            int offset = 40;
+            int stepsize = 70;
+            int rowheight = 23;
+            int ystart = 29;
             // Top of the lower block: 116 pixels of upper-block header, 23 pixels per channel row,
             // plus 29. Two channels give 116 + 46 + 29 = 191.
-            int num7 = 116 + nChannelNumber * num5 + 29;
+            int zstart = 116 + nChannelNumber * rowheight + 29;
             AxisInformation axisInformation = new AxisInformation();
             // Loops start at 1 so that the array index matches the "AX" number; slot 0 stays null.
             for (int i = 1; i < 32; i++)
@@ -787,17 +787,17 @@ namespace ARC2MCF
                 {
                     // Button x is 40 + i·70, so AX1 sits at 110 and AX16 at 1160. AX17 restarts at
                     // 40 + 1·70 = 110 in the lower block.
-                    buttonArray[i].Location = new Point(Convert.ToInt32((double)(checked(num3 + i * num4)) * GV_Factor), Convert.ToInt32((double)num6 * GV_Factor));
+                    buttonArray[i].Location = new Point(Convert.ToInt32((offset + i * stepsize) * GV_Factor), Convert.ToInt32(ystart * GV_Factor));
                 }
                 else
                 {
-                    buttonArray[i].Location = new Point(Convert.ToInt32((double)(checked(num3 + (i - 16) * num4)) * GV_Factor), Convert.ToInt32((double)num7 * GV_Factor));
+                    buttonArray[i].Location = new Point(Convert.ToInt32((offset + (i - 16) * stepsize) * GV_Factor), Convert.ToInt32(zstart * GV_Factor));
                 }
             }
             // Name labels sit 25 pixels below the buttons, type labels 20 further down and include
             // boxes 21 further. Channel rows follow from there at 23 pixels each.
-            int num8 = num6 + 25;
-            int num9 = num7 + 25;
+            int ypos = ystart + 25;
+            int zpos = zstart + 25;
             for (int j = 1; j < 32; j++)
             {
                 LabelArray[j] = new Label();
@@ -807,15 +807,15 @@ namespace ARC2MCF
                 LabelArray[j].AutoSize = true;
                 if (j < 17)
                 {
-                    LabelArray[j].Location = new Point(Convert.ToInt32((double)checked(110 + (j - 1) * num4) * GV_Factor), Convert.ToInt32((double)num8 * GV_Factor));
+                    LabelArray[j].Location = new Point(Convert.ToInt32((110 + (j - 1) * stepsize) * GV_Factor), Convert.ToInt32(ypos * GV_Factor));
                 }
                 else
                 {
-                    LabelArray[j].Location = new Point(Convert.ToInt32((double)checked(110 + (j - 17) * num4) * GV_Factor), Convert.ToInt32((double)num9 * GV_Factor));
+                    LabelArray[j].Location = new Point(Convert.ToInt32((110 + (j - 17) * stepsize) * GV_Factor), Convert.ToInt32(zpos * GV_Factor));
                 }
             }
-            num8 += 20;
-            num9 += 20;
+            ypos += 20;
+            zpos += 20;
             for (int k = 1; k < 32; k++)
             {
                 LabelArrayType[k] = new Label();
@@ -825,15 +825,15 @@ namespace ARC2MCF
                 LabelArrayType[k].AutoSize = true;
                 if (k < 17)
                 {
-                    LabelArrayType[k].Location = new Point(Convert.ToInt32((double)checked(110 + (k - 1) * num4) * GV_Factor), Convert.ToInt32((double)num8 * GV_Factor));
+                    LabelArrayType[k].Location = new Point(Convert.ToInt32((110 + (k - 1) * stepsize) * GV_Factor), Convert.ToInt32(ypos * GV_Factor));
                 }
                 else
                 {
-                    LabelArrayType[k].Location = new Point(Convert.ToInt32((double)checked(110 + (k - 17) * num4) * GV_Factor), Convert.ToInt32((double)num9 * GV_Factor));
+                    LabelArrayType[k].Location = new Point(Convert.ToInt32((110 + (k - 17) * stepsize) * GV_Factor), Convert.ToInt32(zpos * GV_Factor));
                 }
             }
-            num8 += 21;
-            num9 += 21;
+            ypos += 21;
+            zpos += 21;
             for (int l = 1; l < 32; l++)
             {
                 cbArray[l] = new CheckBox();
@@ -843,37 +843,37 @@ namespace ARC2MCF
                 cbArray[l].AutoSize = true;
                 if (l < 17)
                 {
-                    cbArray[l].Location = new Point(Convert.ToInt32((double)checked(120 + (l - 1) * num4) * GV_Factor), Convert.ToInt32((double)num8 * GV_Factor));
+                    cbArray[l].Location = new Point(Convert.ToInt32((120 + (l - 1) * stepsize) * GV_Factor), Convert.ToInt32(ypos * GV_Factor));
                 }
                 else
                 {
-                    cbArray[l].Location = new Point(Convert.ToInt32((double)checked(120 + (l - 17) * num4) * GV_Factor), Convert.ToInt32((double)num9 * GV_Factor));
+                    cbArray[l].Location = new Point(Convert.ToInt32((120 + (l - 17) * stepsize) * GV_Factor), Convert.ToInt32(zpos * GV_Factor));
                 }
             }
             // Only the upper block gets a check box per channel row; the lower block gets a
             // matching label. One box therefore includes or excludes a channel for both blocks.
             // Row k is channel strChannelName[k − 1].
-            int num10 = 1;
-            while (num10 < nChannelNumber + 1)
+            int nRow = 1;
+            while (nRow < nChannelNumber + 1)
             {
-                cbChannel[num10] = new CheckBox();
-                cbChannel[num10].Name = "cbChannel" + num10;
-                cbChannel[num10].Parent = gbAvailableAxes;
-                cbChannel[num10].Text = "Channel " + strChannelName[num10 - 1];
-                cbChannel[num10].Location = new Point(Convert.ToInt32(13.0 * GV_Factor), Convert.ToInt32(checked((double)num8 + (double)num5 * (double)num10 + 2.0) * GV_Factor));
-                cbChannel[num10].AutoSize = true;
+                cbChannel[nRow] = new CheckBox();
+                cbChannel[nRow].Name = "cbChannel" + nRow;
+                cbChannel[nRow].Parent = gbAvailableAxes;
+                cbChannel[nRow].Text = "Channel " + strChannelName[nRow - 1];
+                cbChannel[nRow].Location = new Point(Convert.ToInt32(13.0 * GV_Factor), Convert.ToInt32((ypos + rowheight * nRow + 2) * GV_Factor));
+                cbChannel[nRow].AutoSize = true;
                 // Channels start included. Write_XML and ReadArchive_for_SPF skip any row whose
                 // box is cleared.
-                cbChannel[num10].Checked = true;
-                Label[] array = new Label[9];
-                array[num10] = new Label();
-                array[num10].Parent = gbAvailableAxes;
-                array[num10].Text = "Channel " + strChannelName[num10 - 1];
-                array[num10].Location = new Point(Convert.ToInt32(13.0 * GV_Factor), Convert.ToInt32(checked((double)num9 + (double)num5 * (double)num10 + 2.0) * GV_Factor));
-                array[num10].AutoSize = true;
+                cbChannel[nRow].Checked = true;
+                Label[] lblChannel = new Label[9];
+                lblChannel[nRow] = new Label();
+                lblChannel[nRow].Parent = gbAvailableAxes;
+                lblChannel[nRow].Text = "Channel " + strChannelName[nRow - 1];
+                lblChannel[nRow].Location = new Point(Convert.ToInt32(13.0 * GV_Factor), Convert.ToInt32((zpos + rowheight * nRow + 2) * GV_Factor));
+                lblChannel[nRow].AutoSize = true;
                 checked
                 {
-                    num10++;
+                    nRow++;
                 }
             }
             // Each axis column gets its own panel holding one radio button per channel row.
@@ -883,18 +883,18 @@ namespace ARC2MCF
             {
                 Panel panel = new Panel();
                 panel.Parent = gbAvailableAxes;
-                panel.Size = new Size(15, checked((int)(num5 * nChannelNumber)));
+                panel.Size = new Size(15, checked(rowheight * nChannelNumber));
                 panel.AutoSize = true;
                 panel.Name = "Panel" + m;
                 if (m < 17)
                 {
-                    panel.Location = new Point(Convert.ToInt32((double)checked(20 + m * num4) * GV_Factor), Convert.ToInt32((double)num8 * GV_Factor));
-                    for (int n = 0; n < nChannelNumber; n = checked(n + 1))
+                    panel.Location = new Point(Convert.ToInt32((20 + m * stepsize) * GV_Factor), Convert.ToInt32(ypos * GV_Factor));
+                    for (int n = 0; n < nChannelNumber; n++)
                     {
                         rbArray[n + 1, m] = new RadioButton();
                         rbArray[n + 1, m].Parent = panel;
                         rbArray[n + 1, m].Name = "rb_" + (n + 1) + "_" + m;
-                        rbArray[n + 1, m].Location = new Point(Convert.ToInt32(2.0 * GV_Factor), Convert.ToInt32(checked(3.0 + (double)num5 * (double)checked(n + 1)) * GV_Factor));
+                        rbArray[n + 1, m].Location = new Point(Convert.ToInt32(2.0 * GV_Factor), Convert.ToInt32((3 + rowheight * (n + 1)) * GV_Factor));
                         rbArray[n + 1, m].Visible = true;
                         rbArray[n + 1, m].AutoSize = true;
                         panel.Controls.Add(rbArray[n + 1, m]);
@@ -902,55 +902,55 @@ namespace ARC2MCF
                 }
                 else
                 {
-                    panel.Location = new Point(Convert.ToInt32((double)checked(20 + (m - 16) * num4) * GV_Factor), Convert.ToInt32((double)num9 * GV_Factor));
-                    for (int num11 = 0; num11 < nChannelNumber; num11 = checked(num11 + 1))
+                    panel.Location = new Point(Convert.ToInt32((20 + (m - 16) * stepsize) * GV_Factor), Convert.ToInt32(zpos * GV_Factor));
+                    for (int n = 0; n < nChannelNumber; n++)
                     {
-                        rbArray[num11 + 1, m] = new RadioButton();
-                        rbArray[num11 + 1, m].Parent = panel;
-                        rbArray[num11 + 1, m].Location = new Point(Convert.ToInt32(2.0 * GV_Factor), Convert.ToInt32(checked(3.0 + (double)num5 * (double)checked(num11 + 1)) * GV_Factor));
-                        rbArray[num11 + 1, m].Visible = true;
-                        rbArray[num11 + 1, m].AutoSize = true;
-                        panel.Controls.Add(rbArray[num11 + 1, m]);
+                        rbArray[n + 1, m] = new RadioButton();
+                        rbArray[n + 1, m].Parent = panel;
+                        rbArray[n + 1, m].Location = new Point(Convert.ToInt32(2.0 * GV_Factor), Convert.ToInt32((3 + rowheight * (n + 1)) * GV_Factor));
+                        rbArray[n + 1, m].Visible = true;
+                        rbArray[n + 1, m].AutoSize = true;
+                        panel.Controls.Add(rbArray[n + 1, m]);
                     }
                 }
             }
             // Name text boxes are stored at tbArray[row·100 + axis]. The first axis of each block
             // sits at x = 110 and each next axis 70 further on. Row 2 axis 18 is index 218, at x =
-            // 110 + (218 − 217)·70 = 180 and y = num9 + 2·23.
-            for (int num12 = 1; num12 < checked(nChannelNumber + 1); num12++)
+            // 110 + (218 − 217)·70 = 180 and y = zpos + 2·23.
+            for (int k = 1; k < checked(nChannelNumber + 1); k++)
             {
-                for (int num13 = checked(num12 * 100 + 1); num13 < num12 * 100 + 32; num13++)
+                for (int i = checked(k * 100 + 1); i < k * 100 + 32; i++)
                 {
-                    if (num13 < checked(num12 * 100 + 17))
+                    if (i < checked(k * 100 + 17))
                     {
-                        tbArray[num13] = new TextBox();
-                        tbArray[num13].Size = new Size(40, 20);
-                        tbArray[num13].Name = "tb_" + num12 + "_" + num13;
-                        tbArray[num13].TextAlign = HorizontalAlignment.Center;
-                        tbArray[num13].Parent = gbAvailableAxes;
-                        tbArray[num13].Location = new Point(Convert.ToInt32((double)checked(110 + (num13 - (num12 * 100 + 1)) * 70) * GV_Factor), Convert.ToInt32(checked((double)num8 + (double)num5 * (double)num12) * GV_Factor));
+                        tbArray[i] = new TextBox();
+                        tbArray[i].Size = new Size(40, 20);
+                        tbArray[i].Name = "tb_" + k + "_" + i;
+                        tbArray[i].TextAlign = HorizontalAlignment.Center;
+                        tbArray[i].Parent = gbAvailableAxes;
+                        tbArray[i].Location = new Point(Convert.ToInt32(checked(110 + (i - (k * 100 + 1)) * 70) * GV_Factor), Convert.ToInt32((ypos + rowheight * k) * GV_Factor));
                     }
                     else
                     {
-                        tbArray[num13] = new TextBox();
-                        tbArray[num13].Size = new Size(40, 20);
-                        tbArray[num13].Name = "tb_" + checked(num12 + 1) + "_" + num13;
-                        tbArray[num13].TextAlign = HorizontalAlignment.Center;
-                        tbArray[num13].Parent = gbAvailableAxes;
-                        tbArray[num13].Location = new Point(Convert.ToInt32((double)checked(110 + (num13 - (num12 * 100 + 17)) * 70) * GV_Factor), Convert.ToInt32(checked((double)num9 + (double)num5 * (double)num12) * GV_Factor));
+                        tbArray[i] = new TextBox();
+                        tbArray[i].Size = new Size(40, 20);
+                        tbArray[i].Name = "tb_" + checked(k + 1) + "_" + i;
+                        tbArray[i].TextAlign = HorizontalAlignment.Center;
+                        tbArray[i].Parent = gbAvailableAxes;
+                        tbArray[i].Location = new Point(Convert.ToInt32(checked(110 + (i - (k * 100 + 17)) * 70) * GV_Factor), Convert.ToInt32((zpos + rowheight * k) * GV_Factor));
                     }
                 }
             }
             // The group box is resized to fit the actual channel count, and the form shrinks by
-            // the same amount. The lower block starts at num9 = 211 + 23·n, so 2 channels give 211
+            // the same amount. The lower block starts at zpos = 211 + 23·n, so 2 channels give 211
             // + 46 + 46 + 30 = 333 instead of the designer's 530. The form height is then 981 −
             // (530 − 333) = 784.
             int height = gbAvailableAxes.Height;
-            int num14 = (int)Math.Round((double)num9 + (double)nChannelNumber * (double)num5 + 30.0);
-            gbAvailableAxes.Height = (int)Math.Round((double)num9 + (double)nChannelNumber * (double)num5 + 30.0);
-            MaximumSize = new Size(num2, num - (height - num14));
-            Height = checked(num - (height - num14));
-            Width = num2;
+            int newheight = zpos + nChannelNumber * rowheight + 30;
+            gbAvailableAxes.Height = zpos + nChannelNumber * rowheight + 30;
+            MaximumSize = new Size(xdim, ydim - (height - newheight));
+            Height = checked(ydim - (height - newheight));
+            Width = xdim;
         }
 
         public void test()
