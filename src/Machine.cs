@@ -1079,25 +1079,24 @@ namespace ARC2MCF
                         System.IO.File.Copy(tbARC_FILE.Text, Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName + ".zip", overwrite: true);
                         System.IO.Compression.ZipFile.ExtractToDirectory(Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName + ".zip", Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName);
                     }
-                    string text = strTargetPath.ToString() + "\\subprog\\";
+                    string targetFolder = strTargetPath.ToString() + "\\subprog\\";
                     string[] directories = Directory.GetDirectories(Environment.GetEnvironmentVariable("TMP") + "\\" + strBaseFileName, "NCU_*");
                     // Every *.DEF file from NCK\cfg\def.dir is copied into subprog under an
                     // upper-case name and registered in Module_DEF.strGUDFiles.
                     strTempGUDPathFiles = Directory.GetFiles(directories[0] + "\\NCK\\cfg\\def.dir");
-                    if (!Directory.Exists(text))
+                    if (!Directory.Exists(targetFolder))
                     {
-                        Directory.CreateDirectory(text);
+                        Directory.CreateDirectory(targetFolder);
                     }
-                    string[] array = strTempGUDPathFiles;
-                    foreach (string text2 in array)
+                    foreach (string strTemp in strTempGUDPathFiles)
                     {
                         // Takes the four characters from the last dot, so "SGUD.def" gives ".DEF".
                         // Each file in def.dir needs a dot followed by at least three characters,
                         // or Substring throws.
-                        if (text2.ToString() != "" && text2.ToUpper().Substring(text2.LastIndexOf("."), 4) == ".DEF")
+                        if (strTemp != "" && strTemp.ToUpper().Substring(strTemp.LastIndexOf("."), 4) == ".DEF")
                         {
-                            System.IO.File.Copy(text2, text + "\\" + Path.GetFileName(text2).ToUpper(), overwrite: true);
-                            Module_DEF.strGUDFiles.Add(Path.GetFileName(text2).ToUpper());
+                            System.IO.File.Copy(strTemp, targetFolder + "\\" + Path.GetFileName(strTemp).ToUpper(), overwrite: true);
+                            Module_DEF.strGUDFiles.Add(Path.GetFileName(strTemp).ToUpper());
                         }
                     }
                 }
@@ -1125,8 +1124,7 @@ namespace ARC2MCF
                 }
                 // Names edited in the grid replace the archive names for each axis whose radio
                 // button is set in an included row. An empty text box keeps the archive name.
-                int num = nChannelNumber;
-                for (int i = 1; i <= num; i = checked(i + 1))
+                for (int i = 1; i <= nChannelNumber; i = checked(i + 1))
                 {
                     if (cbChannel[i].Checked)
                     {
