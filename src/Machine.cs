@@ -1294,16 +1294,16 @@ namespace ARC2MCF
         /// </summary>
         public void AssignVariables()
         {
-            int num = 0;
-            foreach (string item in INIContent)
+            int nChannel = 0;
+            foreach (string strLine in INIContent)
             {
                 char[] separator = new char[8] { ' ', '[', ']', '=', '(', ')', ',', '"' };
-                words = item.Split(separator, StringSplitOptions.RemoveEmptyEntries);
-                if (item.IndexOf("CHANDATA") == 0)
+                words = strLine.Split(separator, StringSplitOptions.RemoveEmptyEntries);
+                if (strLine.IndexOf("CHANDATA") == 0)
                 {
-                    num = int.Parse(words[1].Trim());
+                    nChannel = int.Parse(words[1].Trim());
                 }
-                if (item.IndexOf("N10000 $MN_AXCONF_MACHAX_NAME_TAB") == 0 && words.Count() > 3)
+                if (strLine.IndexOf("N10000 $MN_AXCONF_MACHAX_NAME_TAB") == 0 && words.Count() > 3)
                 {
                     MN_AXCONF_MACHAX_NAME_TAB[int.Parse(words[2].Trim()) + 1] = words[3].Trim();
                 }
@@ -1312,46 +1312,46 @@ namespace ARC2MCF
 
         public void FillMachineDialog()
         {
-            int num = 1;
+            int cnt = 1;
             Panel panel = new Panel();
             foreach (Control control in panel.Controls)
             {
                 if (control.GetType() == typeof(TextBox))
                 {
                     TextBox textBox = (TextBox)control;
-                    while (num < 32)
+                    while (cnt < 32)
                     {
-                        Console.WriteLine(textBox.Name + "  ;  tb_1_" + num);
-                        if (textBox.Name == "tb_1_" + num && MN_AXCONF_MACHAX_NAME_TAB[num] != null)
+                        Console.WriteLine(textBox.Name + "  ;  tb_1_" + cnt);
+                        if (textBox.Name == "tb_1_" + cnt && MN_AXCONF_MACHAX_NAME_TAB[cnt] != null)
                         {
-                            textBox.Text = MN_AXCONF_MACHAX_NAME_TAB[num].ToString();
+                            textBox.Text = MN_AXCONF_MACHAX_NAME_TAB[cnt];
                         }
-                        cbArray[num].Checked = true;
-                        num = checked(num + 1);
+                        cbArray[cnt].Checked = true;
+                        cnt++;
                     }
                 }
-                num = 1;
+                cnt = 1;
                 if (!(control.GetType() == typeof(Label)))
                 {
                     continue;
                 }
                 Label label = (Label)control;
-                while (num < 32)
+                while (cnt < 32)
                 {
-                    if (label.Name == "AX" + num)
+                    if (label.Name == "AX" + cnt)
                     {
-                        if (MN_AXCONF_MACHAX_NAME_TAB[num] != null)
+                        if (MN_AXCONF_MACHAX_NAME_TAB[cnt] != null)
                         {
-                            label.Text = MN_AXCONF_MACHAX_NAME_TAB[num].ToString();
+                            label.Text = MN_AXCONF_MACHAX_NAME_TAB[cnt];
                         }
                         else
                         {
                             label.Text = "";
                         }
                     }
-                    num = checked(num + 1);
+                    cnt++;
                 }
-                num = 1;
+                cnt = 1;
             }
         }
 
@@ -1365,16 +1365,14 @@ namespace ARC2MCF
             {
                 return;
             }
-            int num = listBox1.SelectedIndex;
-            string item = listBox1.SelectedItem.ToString();
-            if (num > 0)
+            int indx = listBox1.SelectedIndex;
+            string strItem = listBox1.SelectedItem.ToString();
+            if (indx > 0)
             {
-                ListBox.ObjectCollection items = listBox1.Items;
-                object item2 = item;
-                items.RemoveAt(num);
-                listBox1.Items.Insert(unchecked(num - 1), item2);
-                listBox1.Items.IndexOf(unchecked(num - 1));
-                listBox1.SelectedIndex = unchecked(num - 1);
+                listBox1.Items.RemoveAt(indx);
+                listBox1.Items.Insert(indx - 1, strItem);
+                listBox1.Items.IndexOf(indx - 1);
+                listBox1.SelectedIndex = indx - 1;
             }
         }
 
@@ -1384,20 +1382,17 @@ namespace ARC2MCF
             {
                 return;
             }
-            int num = listBox1.SelectedIndex;
-            string item = listBox1.SelectedItem.ToString();
-            int num2 = unchecked(listBox1.Items.Count - 1);
+            int indx = listBox1.SelectedIndex;
+            string strItem = listBox1.SelectedItem.ToString();
             // The last entry cannot move down, and with no selection (index −1) nothing moves.
-            if (num >= 0 && num < num2)
+            if (indx >= 0 && indx < listBox1.Items.Count - 1)
             {
                 checked
                 {
-                    ListBox.ObjectCollection items = listBox1.Items;
-                    object item2 = item;
-                    items.RemoveAt(num);
-                    listBox1.Items.Insert(num + 1, item2);
-                    listBox1.Items.IndexOf(num + 1);
-                    listBox1.SelectedIndex = num + 1;
+                    listBox1.Items.RemoveAt(indx);
+                    listBox1.Items.Insert(indx + 1, strItem);
+                    listBox1.Items.IndexOf(indx + 1);
+                    listBox1.SelectedIndex = indx + 1;
                 }
             }
         }
