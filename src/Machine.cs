@@ -1404,9 +1404,9 @@ namespace ARC2MCF
         /// </summary>
         public void Read_NCArchive()
         {
-            int num = 0;
-            int num2 = 1;
-            int num3 = 0;
+            int i = 0;
+            int j = 1;
+            int k;
             ReadArchive_for_XML();
             if (nChannelNumber == 0)
             {
@@ -1415,8 +1415,8 @@ namespace ARC2MCF
             }
             // The system clock is shown in milliseconds, so 0.002 becomes 2. With an IPO ratio of
             // 4 the IPO cycle shows 8.
-            lblCycleTime.Text = checked((nCYCLE_TIME * 1000.0).ToString());
-            lblIPOCycleTime.Text = checked((nCYCLE_TIME * (double)nIPO_TIME_RATIO * 1000.0).ToString());
+            lblCycleTime.Text = (nCYCLE_TIME * 1000.0).ToString();
+            lblIPOCycleTime.Text = (nCYCLE_TIME * nIPO_TIME_RATIO * 1000.0).ToString();
             if (nSCALING_SYSTEM_IS_METRIC == 0)
             {
                 lblMeasuringUnit.Text = "Inch";
@@ -1426,125 +1426,124 @@ namespace ARC2MCF
                 lblMeasuringUnit.Text = "Metric";
             }
             // 0.0004 in an inch archive is shown as 0.0004 × 25.4 = 0.01016 mm.
-            lblMotionPrecision.Text = checked(checked(nMotionPrecision * nScalingFactor).ToString());
-            string text = "";
+            lblMotionPrecision.Text = (nMotionPrecision * nScalingFactor).ToString();
             // Channel numbers are joined with semicolons, as in "1;2;3".
-            text = strChannelName[0];
+            string strChaN = strChannelName[0];
             checked
             {
-                for (; num + 1 < nChannelNumber; num++)
+                for (; i + 1 < nChannelNumber; i++)
                 {
-                    text = text + ";" + strChannelName[num + 1];
+                    strChaN = strChaN + ";" + strChannelName[i + 1];
                 }
-                lblAvailableChannels.Text = text;
+                lblAvailableChannels.Text = strChaN;
                 Console.WriteLine("ChannelName: " + strChannelName[0]);
-                // num runs from 101 to 131 so that num − 100 is the axis number 1..31. num2 steps
+                // i runs from 101 to 131 so that i − 100 is the axis number 1..31. j steps
                 // through the same axis numbers alongside it.
-                num = 101;
-                while (num < 132)
+                i = 101;
+                while (i < 132)
                 {
-                    if (MN_AXCONF_MACHAX_NAME[num2] != null)
+                    if (MN_AXCONF_MACHAX_NAME[j] != null)
                     {
-                        num3 = 0;
-                        while (num3 < 32)
+                        k = 0;
+                        while (k < 32)
                         {
-                            for (int i = 1; (double)i < unchecked((double)nChannelNumber + 1.0); i++)
+                            for (int n = 1; n <= nChannelNumber; n++)
                             {
-                                Console.WriteLine("Index: " + i + Environment.NewLine + "ChannelName: " + GetChannelNameFromIndex(i));
-                                if (MC_AXCONF_MACHAX_USED[GetChannelNameFromIndex(i), num3] != 0)
+                                Console.WriteLine("Index: " + n + Environment.NewLine + "ChannelName: " + GetChannelNameFromIndex(n));
+                                if (MC_AXCONF_MACHAX_USED[GetChannelNameFromIndex(n), k] != 0)
                                 {
                                     Console.WriteLine();
-                                    cbArray[MC_AXCONF_MACHAX_USED[GetChannelNameFromIndex(i), num3]].Checked = true;
+                                    cbArray[MC_AXCONF_MACHAX_USED[GetChannelNameFromIndex(n), k]].Checked = true;
                                 }
                             }
-                            num3++;
+                            k++;
                         }
-                        LabelArray[unchecked(num - 100)].Width = 40;
-                        LabelArray[num - 100].Text = MN_AXCONF_MACHAX_NAME[num2].ToString();
+                        LabelArray[i - 100].Width = 40;
+                        LabelArray[i - 100].Text = MN_AXCONF_MACHAX_NAME[j];
                         // A rotary axis whose limits both reach ±1e8 counts as endless. It is
                         // shown as Spindle when it has a spindle number, else InfRot. Rotary axes
                         // with finite limits are Rot, and all other axes are Linear.
-                        if (strJointType[unchecked(num - 100)] == "1")
+                        if (strJointType[i - 100] == "1")
                         {
-                            if (nAxisLimitPlus[num - 100] >= 1E+08 && nAxisLimitMinus[num - 100] <= -1E+08)
+                            if (nAxisLimitPlus[i - 100] >= 1E+08 && nAxisLimitMinus[i - 100] <= -1E+08)
                             {
-                                if (nAxisIsSpindle[num - 100] != 0)
+                                if (nAxisIsSpindle[i - 100] != 0)
                                 {
-                                    LabelArrayType[num - 100].Text = "Spindle";
+                                    LabelArrayType[i - 100].Text = "Spindle";
                                 }
                                 else
                                 {
-                                    LabelArrayType[num - 100].Text = "InfRot";
+                                    LabelArrayType[i - 100].Text = "InfRot";
                                 }
                             }
                             else
                             {
-                                LabelArrayType[num - 100].Text = "Rot";
+                                LabelArrayType[i - 100].Text = "Rot";
                             }
                         }
                         else
                         {
-                            LabelArrayType[num - 100].Text = "Linear";
+                            LabelArrayType[i - 100].Text = "Linear";
                         }
                     }
                     else
                     {
-                        LabelArray[num - 100].Text = "";
-                        LabelArrayType[num - 100].Text = "";
+                        LabelArray[i - 100].Text = "";
+                        LabelArrayType[i - 100].Text = "";
                     }
-                    num2++;
-                    num++;
+                    j++;
+                    i++;
                 }
                 // Selects, for each axis, the radio button of every channel that lists it in
                 // MC_AXCONF_MACHAX_USED. Matches are visited slot by slot and, within a slot, from
                 // the highest channel down. Buttons in one panel exclude each other, so the last
                 // match visited stays selected.
-                num2 = 0;
-                int num4 = 1;
-                num3 = nChannelNumber;
-                while (num4 < 32)
+                j = 0;
+                int nAxis = 1;
+                k = nChannelNumber;
+                while (nAxis < 32)
                 {
-                    while (num2 < 32)
+                    while (j < 32)
                     {
-                        while (num3 > 0)
+                        while (k > 0)
                         {
-                            if (MC_AXCONF_MACHAX_USED[nChannelName[num3 - 1], num2] == num4)
+                            if (MC_AXCONF_MACHAX_USED[nChannelName[k - 1], j] == nAxis)
                             {
-                                rbArray[num3, num4].Checked = true;
+                                rbArray[k, nAxis].Checked = true;
                             }
-                            num3--;
+                            k--;
                         }
-                        num3 = nChannelNumber;
-                        num2++;
+                        k = nChannelNumber;
+                        j++;
                     }
-                    num4++;
-                    num2 = 0;
-                    num3 = nChannelNumber;
+                    nAxis++;
+                    j = 0;
+                    k = nChannelNumber;
                 }
                 // Fills each row's text boxes with the names of the machine axes the channel uses.
                 // An axis whose master channel is this channel then gets its name and its radio
                 // button in this row. Because this comes after the loop above, the master-channel
                 // assignment overrides that selection.
-                num = 0;
-                int num5 = 1;
-                while ((double)num5 < unchecked((double)nChannelNumber + 1.0))
+                i = 0;
+                int l = 1;
+                while (l <= nChannelNumber)
                 {
-                    while (num < 32)
+                    while (i < 32)
                     {
-                        if (MC_AXCONF_MACHAX_USED[int.Parse(strChannelName[unchecked((int)(num5 - 1))]), num] != 0)
+                        if (MC_AXCONF_MACHAX_USED[int.Parse(strChannelName[l - 1]), i] != 0)
                         {
-                            tbArray[num5 * 100 + MC_AXCONF_MACHAX_USED[int.Parse(strChannelName[unchecked((int)(num5 - 1))]), num]].Text = MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[int.Parse(strChannelName[unchecked((int)(num5 - 1))]), num]];
+                            tbArray[l * 100 + MC_AXCONF_MACHAX_USED[int.Parse(strChannelName[l - 1]), i]].Text = MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[int.Parse(strChannelName[l - 1]), i]];
                         }
-                        if (nMasterChan[num] != 0 && nMasterChan[num] == int.Parse(strChannelName[unchecked((int)(num5 - 1))]))
+                        if (nMasterChan[i] != 0 && nMasterChan[i] == int.Parse(strChannelName[l - 1]))
                         {
-                            tbArray[num5 * 100 + num].Text = MN_AXCONF_MACHAX_NAME[num];
-                            rbArray[num5, num].Checked = true;
+                            tbArray[l * 100 + i].Text = MN_AXCONF_MACHAX_NAME[i];
+                            rbArray[l, i].Checked = true;
                         }
-                        Console.WriteLine(MN_AXCONF_MACHAX_NAME[num]);
-                        num++;
+                        Console.WriteLine(MN_AXCONF_MACHAX_NAME[i]);
+                        i++;
                     }
-                    num5++;
-                    num = 0;
+                    l++;
+                    i = 0;
                 }
             }
         }
