@@ -1568,25 +1568,25 @@ namespace ARC2MCF
         {
             // These labels belong to no form, so text assigned to them is never displayed.
             // Read_NCArchive fills the visible labels after this method returns.
-            Label label = new Label();
-            Label label2 = new Label();
+            Label mainMachineControllerCycleTime = new Label();
+            Label mainMachineIpoCycleTime = new Label();
             Label label3 = new Label();
-            Label label4 = new Label();
-            Label label5 = new Label();
+            Label mainMachineUnitOfMeasurement = new Label();
+            Label mainMachineMotionPrecision = new Label();
             // Current channel for channel-specific data. It starts at 1, so lines before the first
             // CHANDATA line are stored for channel 1.
-            int num = 1;
-            int num2 = 0;
-            int num3 = 0;
-            num = 1;
+            int nActual_Channel = 1;
+            int j = 0;
+            int i = 0;
+            nActual_Channel = 1;
             if (INIContent.Count == 0)
             {
                 return;
             }
-            strZeile = INIContent[num2];
+            strZeile = INIContent[j];
             if (strZeile.Contains("CHANDATA("))
             {
-                num = GetActiveChannel(strZeile);
+                nActual_Channel = GetActiveChannel(strZeile);
             }
             checked
             {
@@ -1599,9 +1599,9 @@ namespace ARC2MCF
                     }
                     n = strZeile.Trim().Length;
                 }
-                foreach (string item in INIContent)
+                foreach (string strLine in INIContent)
                 {
-                    strZeile = item.ToString();
+                    strZeile = strLine.ToString();
                     if (strZeile != null)
                     {
                         char[] separator = new char[8] { ' ', '[', ']', '=', '(', ')', ',', '"' };
@@ -1609,7 +1609,7 @@ namespace ARC2MCF
                     }
                     if (strZeile.Contains("CHANDATA("))
                     {
-                        num = int.Parse(words[1]);
+                        nActual_Channel = int.Parse(words[1]);
                     }
                     if (strZeile.IndexOf("N10000 $MN_AXCONF_MACHAX_NAME_TAB") == 0)
                     {
@@ -1631,7 +1631,7 @@ namespace ARC2MCF
                     // Entries with an empty value leave fewer than four parts and are skipped.
                     if (strZeile.IndexOf("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB") == 0 && words.Length > 3)
                     {
-                        MN_NC_USER_CODE_CONF_NAME_TAB[num, int.Parse(words[2])] = words[3];
+                        MN_NC_USER_CODE_CONF_NAME_TAB[nActual_Channel, int.Parse(words[2])] = words[3];
                     }
                     // Any value other than 'H0' (the quotes are part of the word) only produces a
                     // warning, and parsing continues.
@@ -1645,7 +1645,7 @@ namespace ARC2MCF
                         {
                             // Master spindle number per channel. Write_XML matches it against
                             // nAxisIsSpindle to pick MainSpindle.
-                            nMainspindle[num] = int.Parse(words[2]);
+                            nMainspindle[nActual_Channel] = int.Parse(words[2]);
                         }
                         catch (Exception)
                         {
@@ -1657,7 +1657,7 @@ namespace ARC2MCF
                     {
                         // This entry has no try/catch, so a non-numeric index or value raises
                         // FormatException out of this method to the caller.
-                        MC_GCODE_RESET_VALUES[num, int.Parse(words[2])] = int.Parse(words[3]);
+                        MC_GCODE_RESET_VALUES[nActual_Channel, int.Parse(words[2])] = int.Parse(words[3]);
                     }
                     if (strZeile.IndexOf("N30300 $MA_IS_ROT_AX") == 0)
                     {
@@ -1897,7 +1897,7 @@ namespace ARC2MCF
                         try
                         {
                             nCYCLE_TIME = double.Parse(words[2]);
-                            label.Text = checked((nCYCLE_TIME * 1000.0).ToString());
+                            mainMachineControllerCycleTime.Text = checked((nCYCLE_TIME * 1000.0).ToString());
                         }
                         catch (Exception)
                         {
@@ -1914,7 +1914,7 @@ namespace ARC2MCF
                             // s. If this line comes before N10050, nCYCLE_TIME is still 0 here;
                             // the value is recomputed from the final values after the loop.
                             nIPO_CYCLE_TIME = nCYCLE_TIME * (double)nIPO_TIME_RATIO;
-                            label2.Text = checked((nCYCLE_TIME * (double)nIPO_TIME_RATIO * 1000.0).ToString());
+                            mainMachineIpoCycleTime.Text = checked((nCYCLE_TIME * (double)nIPO_TIME_RATIO * 1000.0).ToString());
                         }
                         catch (Exception)
                         {
@@ -1930,7 +1930,7 @@ namespace ARC2MCF
                             // when clock × ratio is zero.
                             nIPO_CYCLE_TIME = double.Parse(words[2]);
                             nIPO_CYCLE_TIME_MD = nIPO_CYCLE_TIME;
-                            label2.Text = checked((nCYCLE_TIME * 1000.0).ToString());
+                            mainMachineIpoCycleTime.Text = checked((nCYCLE_TIME * 1000.0).ToString());
                         }
                         catch (Exception)
                         {
@@ -1943,7 +1943,7 @@ namespace ARC2MCF
                         try
                         {
                             nMotionPrecision = double.Parse(words[2]);
-                            label5.Text = checked(checked(nMotionPrecision * nScalingFactor).ToString());
+                            mainMachineMotionPrecision.Text = checked(checked(nMotionPrecision * nScalingFactor).ToString());
                         }
                         catch (Exception)
                         {
@@ -1967,8 +1967,8 @@ namespace ARC2MCF
                     {
                         try
                         {
-                            MC_AXCONF_MACHAX_USED[num, int.Parse(words[2])] = int.Parse(words[3]);
-                            Console.WriteLine("MC_AXCONF_MACHAX_USED[" + num + ", " + words[2] + "] = " + words[3]);
+                            MC_AXCONF_MACHAX_USED[nActual_Channel, int.Parse(words[2])] = int.Parse(words[3]);
+                            Console.WriteLine("MC_AXCONF_MACHAX_USED[" + nActual_Channel + ", " + words[2] + "] = " + words[3]);
                         }
                         catch (Exception)
                         {
@@ -1982,7 +1982,7 @@ namespace ARC2MCF
                     {
                         try
                         {
-                            MCS_AXIS_USAGE[num, int.Parse(words[2])] = int.Parse(words[3]);
+                            MCS_AXIS_USAGE[nActual_Channel, int.Parse(words[2])] = int.Parse(words[3]);
                         }
                         catch (Exception)
                         {
@@ -2052,8 +2052,8 @@ namespace ARC2MCF
                     {
                         try
                         {
-                            nGeoAxes[num, int.Parse(words[2])] = int.Parse(words[3]);
-                            Console.WriteLine("nGeoAxes=" + num + " , " + words[2] + " ; " + words[3]);
+                            nGeoAxes[nActual_Channel, int.Parse(words[2])] = int.Parse(words[3]);
+                            Console.WriteLine("nGeoAxes=" + nActual_Channel + " , " + words[2] + " ; " + words[3]);
                         }
                         catch (Exception)
                         {
@@ -2067,7 +2067,7 @@ namespace ARC2MCF
                         {
                             if (words.Count() > 3)
                             {
-                                MC_AXCONF_CHANAX_NAME[num, int.Parse(words[2])] = words[3];
+                                MC_AXCONF_CHANAX_NAME[nActual_Channel, int.Parse(words[2])] = words[3];
                             }
                         }
                         catch (Exception)
@@ -2087,13 +2087,13 @@ namespace ARC2MCF
                             if (words[2] == "1")
                             {
                                 nScalingFactor = 1.0;
-                                label4.Text = "Metric";
+                                mainMachineUnitOfMeasurement.Text = "Metric";
                                 nSCALING_SYSTEM_IS_METRIC = 1;
                             }
                             if (words[2] == "0")
                             {
                                 nScalingFactor = 25.4;
-                                label4.Text = "Inch";
+                                mainMachineUnitOfMeasurement.Text = "Inch";
                                 nSCALING_SYSTEM_IS_METRIC = 0;
                             }
                         }
@@ -2107,7 +2107,7 @@ namespace ARC2MCF
                     {
                         // The channel switch is also applied at the end of each iteration.
                         // Overwriting words is harmless here because the current line is finished.
-                        num = GetActiveChannel(strZeile);
+                        nActual_Channel = GetActiveChannel(strZeile);
                     }
                 }
                 // The log is written before the defaults below are applied, so it shows the values
@@ -2119,12 +2119,12 @@ namespace ARC2MCF
                 if (0.0 == nCYCLE_TIME * (double)nIPO_TIME_RATIO)
                 {
                     nIPO_CYCLE_TIME = nIPO_CYCLE_TIME_MD;
-                    label2.Text = nIPO_CYCLE_TIME.ToString();
+                    mainMachineIpoCycleTime.Text = nIPO_CYCLE_TIME.ToString();
                 }
                 else
                 {
                     nIPO_CYCLE_TIME = nCYCLE_TIME * (double)nIPO_TIME_RATIO * 1000.0;
-                    label2.Text = nIPO_CYCLE_TIME.ToString();
+                    mainMachineIpoCycleTime.Text = nIPO_CYCLE_TIME.ToString();
                 }
                 // A missing $MC_CIRCLE_ERROR_CONST means a partial archive, and 0.01 mm is used
                 // instead.
@@ -2132,20 +2132,20 @@ namespace ARC2MCF
                 {
                     MessageBox.Show("This is not an entire nc archive! Motion precision will be set to default value 0.01 mm.");
                     nMotionPrecision = 0.01;
-                    label5.Text = checked(nMotionPrecision * nScalingFactor).ToString();
+                    mainMachineMotionPrecision.Text = checked(nMotionPrecision * nScalingFactor).ToString();
                 }
                 // For each channel, the machine axis in the slot whose MCS_AXIS_USAGE is 1 becomes
                 // TOOLCARRIER. If several slots have 1, the last one wins.
                 n = 0;
-                for (num2 = 1; num2 < checked(nChannelNumber + 1); num2++)
+                for (j = 1; j < checked(nChannelNumber + 1); j++)
                 {
                     while (n < 32)
                     {
-                        if (MCS_AXIS_USAGE[num2, n] == 1)
+                        if (MCS_AXIS_USAGE[j, n] == 1)
                         {
-                            int num4 = MC_AXCONF_MACHAX_USED[num2, n];
-                            TOOLCARRIER[num2] = MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num2, n]];
-                            Console.WriteLine("ToolCarrier(" + num2 + ")=" + TOOLCARRIER[num2]);
+                            int num4 = MC_AXCONF_MACHAX_USED[j, n];
+                            TOOLCARRIER[j] = MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[j, n]];
+                            Console.WriteLine("ToolCarrier(" + j + ")=" + TOOLCARRIER[j]);
                         }
                         n++;
                     }
@@ -2157,30 +2157,30 @@ namespace ARC2MCF
                 {
                     nScalingFactor = 1.0;
                 }
-                string[] array = new string[10];
-                string text = "";
-                int num5 = 0;
+                string[] strUnknown_MD = new string[10];
+                string MD_string = "";
+                int nCounter = 0;
                 if (nMotionPrecision == 0.0)
                 {
-                    array[num5] = "Motion Precision (default of 0.01 will be set)";
-                    num5 = checked(num5 + 1);
+                    strUnknown_MD[nCounter] = "Motion Precision (default of 0.01 will be set)";
+                    nCounter = checked(nCounter + 1);
                 }
-                if (label4.Text == "Unknown")
+                if (mainMachineUnitOfMeasurement.Text == "Unknown")
                 {
-                    array[num5] = "Measuring Unit (default metric will be set)";
-                    label4.Text = "Metric";
-                    label4.BackColor = Color.White;
-                    num5 = checked(num5 + 1);
+                    strUnknown_MD[nCounter] = "Measuring Unit (default metric will be set)";
+                    mainMachineUnitOfMeasurement.Text = "Metric";
+                    mainMachineUnitOfMeasurement.BackColor = Color.White;
+                    nCounter = checked(nCounter + 1);
                 }
-                num3 = 0;
-                if (num5 != 0)
+                i = 0;
+                if (nCounter != 0)
                 {
-                    while (num3 < num5)
+                    while (i < nCounter)
                     {
-                        text = text + Environment.NewLine + array[num3];
-                        num3 = checked(num3 + 1);
+                        MD_string = MD_string + Environment.NewLine + strUnknown_MD[i];
+                        i = checked(i + 1);
                     }
-                    MessageBox.Show("No information available about:" + text);
+                    MessageBox.Show("No information available about:" + MD_string);
                 }
             }
         }
