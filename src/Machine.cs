@@ -1570,7 +1570,6 @@ namespace ARC2MCF
             // Read_NCArchive fills the visible labels after this method returns.
             Label mainMachineControllerCycleTime = new Label();
             Label mainMachineIpoCycleTime = new Label();
-            Label label3 = new Label();
             Label mainMachineUnitOfMeasurement = new Label();
             Label mainMachineMotionPrecision = new Label();
             // Current channel for channel-specific data. It starts at 1, so lines before the first
@@ -1578,7 +1577,6 @@ namespace ARC2MCF
             int nActual_Channel = 1;
             int j = 0;
             int i = 0;
-            nActual_Channel = 1;
             if (INIContent.Count == 0)
             {
                 return;
@@ -1604,8 +1602,7 @@ namespace ARC2MCF
                     strZeile = strLine.ToString();
                     if (strZeile != null)
                     {
-                        char[] separator = new char[8] { ' ', '[', ']', '=', '(', ')', ',', '"' };
-                        words = strZeile.Split(separator, StringSplitOptions.RemoveEmptyEntries);
+                        words = strZeile.Split(new char[] { ' ', '[', ']', '=', '(', ')', ',', '"' }, StringSplitOptions.RemoveEmptyEntries);
                     }
                     if (strZeile.Contains("CHANDATA("))
                     {
@@ -1619,7 +1616,7 @@ namespace ARC2MCF
                             // 1.
                             if (words.Count() > 3 && !words[3].Contains("'"))
                             {
-                                MN_AXCONF_MACHAX_NAME[int.Parse(words[2]) + 1] = words[3].ToString();
+                                MN_AXCONF_MACHAX_NAME[int.Parse(words[2]) + 1] = words[3];
                             }
                         }
                         catch (Exception)
@@ -1635,7 +1632,7 @@ namespace ARC2MCF
                     }
                     // Any value other than 'H0' (the quotes are part of the word) only produces a
                     // warning, and parsing continues.
-                    if (strZeile.IndexOf("N11210 $MN_UPLOAD_MD_CHANGES_ONLY") == 0 && words[2].ToString() != "'H0'")
+                    if (strZeile.IndexOf("N11210 $MN_UPLOAD_MD_CHANGES_ONLY") == 0 && words[2] != "'H0'")
                     {
                         MessageBox.Show("This nc archive is not a complete archive, it is an incremental export of the machine tool!", "ARC2MCF", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                     }
@@ -1897,7 +1894,7 @@ namespace ARC2MCF
                         try
                         {
                             nCYCLE_TIME = double.Parse(words[2]);
-                            mainMachineControllerCycleTime.Text = checked((nCYCLE_TIME * 1000.0).ToString());
+                            mainMachineControllerCycleTime.Text = (nCYCLE_TIME * 1000.0).ToString();
                         }
                         catch (Exception)
                         {
@@ -1913,8 +1910,8 @@ namespace ARC2MCF
                             // The product of system clock and ratio, such as 0.002 s × 4 = 0.008
                             // s. If this line comes before N10050, nCYCLE_TIME is still 0 here;
                             // the value is recomputed from the final values after the loop.
-                            nIPO_CYCLE_TIME = nCYCLE_TIME * (double)nIPO_TIME_RATIO;
-                            mainMachineIpoCycleTime.Text = checked((nCYCLE_TIME * (double)nIPO_TIME_RATIO * 1000.0).ToString());
+                            nIPO_CYCLE_TIME = nCYCLE_TIME * nIPO_TIME_RATIO;
+                            mainMachineIpoCycleTime.Text = (nCYCLE_TIME * nIPO_TIME_RATIO * 1000.0).ToString();
                         }
                         catch (Exception)
                         {
@@ -1930,7 +1927,7 @@ namespace ARC2MCF
                             // when clock × ratio is zero.
                             nIPO_CYCLE_TIME = double.Parse(words[2]);
                             nIPO_CYCLE_TIME_MD = nIPO_CYCLE_TIME;
-                            mainMachineIpoCycleTime.Text = checked((nCYCLE_TIME * 1000.0).ToString());
+                            mainMachineIpoCycleTime.Text = (nCYCLE_TIME * 1000.0).ToString();
                         }
                         catch (Exception)
                         {
@@ -1943,7 +1940,7 @@ namespace ARC2MCF
                         try
                         {
                             nMotionPrecision = double.Parse(words[2]);
-                            mainMachineMotionPrecision.Text = checked(checked(nMotionPrecision * nScalingFactor).ToString());
+                            mainMachineMotionPrecision.Text = (nMotionPrecision * nScalingFactor).ToString();
                         }
                         catch (Exception)
                         {
@@ -2116,14 +2113,14 @@ namespace ARC2MCF
                 // From here on nIPO_CYCLE_TIME is in milliseconds when it is derived: 0.002 s × 4
                 // × 1000 = 8. Write_XML divides by 1000 again for <T>. When clock × ratio is zero,
                 // the $MN_IPO_CYCLE_TIME value is used exactly as it was read.
-                if (0.0 == nCYCLE_TIME * (double)nIPO_TIME_RATIO)
+                if (0.0 == nCYCLE_TIME * nIPO_TIME_RATIO)
                 {
                     nIPO_CYCLE_TIME = nIPO_CYCLE_TIME_MD;
                     mainMachineIpoCycleTime.Text = nIPO_CYCLE_TIME.ToString();
                 }
                 else
                 {
-                    nIPO_CYCLE_TIME = nCYCLE_TIME * (double)nIPO_TIME_RATIO * 1000.0;
+                    nIPO_CYCLE_TIME = nCYCLE_TIME * nIPO_TIME_RATIO * 1000.0;
                     mainMachineIpoCycleTime.Text = nIPO_CYCLE_TIME.ToString();
                 }
                 // A missing $MC_CIRCLE_ERROR_CONST means a partial archive, and 0.01 mm is used
@@ -2132,18 +2129,17 @@ namespace ARC2MCF
                 {
                     MessageBox.Show("This is not an entire nc archive! Motion precision will be set to default value 0.01 mm.");
                     nMotionPrecision = 0.01;
-                    mainMachineMotionPrecision.Text = checked(nMotionPrecision * nScalingFactor).ToString();
+                    mainMachineMotionPrecision.Text = (nMotionPrecision * nScalingFactor).ToString();
                 }
                 // For each channel, the machine axis in the slot whose MCS_AXIS_USAGE is 1 becomes
                 // TOOLCARRIER. If several slots have 1, the last one wins.
                 n = 0;
-                for (j = 1; j < checked(nChannelNumber + 1); j++)
+                for (j = 1; j < nChannelNumber + 1; j++)
                 {
                     while (n < 32)
                     {
                         if (MCS_AXIS_USAGE[j, n] == 1)
                         {
-                            int num4 = MC_AXCONF_MACHAX_USED[j, n];
                             TOOLCARRIER[j] = MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[j, n]];
                             Console.WriteLine("ToolCarrier(" + j + ")=" + TOOLCARRIER[j]);
                         }
@@ -2163,22 +2159,21 @@ namespace ARC2MCF
                 if (nMotionPrecision == 0.0)
                 {
                     strUnknown_MD[nCounter] = "Motion Precision (default of 0.01 will be set)";
-                    nCounter = checked(nCounter + 1);
+                    nCounter = nCounter + 1;
                 }
                 if (mainMachineUnitOfMeasurement.Text == "Unknown")
                 {
                     strUnknown_MD[nCounter] = "Measuring Unit (default metric will be set)";
                     mainMachineUnitOfMeasurement.Text = "Metric";
                     mainMachineUnitOfMeasurement.BackColor = Color.White;
-                    nCounter = checked(nCounter + 1);
+                    nCounter = nCounter + 1;
                 }
-                i = 0;
                 if (nCounter != 0)
                 {
                     while (i < nCounter)
                     {
                         MD_string = MD_string + Environment.NewLine + strUnknown_MD[i];
-                        i = checked(i + 1);
+                        i = i + 1;
                     }
                     MessageBox.Show("No information available about:" + MD_string);
                 }
@@ -2200,8 +2195,7 @@ namespace ARC2MCF
         /// </summary>
         public static int GetActiveChannel(string strZeile)
         {
-            char[] separator = new char[2] { '(', ')' };
-            words = strZeile.Split(separator);
+            words = strZeile.Split(new char[] { '(', ')' });
             return int.Parse(words[1]);
         }
 
