@@ -2214,7 +2214,6 @@ namespace ARC2MCF
         {
             int num = 1;
             c = 1;
-            UTF8Encoding encoding = new UTF8Encoding();
             // The XML goes to %TEMP%\<machine>.xml. EncodeXML passes it to the encoder and TidyUp
             // deletes it afterwards.
             XmlWriter xmlWriter = XmlWriter.Create(strTempFolder + "\\" + strMachineName + ".xml");
@@ -2257,13 +2256,12 @@ namespace ARC2MCF
                         {
                             if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                             {
-                                char[] separator = new char[1] { ',' };
-                                words = strZeile.Split(separator);
-                                string value = words[0].Trim();
-                                string value2 = words[1].Trim();
+                                words = strZeile.Split(',');
+                                string strVariable = words[0].Trim();
+                                string strVarType = words[1].Trim();
                                 xmlWriter.WriteStartElement("Variable");
                                 xmlWriter.WriteAttributeString("Accessibility", "Visible");
-                                xmlWriter.WriteElementString("Name", value);
+                                xmlWriter.WriteElementString("Name", strVariable);
                                 xmlWriter.WriteStartElement("Type");
                                 // With dimensions the structure is Type > SmartArray > Dim… > Type
                                 // > BasicType, and the two extra WriteEndElement calls below close
@@ -2280,7 +2278,7 @@ namespace ARC2MCF
                                     }
                                     xmlWriter.WriteStartElement("Type");
                                 }
-                                xmlWriter.WriteElementString("BasicType", value2);
+                                xmlWriter.WriteElementString("BasicType", strVarType);
                                 xmlWriter.WriteEndElement();
                                 if (words.Count() > 2)
                                 {
@@ -2289,7 +2287,7 @@ namespace ARC2MCF
                                 }
                                 xmlWriter.WriteEndElement();
                                 strZeile = "";
-                                value2 = "";
+                                strVarType = "";
                             }
                             strZeile = streamReader.ReadLine()?.ToUpper();
                         }
@@ -2303,13 +2301,12 @@ namespace ARC2MCF
                         {
                             if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                             {
-                                char[] separator2 = new char[1] { ',' };
-                                words = strZeile.Split(separator2);
-                                string value3 = words[0].Trim();
-                                string value4 = words[1].Trim();
+                                words = strZeile.Split(',');
+                                string strVariable = words[0].Trim();
+                                string strVarType = words[1].Trim();
                                 xmlWriter.WriteStartElement("GlobalVariable");
                                 xmlWriter.WriteAttributeString("Accessibility", "Visible");
-                                xmlWriter.WriteElementString("Name", value3);
+                                xmlWriter.WriteElementString("Name", strVariable);
                                 xmlWriter.WriteStartElement("Type");
                                 if (words.Count() > 2)
                                 {
@@ -2322,7 +2319,7 @@ namespace ARC2MCF
                                     }
                                     xmlWriter.WriteStartElement("Type");
                                 }
-                                xmlWriter.WriteElementString("BasicType", value4);
+                                xmlWriter.WriteElementString("BasicType", strVarType);
                                 xmlWriter.WriteEndElement();
                                 if (words.Count() > 2)
                                 {
@@ -2331,7 +2328,7 @@ namespace ARC2MCF
                                 }
                                 xmlWriter.WriteEndElement();
                                 strZeile = "";
-                                value4 = "";
+                                strVarType = "";
                             }
                             strZeile = streamReader2.ReadLine()?.ToUpper();
                         }
