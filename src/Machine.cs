@@ -2212,7 +2212,7 @@ namespace ARC2MCF
         /// </summary>
         public void Write_XML()
         {
-            int num = 1;
+            int j = 1;
             c = 1;
             // The XML goes to %TEMP%\<machine>.xml. EncodeXML passes it to the encoder and TidyUp
             // deletes it afterwards.
@@ -2270,11 +2270,11 @@ namespace ARC2MCF
                                 if (words.Count() > 2)
                                 {
                                     xmlWriter.WriteStartElement("SmartArray");
-                                    num = 2;
-                                    while (num < words.Count())
+                                    j = 2;
+                                    while (j < words.Count())
                                     {
-                                        xmlWriter.WriteElementString("Dim", words[num].Trim());
-                                        num = checked(num + 1);
+                                        xmlWriter.WriteElementString("Dim", words[j].Trim());
+                                        j++;
                                     }
                                     xmlWriter.WriteStartElement("Type");
                                 }
@@ -2311,11 +2311,11 @@ namespace ARC2MCF
                                 if (words.Count() > 2)
                                 {
                                     xmlWriter.WriteStartElement("SmartArray");
-                                    num = 2;
-                                    while (num < words.Count())
+                                    j = 2;
+                                    while (j < words.Count())
                                     {
-                                        xmlWriter.WriteElementString("Dim", words[num].Trim());
-                                        num = checked(num + 1);
+                                        xmlWriter.WriteElementString("Dim", words[j].Trim());
+                                        j++;
                                     }
                                     xmlWriter.WriteStartElement("Type");
                                 }
@@ -2682,36 +2682,35 @@ namespace ARC2MCF
                 // One Axis element per machine axis 1..31 that has a name, belongs to a channel,
                 // sits in an included channel row and has its include box checked.
                 xmlWriter.WriteStartElement("AxisConfiguration");
-                num = 1;
+                j = 1;
                 nJointNumber = 1;
-                int num2 = 0;
-                while (num <= 31)
+                while (j <= 31)
                 {
-                    int num3 = 0;
+                    int nChannelOfJoint = 0;
                     if (MN_AXCONF_MACHAX_NAME[nJointNumber] != null)
                     {
-                        num3 = GetChannelOfJoint(nJointNumber);
+                        nChannelOfJoint = GetChannelOfJoint(nJointNumber);
                     }
-                    if (num3 != 0)
+                    if (nChannelOfJoint != 0)
                     {
                         // nCheckBoxOfChannel turns the channel number into the grid row whose box
                         // decides inclusion.
-                        nCheckBoxOfChannel = GetCheckBoxOfChannel(num3);
-                        if (cbChannel[nCheckBoxOfChannel].Checked && bResult[num])
+                        nCheckBoxOfChannel = GetCheckBoxOfChannel(nChannelOfJoint);
+                        if (cbChannel[nCheckBoxOfChannel].Checked && bResult[j])
                         {
                             xmlWriter.WriteStartElement("Axis");
-                            xmlWriter.WriteElementString("Name", MN_AXCONF_MACHAX_NAME[num]);
-                            Console.WriteLine("Joint: " + MN_AXCONF_MACHAX_NAME[num]);
+                            xmlWriter.WriteElementString("Name", MN_AXCONF_MACHAX_NAME[j]);
+                            Console.WriteLine("Joint: " + MN_AXCONF_MACHAX_NAME[j]);
                             // Spindle takes precedence here: a rotary axis with a spindle number
                             // is "spindle" even with finite limits, unlike the order used for the
                             // grid label.
-                            if (strJointType[num] == "1")
+                            if (strJointType[j] == "1")
                             {
-                                if (nAxisIsSpindle[num] != 0)
+                                if (nAxisIsSpindle[j] != 0)
                                 {
                                     xmlWriter.WriteElementString("Type", "spindle");
                                 }
-                                else if (nAxisLimitPlus[num] >= 1E+08 && nAxisLimitMinus[num] <= -1E+08)
+                                else if (nAxisLimitPlus[j] >= 1E+08 && nAxisLimitMinus[j] <= -1E+08)
                                 {
                                     xmlWriter.WriteElementString("Type", "inf_rotational");
                                 }
@@ -2724,7 +2723,7 @@ namespace ARC2MCF
                             {
                                 xmlWriter.WriteElementString("Type", "linear");
                             }
-                            // num and nJointNumber advance together, so Number equals the axis
+                            // j and nJointNumber advance together, so Number equals the axis
                             // number 1..31.
                             xmlWriter.WriteElementString("Number", nJointNumber.ToString());
                             // Linear axes take the outer value of each limit pair as the hard
@@ -2732,58 +2731,58 @@ namespace ARC2MCF
                             // rounded to 3 places. MINUS = −500, MINUS2 = −480, PLUS = 600 and
                             // PLUS2 = 620 give HardMin −500, HardMax 620, SoftMin −480 and SoftMax
                             // 600. In an inch archive every value is first multiplied by 25.4.
-                            if ("0" == strJointType[num])
+                            if ("0" == strJointType[j])
                             {
-                                if (nAxisLimitMinus[num] < nAxisLimitMinus2[num])
+                                if (nAxisLimitMinus[j] < nAxisLimitMinus2[j])
                                 {
-                                    dResult = Math.Round(nAxisLimitMinus[num] * nScalingFactor, 3);
+                                    dResult = Math.Round(nAxisLimitMinus[j] * nScalingFactor, 3);
                                     xmlWriter.WriteElementString("LimitHardMin", dResult.ToString());
                                     Console.WriteLine("LimitHardMin", dResult.ToString());
                                 }
                                 else
                                 {
-                                    dResult = Math.Round(nAxisLimitMinus2[num] * nScalingFactor, 3);
+                                    dResult = Math.Round(nAxisLimitMinus2[j] * nScalingFactor, 3);
                                     xmlWriter.WriteElementString("LimitHardMin", dResult.ToString());
                                     Console.WriteLine("LimitHardMin" + dResult);
                                 }
-                                if (nAxisLimitPlus[num] > nAxisLimitPlus2[num])
+                                if (nAxisLimitPlus[j] > nAxisLimitPlus2[j])
                                 {
-                                    dResult = Math.Round(nAxisLimitPlus[num] * nScalingFactor, 3);
+                                    dResult = Math.Round(nAxisLimitPlus[j] * nScalingFactor, 3);
                                     xmlWriter.WriteElementString("LimitHardMax", dResult.ToString());
                                     Console.WriteLine("LimitHardMax" + dResult);
                                 }
                                 else
                                 {
-                                    dResult = Math.Round(nAxisLimitPlus2[num] * nScalingFactor, 3);
+                                    dResult = Math.Round(nAxisLimitPlus2[j] * nScalingFactor, 3);
                                     xmlWriter.WriteElementString("LimitHardMax", dResult.ToString());
                                     Console.WriteLine("LimitHardMax" + dResult);
                                 }
-                                if (nAxisLimitMinus2[num] < nAxisLimitMinus[num])
+                                if (nAxisLimitMinus2[j] < nAxisLimitMinus[j])
                                 {
-                                    dResult = Math.Round(nAxisLimitMinus[num] * nScalingFactor, 3);
+                                    dResult = Math.Round(nAxisLimitMinus[j] * nScalingFactor, 3);
                                     xmlWriter.WriteElementString("LimitSoftMin", dResult.ToString());
                                     Console.WriteLine("LimitSoftMin" + dResult);
                                 }
                                 else
                                 {
-                                    dResult = Math.Round(nAxisLimitMinus2[num] * nScalingFactor, 3);
+                                    dResult = Math.Round(nAxisLimitMinus2[j] * nScalingFactor, 3);
                                     xmlWriter.WriteElementString("LimitSoftMin", dResult.ToString());
                                     Console.WriteLine("LimitSoftMin" + dResult);
                                 }
-                                if (nAxisLimitPlus2[num] < nAxisLimitPlus[num])
+                                if (nAxisLimitPlus2[j] < nAxisLimitPlus[j])
                                 {
-                                    dResult = Math.Round(nAxisLimitPlus2[num] * nScalingFactor, 3);
+                                    dResult = Math.Round(nAxisLimitPlus2[j] * nScalingFactor, 3);
                                     xmlWriter.WriteElementString("LimitSoftMax", dResult.ToString());
                                     Console.WriteLine("LimitSoftMax" + dResult);
                                 }
                                 else
                                 {
-                                    dResult = Math.Round(nAxisLimitPlus[num] * nScalingFactor, 3);
+                                    dResult = Math.Round(nAxisLimitPlus[j] * nScalingFactor, 3);
                                     xmlWriter.WriteElementString("LimitSoftMax", dResult.ToString());
                                     Console.WriteLine("LimitSoftMax" + dResult);
                                 }
                             }
-                            else if (nAxisLimitPlus[num] >= 1E+08 && nAxisLimitMinus[num] <= -1E+08)
+                            else if (nAxisLimitPlus[j] >= 1E+08 && nAxisLimitMinus[j] <= -1E+08)
                             {
                                 xmlWriter.WriteElementString("LimitHardMin", "-572957795130823540000.000");
                                 xmlWriter.WriteElementString("LimitHardMax", "572957795130823540000.000");
@@ -2792,78 +2791,78 @@ namespace ARC2MCF
                             }
                             else
                             {
-                                if (nAxisLimitMinus[num] < nAxisLimitMinus2[num])
+                                if (nAxisLimitMinus[j] < nAxisLimitMinus2[j])
                                 {
-                                    xmlWriter.WriteElementString("LimitHardMin", nAxisLimitMinus[num].ToString());
+                                    xmlWriter.WriteElementString("LimitHardMin", nAxisLimitMinus[j].ToString());
                                 }
                                 else
                                 {
-                                    xmlWriter.WriteElementString("LimitHardMin", nAxisLimitMinus2[num].ToString());
+                                    xmlWriter.WriteElementString("LimitHardMin", nAxisLimitMinus2[j].ToString());
                                 }
-                                if (nAxisLimitPlus[num] > nAxisLimitPlus2[num])
+                                if (nAxisLimitPlus[j] > nAxisLimitPlus2[j])
                                 {
-                                    xmlWriter.WriteElementString("LimitHardMax", nAxisLimitPlus[num].ToString());
-                                }
-                                else
-                                {
-                                    xmlWriter.WriteElementString("LimitHardMax", nAxisLimitPlus2[num].ToString());
-                                }
-                                if (nAxisLimitMinus2[num] > nAxisLimitMinus[num])
-                                {
-                                    xmlWriter.WriteElementString("LimitSoftMin", nAxisLimitMinus2[num].ToString());
+                                    xmlWriter.WriteElementString("LimitHardMax", nAxisLimitPlus[j].ToString());
                                 }
                                 else
                                 {
-                                    xmlWriter.WriteElementString("LimitSoftMin", nAxisLimitMinus[num].ToString());
+                                    xmlWriter.WriteElementString("LimitHardMax", nAxisLimitPlus2[j].ToString());
                                 }
-                                if (nAxisLimitPlus2[num] < nAxisLimitPlus[num])
+                                if (nAxisLimitMinus2[j] > nAxisLimitMinus[j])
                                 {
-                                    xmlWriter.WriteElementString("LimitSoftMax", nAxisLimitPlus2[num].ToString());
+                                    xmlWriter.WriteElementString("LimitSoftMin", nAxisLimitMinus2[j].ToString());
                                 }
                                 else
                                 {
-                                    xmlWriter.WriteElementString("LimitSoftMax", nAxisLimitPlus[num].ToString());
+                                    xmlWriter.WriteElementString("LimitSoftMin", nAxisLimitMinus[j].ToString());
+                                }
+                                if (nAxisLimitPlus2[j] < nAxisLimitPlus[j])
+                                {
+                                    xmlWriter.WriteElementString("LimitSoftMax", nAxisLimitPlus2[j].ToString());
+                                }
+                                else
+                                {
+                                    xmlWriter.WriteElementString("LimitSoftMax", nAxisLimitPlus[j].ToString());
                                 }
                             }
                             xmlWriter.WriteElementString("ReferencePoint", "0.0");
                             // Rotary speed is converted per minute to degrees per second: 100 ×
                             // 360 / 60 = 600. Linear speed is divided by 60 and scaled: 30000 / 60
                             // = 500 when metric, and 600 / 60 × 25.4 = 254 when inch.
-                            if (strJointType[num] == "1")
+                            if (strJointType[j] == "1")
                             {
-                                xmlWriter.WriteElementString("MaxSpeed", (nMaxVelo[num] * 360.0 / 60.0).ToString());
+                                xmlWriter.WriteElementString("MaxSpeed", (nMaxVelo[j] * 360.0 / 60.0).ToString());
                             }
                             else
                             {
-                                dResult = Math.Round(nMaxVelo[num] / 60.0 * nScalingFactor, 3);
+                                dResult = Math.Round(nMaxVelo[j] / 60.0 * nScalingFactor, 3);
                                 xmlWriter.WriteElementString("MaxSpeed", dResult.ToString());
                             }
                             // A rotary axis with no acceleration in the archive gets 1000.
                             // Otherwise its acceleration is multiplied by 360, so 10 gives 3600. A
                             // linear axis is multiplied by 1000 when metric, so 5 gives 5000. When
                             // inch it is multiplied only by 25.4, so 5 gives 127.
-                            if (strJointType[num] == "1")
+                            if (strJointType[j] == "1")
                             {
-                                if (nMaxAccel[num] == 0.0)
+                                if (nMaxAccel[j] == 0.0)
                                 {
                                     xmlWriter.WriteElementString("MaxAcceleration", "1000");
                                     xmlWriter.WriteElementString("MaxDeceleration", "1000");
                                 }
                                 else
                                 {
-                                    xmlWriter.WriteElementString("MaxAcceleration", (nMaxAccel[num] * 360.0).ToString());
-                                    xmlWriter.WriteElementString("MaxDeceleration", (nMaxAccel[num] * 360.0).ToString());
+                                    xmlWriter.WriteElementString("MaxAcceleration", (nMaxAccel[j] * 360.0).ToString());
+                                    xmlWriter.WriteElementString("MaxDeceleration", (nMaxAccel[j] * 360.0).ToString());
                                 }
                             }
                             else
                             {
                                 if (1.0 == nScalingFactor)
                                 {
-                                    dResult = Math.Round(nMaxAccel[num] * 1000.0 * nScalingFactor, 3);
+                                    dResult = Math.Round(nMaxAccel[j] * 1000.0 * nScalingFactor, 3);
                                 }
                                 else
                                 {
-                                    dResult = Math.Round(nMaxAccel[num] * nScalingFactor, 3);
+                                    dResult = Math.Round(nMaxAccel[j] * nScalingFactor, 3);
                                 }
                                 xmlWriter.WriteElementString("MaxAcceleration", dResult.ToString());
                                 xmlWriter.WriteElementString("MaxDeceleration", dResult.ToString());
@@ -2872,19 +2871,19 @@ namespace ARC2MCF
                             // the coarse one. Otherwise it is the coarse limit times
                             // nScalingFactor. For linear axes it is the fine limit × scaling,
                             // rounded to 3 places. A fine limit of 0 always becomes 0.01.
-                            if (strJointType[num] == "1")
+                            if (strJointType[j] == "1")
                             {
-                                dResult = Math.Round(nLimitFine[num], 3);
+                                dResult = Math.Round(nLimitFine[j], 3);
                                 if (dResult != 0.0)
                                 {
-                                    if (nLimitFine[num] < nLimitCoarse[num])
+                                    if (nLimitFine[j] < nLimitCoarse[j])
                                     {
-                                        dResult = Math.Round(nLimitFine[num], 3);
+                                        dResult = Math.Round(nLimitFine[j], 3);
                                         xmlWriter.WriteElementString("Precision", dResult.ToString());
                                     }
                                     else
                                     {
-                                        dResult = Math.Round(nLimitCoarse[num] * nScalingFactor, 3);
+                                        dResult = Math.Round(nLimitCoarse[j] * nScalingFactor, 3);
                                         xmlWriter.WriteElementString("Precision", dResult.ToString());
                                     }
                                 }
@@ -2895,7 +2894,7 @@ namespace ARC2MCF
                             }
                             else
                             {
-                                dResult = Math.Round(nLimitFine[num] * nScalingFactor, 3);
+                                dResult = Math.Round(nLimitFine[j] * nScalingFactor, 3);
                                 if (dResult != 0.0)
                                 {
                                     xmlWriter.WriteElementString("Precision", dResult.ToString());
@@ -2908,19 +2907,19 @@ namespace ARC2MCF
                             // For rotary axes CoarsePrecision is the larger of the fine and coarse
                             // limits, unrounded, and 0.05 when the coarse limit is 0. For linear
                             // axes it is the coarse limit × scaling, rounded, and a zero stays 0.
-                            if (strJointType[num] == "1")
+                            if (strJointType[j] == "1")
                             {
-                                dResult = nLimitCoarse[num];
+                                dResult = nLimitCoarse[j];
                                 if (dResult != 0.0)
                                 {
-                                    if (nLimitFine[num] < nLimitCoarse[num])
+                                    if (nLimitFine[j] < nLimitCoarse[j])
                                     {
-                                        dResult = nLimitCoarse[num];
+                                        dResult = nLimitCoarse[j];
                                         xmlWriter.WriteElementString("CoarsePrecision", dResult.ToString());
                                     }
                                     else
                                     {
-                                        dResult = nLimitFine[num];
+                                        dResult = nLimitFine[j];
                                         xmlWriter.WriteElementString("CoarsePrecision", dResult.ToString());
                                     }
                                 }
@@ -2931,7 +2930,7 @@ namespace ARC2MCF
                             }
                             else
                             {
-                                dResult = Math.Round(nLimitCoarse[num] * nScalingFactor, 3);
+                                dResult = Math.Round(nLimitCoarse[j] * nScalingFactor, 3);
                                 xmlWriter.WriteElementString("CoarsePrecision", dResult.ToString());
                             }
                             // With "Deactivate Kv-Factor" checked, −1 is written. Otherwise the
@@ -2942,20 +2941,20 @@ namespace ARC2MCF
                             }
                             else
                             {
-                                xmlWriter.WriteElementString("Kv", nKV[num].ToString());
+                                xmlWriter.WriteElementString("Kv", nKV[j].ToString());
                             }
                             // Jerk uses the same factors as acceleration. Rotary values are
                             // multiplied by 360. Linear values are multiplied by 1000 when metric
                             // (40 gives 40000) and by 25.4 when inch.
-                            if (strJointType[num] == "1")
+                            if (strJointType[j] == "1")
                             {
-                                dResult = nJerk[num] * 360.0;
+                                dResult = nJerk[j] * 360.0;
                                 xmlWriter.WriteElementString("Jerk", dResult.ToString());
                                 Console.WriteLine("Jerk: " + dResult);
                             }
                             else
                             {
-                                dResult = ((!(1.0 == nScalingFactor)) ? (nJerk[num] * nScalingFactor) : (nJerk[num] * 1000.0 * nScalingFactor));
+                                dResult = ((!(1.0 == nScalingFactor)) ? (nJerk[j] * nScalingFactor) : (nJerk[j] * 1000.0 * nScalingFactor));
                                 xmlWriter.WriteElementString("Jerk", dResult.ToString());
                                 Console.WriteLine("Jerk: " + dResult);
                             }
@@ -2963,102 +2962,102 @@ namespace ARC2MCF
                             // Rotary: 1.2, 8 ms and 10 give 0.2 × 8 × 10 × 360 / 1000 = 5.76.
                             // Linear metric: 1.2, 8 ms and 5 give 0.2 × 8 × 5 × 1 = 8. An overload
                             // factor of 0, meaning not in the archive, writes 0.
-                            if (strJointType[num] == "1" && nJump[num] == 0.0)
+                            if (strJointType[j] == "1" && nJump[j] == 0.0)
                             {
                                 xmlWriter.WriteElementString("Jump", "0");
                             }
-                            else if (strJointType[num] == "1")
+                            else if (strJointType[j] == "1")
                             {
-                                dResult = (nJump[num] - 1.0) * nIPO_CYCLE_TIME * nMaxAccel[num] * 360.0 / 1000.0;
+                                dResult = (nJump[j] - 1.0) * nIPO_CYCLE_TIME * nMaxAccel[j] * 360.0 / 1000.0;
                                 xmlWriter.WriteElementString("Jump", dResult.ToString());
                                 Console.WriteLine("Jump: " + dResult);
                             }
-                            else if (nJump[num] == 0.0)
+                            else if (nJump[j] == 0.0)
                             {
                                 xmlWriter.WriteElementString("Jump", "0");
                             }
                             else
                             {
-                                dResult = (nJump[num] - 1.0) * nIPO_CYCLE_TIME * nMaxAccel[num] * nScalingFactor;
+                                dResult = (nJump[j] - 1.0) * nIPO_CYCLE_TIME * nMaxAccel[j] * nScalingFactor;
                                 xmlWriter.WriteElementString("Jump", dResult.ToString());
                                 Console.WriteLine("Jump: " + dResult);
                             }
                             xmlWriter.WriteEndElement();
                         }
                     }
-                    nJointNumber = checked(nJointNumber + 1);
-                    num = checked(num + 1);
+                    nJointNumber++;
+                    j++;
                 }
                 xmlWriter.WriteEndElement();
                 // One Channel element per included row. Its Name is the channel number, not the
                 // row.
                 xmlWriter.WriteStartElement("ChannelConfiguration");
-                num2 = 1;
-                while (num2 < checked(nChannelNumber + 1))
+                int nRow = 1;
+                while (nRow < nChannelNumber + 1)
                 {
-                    if (cbChannel[num2].Checked)
+                    if (cbChannel[nRow].Checked)
                     {
                         xmlWriter.WriteStartElement("Channel");
-                        int num4 = nChannelName[checked(num2 - 1)];
-                        xmlWriter.WriteElementString("Name", nChannelName[checked(num2 - 1)].ToString());
-                        num = 1;
-                        while (num < 32)
+                        int nChannel = nChannelName[nRow - 1];
+                        xmlWriter.WriteElementString("Name", nChannelName[nRow - 1].ToString());
+                        j = 1;
+                        while (j < 32)
                         {
                             // An axis name is listed only when the axis is selected in this row,
                             // its text box is non-empty and its include box is checked.
-                            if (rbArray[num2, num].Checked && tbArray[checked(num + num2 * 100)].Text != "" && cbArray[num].Checked)
+                            if (rbArray[nRow, j].Checked && tbArray[j + nRow * 100].Text != "" && cbArray[j].Checked)
                             {
-                                xmlWriter.WriteElementString("AxisName", tbArray[checked(num + num2 * 100)].Text);
+                                xmlWriter.WriteElementString("AxisName", tbArray[j + nRow * 100].Text);
                             }
-                            num = checked(num + 1);
+                            j++;
                         }
                         // nGeoAxes holds a 1-based slot, so −1 indexes MC_AXCONF_MACHAX_USED,
                         // whose value is the machine axis whose name is written. A slot value of 1
                         // mapping to axis 1 writes MN_AXCONF_MACHAX_NAME[1].
-                        if (nGeoAxes[num4, 0] != 0)
+                        if (nGeoAxes[nChannel, 0] != 0)
                         {
-                            xmlWriter.WriteElementString("GeoXAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num4, checked(nGeoAxes[num4, 0] - 1)]]);
+                            xmlWriter.WriteElementString("GeoXAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[nChannel, nGeoAxes[nChannel, 0] - 1]]);
                         }
-                        if (nGeoAxes[num4, 1] != 0)
+                        if (nGeoAxes[nChannel, 1] != 0)
                         {
-                            xmlWriter.WriteElementString("GeoYAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num4, checked(nGeoAxes[num4, 1] - 1)]]);
+                            xmlWriter.WriteElementString("GeoYAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[nChannel, nGeoAxes[nChannel, 1] - 1]]);
                         }
-                        if (nGeoAxes[num4, 2] != 0)
+                        if (nGeoAxes[nChannel, 2] != 0)
                         {
-                            xmlWriter.WriteElementString("GeoZAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[num4, checked(nGeoAxes[num4, 2] - 1)]]);
+                            xmlWriter.WriteElementString("GeoZAxis", MN_AXCONF_MACHAX_NAME[MC_AXCONF_MACHAX_USED[nChannel, nGeoAxes[nChannel, 2] - 1]]);
                         }
-                        num = 0;
-                        while (num <= 31)
+                        j = 0;
+                        while (j <= 31)
                         {
-                            if (nAxisIsSpindle[num] != 0 && bResult[num])
+                            if (nAxisIsSpindle[j] != 0 && bResult[j])
                             {
                                 // The for loop stops at the slot holding the spindle axis, or at
                                 // 32 when the channel does not use it. Only a found axis is
                                 // written as SpindleName.
-                                for (a = 0; a <= 31 && MC_AXCONF_MACHAX_USED[num4, a] != num; a = checked(a + 1))
+                                for (a = 0; a <= 31 && MC_AXCONF_MACHAX_USED[nChannel, a] != j; a++)
                                 {
                                 }
                                 if (a != 32)
                                 {
-                                    xmlWriter.WriteElementString("SpindleName", tbArray[checked(num + num2 * 100)].Text);
+                                    xmlWriter.WriteElementString("SpindleName", tbArray[j + nRow * 100].Text);
                                 }
                             }
-                            num = checked(num + 1);
+                            j++;
                         }
                         // MainSpindle is the text of the first axis 1..30 whose spindle number
                         // equals the channel's master spindle. Without a match n stops at 31, and
                         // axis 31's text box, possibly empty, is written.
                         n = 1;
-                        while (n < 31 && nAxisIsSpindle[n] != nMainspindle[num4])
+                        while (n < 31 && nAxisIsSpindle[n] != nMainspindle[nChannel])
                         {
                             n++;
                         }
-                        xmlWriter.WriteElementString("MainSpindle", tbArray[checked(n + num2 * 100)].Text);
+                        xmlWriter.WriteElementString("MainSpindle", tbArray[n + nRow * 100].Text);
                         xmlWriter.WriteElementString("Active", "true");
                         xmlWriter.WriteElementString("SetcheFlag", "false");
                         xmlWriter.WriteEndElement();
                     }
-                    num2++;
+                    nRow++;
                 }
                 xmlWriter.WriteEndElement();
                 // GMe_SetAxes sets a variable AX<n> to createAxis("<name>") for each axis whose
@@ -3067,7 +3066,7 @@ namespace ARC2MCF
                 xmlWriter.WriteStartElement("Method");
                 xmlWriter.WriteElementString("Name", "GMe_SetAxes");
                 xmlWriter.WriteStartElement("Execute");
-                for (a = 1; a < 32; a = checked(a + 1))
+                for (a = 1; a < 32; a++)
                 {
                     if (MN_AXCONF_MACHAX_NAME[a] != "" && cbArray[a].Checked)
                     {
@@ -3135,18 +3134,18 @@ namespace ARC2MCF
                     {
                         // Everything up to and including the first backslash is removed, so
                         // "C:\cfg\a.CCF" becomes "cfg\a.CCF".
-                        string value6 = item.ToString().Substring(checked(item.ToString().IndexOf("\\") + 1));
-                        xmlWriter.WriteElementString("DATFileName", value6);
+                        string strExtDat = item.ToString().Substring(item.ToString().IndexOf("\\") + 1);
+                        xmlWriter.WriteElementString("DATFileName", strExtDat);
                     }
                     xmlWriter.WriteEndElement();
                 }
                 xmlWriter.WriteEndElement();
                 // Closing flushes the XML before EncodeXML reads it.
                 xmlWriter.Close();
-                num = 0;
-                for (int num5 = 1; num5 < checked(nChannelNumber + 1); num5++)
+                j = 0;
+                for (int ch = 1; ch < nChannelNumber + 1; ch++)
                 {
-                    if (!cbChannel[num5].Checked)
+                    if (!cbChannel[ch].Checked)
                     {
                         continue;
                     }
@@ -3154,11 +3153,11 @@ namespace ARC2MCF
                     // holds the GUD list, the SMAC or PMAC and PGUD lines, CHANDATA_<n>, an
                     // optional TO_INI-<n> call, user code DEFINEs, the initial G-code state and
                     // RET.
-                    string text = strTargetPath.ToString() + "\\" + tbMachineName.Text + "-" + nChannelName[checked(num5 - 1)].ToString() + ".ini";
-                    StreamWriter streamWriter = new StreamWriter(text);
-                    for (num2 = 0; num2 < nGUD2INIFilesCount; num2 = checked(num2 + 1))
+                    string file2name = strTargetPath + "\\" + tbMachineName.Text + "-" + nChannelName[ch - 1].ToString() + ".ini";
+                    StreamWriter streamWriter = new StreamWriter(file2name);
+                    for (int m = 0; m < nGUD2INIFilesCount; m++)
                     {
-                        streamWriter.WriteLine(strGUD2INIFiles[num2]);
+                        streamWriter.WriteLine(strGUD2INIFiles[m]);
                     }
                     // The three older version entries give SMAC and PGUD, and the 04.07.62 entry
                     // gives PMAC and PGUD. Any other selection writes neither.
@@ -3182,30 +3181,30 @@ namespace ARC2MCF
                         streamWriter.WriteLine("PMAC");
                         streamWriter.WriteLine("PGUD");
                     }
-                    streamWriter.WriteLine("CHANDATA_" + nChannelName[checked(num5 - 1)].ToString());
+                    streamWriter.WriteLine("CHANDATA_" + nChannelName[ch - 1].ToString());
                     // The ISFILE test is part of the written program; this tool does not evaluate
                     // it.
-                    streamWriter.WriteLine("IF ISFILE(\"/_N_TO_INI-" + nChannelName[checked(num5 - 1)].ToString() + "_INI\")");
-                    streamWriter.WriteLine("   CALL \"TO_INI-" + nChannelName[checked(num5 - 1)].ToString() + "\"");
+                    streamWriter.WriteLine("IF ISFILE(\"/_N_TO_INI-" + nChannelName[ch - 1].ToString() + "_INI\")");
+                    streamWriter.WriteLine("   CALL \"TO_INI-" + nChannelName[ch - 1].ToString() + "\"");
                     streamWriter.WriteLine("ENDIF");
                     streamWriter.WriteLine("");
-                    num = 0;
-                    while (num < 400)
+                    j = 0;
+                    while (j < 400)
                     {
                         // An entry at an even index and the one after it give two MD lines plus
                         // "DEFINE <odd entry> AS <even entry>". [0] = "M100" and [1] = "MYCODE"
                         // give "DEFINE MYCODE AS M100".
-                        if (MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], num] != null)
+                        if (MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[ch - 1], j] != null)
                         {
-                            streamWriter.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + num + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], num] + "\"");
-                            streamWriter.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + checked(num + 1) + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], checked(num + 1)] + "\"");
-                            streamWriter.WriteLine("DEFINE " + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], checked(num + 1)] + " AS " + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[checked(num5 - 1)], num]);
+                            streamWriter.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + j + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[ch - 1], j] + "\"");
+                            streamWriter.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + (j + 1) + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[ch - 1], j + 1] + "\"");
+                            streamWriter.WriteLine("DEFINE " + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[ch - 1], j + 1] + " AS " + MN_NC_USER_CODE_CONF_NAME_TAB[nChannelName[ch - 1], j]);
                             streamWriter.WriteLine("");
                         }
-                        num = checked(num + 2);
+                        j += 2;
                     }
                     streamWriter.WriteLine("; Initial state of the machine");
-                    string initialState = Module_G_Gruppen.getInitialState(nChannelName[checked(num5 - 1)]);
+                    string initialState = Module_G_Gruppen.getInitialState(nChannelName[ch - 1]);
                     streamWriter.WriteLine(initialState);
                     streamWriter.WriteLine("");
                     streamWriter.WriteLine("RET");
