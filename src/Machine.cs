@@ -3226,20 +3226,20 @@ namespace ARC2MCF
         public void ReadArchive_for_SPF()
         {
             Console.WriteLine("nChannelNumber = " + nChannelNumber);
-            bool flag = false;
-            int num = 0;
-            int num2 = 0;
-            int num3 = 0;
-            int num4 = 0;
-            int num5 = 0;
-            int num6 = 0;
-            int num7 = 0;
-            int num8 = 0;
-            string text3 = "";
+            bool bIdentified = false;
+            int i = 0;
+            int nGUDCount = 0;
+            int nTemp = 0;
+            int nUVIndex = 0;
+            int nChannel = 0;
+            int nValue = 0;
+            int j = 0;
+            int nPos = 0;
+            string strAxisName = "";
             if (System.IO.File.Exists(strAppPath + "\\cfg\\" + strNXVersion + "\\UsedMD.txt"))
             {
-                StreamReader streamReader = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\UsedMD.txt");
-                strZeile = streamReader.ReadLine();
+                StreamReader objReader = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\UsedMD.txt");
+                strZeile = objReader.ReadLine();
                 // Only the first line of UsedMD.txt is checked. It must start with N1 to N6 or
                 // ';', otherwise bError is set and nothing further is written for the channels.
                 if (strZeile.IndexOf("N1") != 0 && strZeile.IndexOf("N2") != 0 && strZeile.IndexOf("N3") != 0 && strZeile.IndexOf("N4") != 0 && strZeile.IndexOf("N5") != 0 && strZeile.IndexOf("N6") != 0 && strZeile.IndexOf(";") != 0)
@@ -3255,34 +3255,34 @@ namespace ARC2MCF
                     {
                         strMD.Add(strZeile);
                     }
-                    strZeile = streamReader.ReadLine();
+                    strZeile = objReader.ReadLine();
                 }
                 nMDCount = strMD.Count();
-                streamReader.Close();
+                objReader.Close();
             }
-            num2 = 0;
+            nGUDCount = 0;
             if (System.IO.File.Exists(strAppPath + "\\cfg\\" + strNXVersion + "\\UnusedVariables.txt"))
             {
-                StreamReader streamReader2 = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\UnusedVariables.txt");
-                strZeile = streamReader2.ReadLine().ToUpper();
+                StreamReader objReader = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\UnusedVariables.txt");
+                strZeile = objReader.ReadLine().ToUpper();
                 while (strZeile != null)
                 {
                     if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
                     {
                         strUV.Add(strZeile);
                     }
-                    strZeile = streamReader2.ReadLine()?.ToUpper();
+                    strZeile = objReader.ReadLine()?.ToUpper();
                 }
                 nUVCount = strUV.Count();
-                streamReader2.Close();
+                objReader.Close();
             }
             // Entries from AdditionalVariables.txt are appended after the existing GUD names.
             // "ABC[10]" is stored as "ABC[" with dimension 10.
-            num2 = nGUDVariables;
+            nGUDCount = nGUDVariables;
             if (System.IO.File.Exists(strAppPath + "\\cfg\\" + strNXVersion + "\\AdditionalVariables.txt"))
             {
-                StreamReader streamReader3 = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\AdditionalVariables.txt");
-                strZeile = streamReader3.ReadLine().ToUpper();
+                StreamReader objReader = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\AdditionalVariables.txt");
+                strZeile = objReader.ReadLine().ToUpper();
                 while (strZeile != null)
                 {
                     if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
@@ -3291,67 +3291,67 @@ namespace ARC2MCF
                         {
                             a = strZeile.IndexOf("[");
                             b = strZeile.IndexOf("]");
-                            strGUDVariables[num2] = strZeile.Substring(0, a + 1);
+                            strGUDVariables[nGUDCount] = strZeile.Substring(0, a + 1);
                             strTemp = strZeile.Substring(a + 1, b - a - 1);
                             if (!strZeile.Contains(","))
                             {
-                                nGUDArrayVariables[num2, 1] = int.Parse(strTemp);
+                                nGUDArrayVariables[nGUDCount, 1] = int.Parse(strTemp);
                             }
                             else
                             {
                                 a = strTemp.IndexOf(",");
-                                nGUDArrayVariables[num2, 1] = int.Parse(strTemp.Substring(0, a));
-                                nGUDArrayVariables[num2, 2] = int.Parse(strTemp.Substring(a + 1));
+                                nGUDArrayVariables[nGUDCount, 1] = int.Parse(strTemp.Substring(0, a));
+                                nGUDArrayVariables[nGUDCount, 2] = int.Parse(strTemp.Substring(a + 1));
                             }
                         }
                         else
                         {
-                            strGUDVariables[num2] = strZeile;
+                            strGUDVariables[nGUDCount] = strZeile;
                         }
-                        num2 = checked(num2 + 1);
+                        nGUDCount = checked(nGUDCount + 1);
                     }
-                    strZeile = streamReader3.ReadLine()?.ToUpper();
+                    strZeile = objReader.ReadLine()?.ToUpper();
                 }
-                streamReader3.Close();
-                nGUDVariables = num2;
+                objReader.Close();
+                nGUDVariables = nGUDCount;
             }
-            num = 0;
+            i = 0;
             // Written into the debug folder beside the selected file, which CreateINIContent has
             // created.
-            StreamWriter streamWriter = new StreamWriter(Path.GetDirectoryName(strSelectedFile) + "\\debug\\VariablesList.log");
+            StreamWriter objVarList = new StreamWriter(Path.GetDirectoryName(strSelectedFile) + "\\debug\\VariablesList.log");
             if (nGUDVariables > 0)
             {
-                while (num < nGUDVariables)
+                while (i < nGUDVariables)
                 {
-                    streamWriter.WriteLine(strGUDVariables[num]);
-                    num = checked(num + 1);
+                    objVarList.WriteLine(strGUDVariables[i]);
+                    i = checked(i + 1);
                 }
             }
-            streamWriter.Close();
-            num4 = 0;
-            num6 = 0;
+            objVarList.Close();
+            nUVIndex = 0;
+            nValue = 0;
             _ = Directory.GetParent(strARCFile).ToString();
-            num5 = 1;
+            nChannel = 1;
             // Only an .arc needs the INITIAL.INI block copied into strINITIALINI.
             if (strARCFile != strARCINIFile)
             {
                 CreateARCINIFile();
             }
-            num3 = 0;
+            nTemp = 0;
             // subprog must exist before CopySourceFiles and WriteCHANDATA write into it.
-            while (num3 < nChannelNumber)
+            while (nTemp < nChannelNumber)
             {
                 if (!Directory.Exists(strTargetPath.ToString() + "\\subprog"))
                 {
                     Directory.CreateDirectory(strTargetPath.ToString() + "\\subprog");
                 }
-                num3 = checked(num3 + 1);
+                nTemp = checked(nTemp + 1);
             }
             // Drops a trailing word after the last space when that space is past column 10 and
             // after the last double quote. "$TC_DP1[1,1]=120 ABC" becomes "$TC_DP1[1,1]=120". A
             // space inside a quoted value, as in ="X 1", is kept because it lies before the
             // closing quote.
-            strZeile = INIContent[num7];
+            strZeile = INIContent[j];
             if (strZeile.Trim().LastIndexOf(" ") != 0)
             {
                 a = strZeile.LastIndexOf(" ");
@@ -3360,11 +3360,11 @@ namespace ARC2MCF
                 {
                     strZeile = strZeile.Substring(0, a);
                 }
-                num3 = strZeile.Trim().Length;
+                nTemp = strZeile.Trim().Length;
             }
-            // INIContent must contain a line starting with "M17", or num7 runs past the list end
+            // INIContent must contain a line starting with "M17", or j runs past the list end
             // and the indexer throws.
-            while (INIContent[num7].IndexOf("M17") != 0)
+            while (INIContent[j].IndexOf("M17") != 0)
             {
                 // Later lines belong to the channel named in this CHANDATA line; until the first
                 // one, lines go to channel 1.
@@ -3372,19 +3372,19 @@ namespace ARC2MCF
                 {
                     char[] separator = new char[2] { '(', ')' };
                     words = strZeile.Split(separator);
-                    num5 = int.Parse(words[1]);
+                    nChannel = int.Parse(words[1]);
                 }
                 // Lines that do not start with N1 to N6 are treated as variable or tool data
                 // assignments; all other lines are machine data.
                 if (strZeile.IndexOf("N1") != 0 && strZeile.IndexOf("N2") != 0 && strZeile.IndexOf("N3") != 0 && strZeile.IndexOf("N4") != 0 && strZeile.IndexOf("N5") != 0 && strZeile.IndexOf("N6") != 0)
                 {
-                    flag = false;
-                    num = 0;
+                    bIdentified = false;
+                    i = 0;
                     checked
                     {
-                        while (num < nGUDVariables)
+                        while (i < nGUDVariables)
                         {
-                            if (strZeile.IndexOf(strGUDVariables[num]) == 0 && strGUDVariables[num] != null)
+                            if (strZeile.IndexOf(strGUDVariables[i]) == 0 && strGUDVariables[i] != null)
                             {
                                 a = strZeile.IndexOf("[");
                                 b = strZeile.IndexOf("=");
@@ -3392,75 +3392,75 @@ namespace ARC2MCF
                                 // without a match.
                                 if (a == -1 && b == -1)
                                 {
-                                    num = checked(num + 1);
+                                    i = checked(i + 1);
                                     break;
                                 }
-                                string text = ((a == -1 && b != 0) ? strZeile.Substring(0, b) : strZeile.Substring(0, a));
-                                a = strGUDVariables[num].IndexOf("[");
-                                b = strGUDVariables[num].IndexOf("=");
-                                string text2 = ((a == -1 && b == -1) ? strGUDVariables[num].Trim() : ((a == -1 && b != -1) ? strZeile.Substring(0, b) : strZeile.Substring(0, a)));
-                                if (text == text2)
+                                string value1 = ((a == -1 && b != 0) ? strZeile.Substring(0, b) : strZeile.Substring(0, a));
+                                a = strGUDVariables[i].IndexOf("[");
+                                b = strGUDVariables[i].IndexOf("=");
+                                string value2 = ((a == -1 && b == -1) ? strGUDVariables[i].Trim() : ((a == -1 && b != -1) ? strZeile.Substring(0, b) : strZeile.Substring(0, a)));
+                                if (value1 == value2)
                                 {
-                                    flag = true;
+                                    bIdentified = true;
                                     // For array variables every index in the line must be below
                                     // the dimension stored for that name. With ABC dimensioned 10,
                                     // "ABC[9]=1" passes and "ABC[10]=1" is dropped. For "ABC[1,2]"
                                     // both the first dimension must exceed 1 and the second must
                                     // exceed 2.
-                                    if (strZeile.Contains("[") && strGUDVariables[num].Contains("["))
+                                    if (strZeile.Contains("[") && strGUDVariables[i].Contains("["))
                                     {
                                         a = strZeile.IndexOf("[");
                                         b = strZeile.IndexOf("]");
                                         strTemp = strZeile.Substring(a + 1, b - a - 1);
-                                        num6 = StrCount(strTemp, ",");
-                                        if (num6 == 0)
+                                        nValue = StrCount(strTemp, ",");
+                                        if (nValue == 0)
                                         {
-                                            flag = ((nGUDArrayVariables[num, 1] > int.Parse(strTemp.Trim())) ? true : false);
+                                            bIdentified = ((nGUDArrayVariables[i, 1] > int.Parse(strTemp.Trim())) ? true : false);
                                         }
-                                        if (num6 == 1)
+                                        if (nValue == 1)
                                         {
                                             b = strTemp.IndexOf(",");
-                                            flag = ((nGUDArrayVariables[num, 1] > int.Parse(strTemp.Substring(0, b).Trim()) && nGUDArrayVariables[num, 2] > int.Parse(strTemp.Substring(checked(b + 1)).Trim())) ? true : false);
+                                            bIdentified = ((nGUDArrayVariables[i, 1] > int.Parse(strTemp.Substring(0, b).Trim()) && nGUDArrayVariables[i, 2] > int.Parse(strTemp.Substring(checked(b + 1)).Trim())) ? true : false);
                                         }
-                                        if (num6 == 2)
+                                        if (nValue == 2)
                                         {
                                             a = strTemp.IndexOf(",");
                                             b = strTemp.LastIndexOf(",");
-                                            Console.WriteLine(nGUDArrayVariables[num, 1]);
+                                            Console.WriteLine(nGUDArrayVariables[i, 1]);
                                             Console.WriteLine(strTemp.Substring(0, a).Trim());
-                                            Console.WriteLine(nGUDArrayVariables[num, 2]);
+                                            Console.WriteLine(nGUDArrayVariables[i, 2]);
                                             Console.WriteLine(strTemp.Substring(a + 1, b - a - 1).Trim());
-                                            Console.WriteLine(nGUDArrayVariables[num, 3]);
+                                            Console.WriteLine(nGUDArrayVariables[i, 3]);
                                             Console.WriteLine(strTemp.Substring(b + 1).Trim());
-                                            flag = ((nGUDArrayVariables[num, 1] > int.Parse(strTemp.Substring(0, a).Trim()) && nGUDArrayVariables[num, 2] > int.Parse(strTemp.Substring(a + 1, b - a - 1).Trim()) && nGUDArrayVariables[num, 3] > int.Parse(strTemp.Substring(b + 1).Trim())) ? true : false);
+                                            bIdentified = ((nGUDArrayVariables[i, 1] > int.Parse(strTemp.Substring(0, a).Trim()) && nGUDArrayVariables[i, 2] > int.Parse(strTemp.Substring(a + 1, b - a - 1).Trim()) && nGUDArrayVariables[i, 3] > int.Parse(strTemp.Substring(b + 1).Trim())) ? true : false);
                                         }
                                     }
                                     else
                                     {
-                                        flag = true;
+                                        bIdentified = true;
                                     }
                                 }
                             }
-                            num = checked(num + 1);
+                            i = checked(i + 1);
                         }
                         // Any UnusedVariables.txt entry found anywhere in the line drops it, even
                         // after a GUD match above. This is a case-sensitive substring test, and
                         // the entries were upper-cased on load, so an entry ABC also drops a line
                         // containing ABCD.
-                        while (num4 < nUVCount)
+                        while (nUVIndex < nUVCount)
                         {
-                            if (!strZeile.Contains(strUV[num4]) && strUV[num4] != null)
+                            if (!strZeile.Contains(strUV[nUVIndex]) && strUV[nUVIndex] != null)
                             {
-                                num4 = checked(num4 + 1);
+                                nUVIndex = checked(nUVIndex + 1);
                             }
                             else
                             {
-                                flag = false;
-                                num4 = checked(num4 + 1);
+                                bIdentified = false;
+                                nUVIndex = checked(nUVIndex + 1);
                             }
                         }
-                        num4 = 0;
-                        if (flag)
+                        nUVIndex = 0;
+                        if (bIdentified)
                         {
                             FormatString();
                             // Carrier axis names in $TC_CARR35/36 that match no machine axis name
@@ -3471,17 +3471,17 @@ namespace ARC2MCF
                             {
                                 words = strZeile.Split('"');
                                 strTemp = words[1];
-                                num6 = 0;
-                                while (num6 < 32)
+                                nValue = 0;
+                                while (nValue < 32)
                                 {
-                                    if (MN_AXCONF_MACHAX_NAME[num6] != strTemp)
+                                    if (MN_AXCONF_MACHAX_NAME[nValue] != strTemp)
                                     {
-                                        num6 = checked(num6 + 1);
+                                        nValue = checked(nValue + 1);
                                         continue;
                                     }
                                     break;
                                 }
-                                if (num6 == 32)
+                                if (nValue == 32)
                                 {
                                     if (words[1] != "")
                                     {
@@ -3494,7 +3494,7 @@ namespace ARC2MCF
                                     }
                                 }
                             }
-                            Module_DEF.WriteChannel(num5, strZeile);
+                            Module_DEF.WriteChannel(nChannel, strZeile);
                         }
                     }
                 }
@@ -3502,10 +3502,10 @@ namespace ARC2MCF
                 {
                     // Machine data lines pass when they contain any UsedMD.txt entry. The loop
                     // does not stop at the first match.
-                    num = 0;
-                    while (num < nMDCount)
+                    i = 0;
+                    while (i < nMDCount)
                     {
-                        if (strZeile.Contains(strMD[num]))
+                        if (strZeile.Contains(strMD[i]))
                         {
                             FormatString();
                             if (strZeile.Contains("$MN_AXCONF_MACHAX_NAME_TAB") || strZeile.Contains("$MC_AXCONF_CHANAX_NAME_TAB"))
@@ -3520,15 +3520,15 @@ namespace ARC2MCF
                                         // the possibly edited name from MN_AXCONF_MACHAX_NAME[6],
                                         // following the same +1 shift used when parsing. It is
                                         // rewritten only when that axis is included.
-                                        num3 = strZeile.IndexOf("]");
-                                        num6 = int.Parse(strZeile.Substring(34, num3 - 34));
-                                        if (bResult[num6 + 1])
+                                        nTemp = strZeile.IndexOf("]");
+                                        nValue = int.Parse(strZeile.Substring(34, nTemp - 34));
+                                        if (bResult[nValue + 1])
                                         {
-                                            num3 = strZeile.IndexOf("= ");
-                                            num8 = strZeile.LastIndexOf("\"");
-                                            text3 = strZeile.Substring(num3 + 2, num8 - num3 - 2);
-                                            strZeile = strZeile.Substring(0, num8);
-                                            Module_DEF.WriteChannel(num5, "N10000 $MN_AXCONF_MACHAX_NAME_TAB[" + num6 + "]=\"" + MN_AXCONF_MACHAX_NAME[num6 + 1] + "\"");
+                                            nTemp = strZeile.IndexOf("= ");
+                                            nPos = strZeile.LastIndexOf("\"");
+                                            strAxisName = strZeile.Substring(nTemp + 2, nPos - nTemp - 2);
+                                            strZeile = strZeile.Substring(0, nPos);
+                                            Module_DEF.WriteChannel(nChannel, "N10000 $MN_AXCONF_MACHAX_NAME_TAB[" + nValue + "]=\"" + MN_AXCONF_MACHAX_NAME[nValue + 1] + "\"");
                                         }
                                     }
                                 }
@@ -3540,11 +3540,11 @@ namespace ARC2MCF
                                     FormatString();
                                     a = strZeile.IndexOf("[");
                                     b = strZeile.IndexOf("]");
-                                    num3 = int.Parse(strZeile.Substring(a + 1, b - a - 1).Trim());
-                                    num6 = MC_AXCONF_MACHAX_USED[num5, num3];
-                                    if (bResult[checked(num3 + 1)] && tbArray[checked(1 + GetChannelIndex(num5) * 100)].Visible)
+                                    nTemp = int.Parse(strZeile.Substring(a + 1, b - a - 1).Trim());
+                                    nValue = MC_AXCONF_MACHAX_USED[nChannel, nTemp];
+                                    if (bResult[checked(nTemp + 1)] && tbArray[checked(1 + GetChannelIndex(nChannel) * 100)].Visible)
                                     {
-                                        Module_DEF.WriteChannel(num5, "N20080 $MC_AXCONF_CHANAX_NAME_TAB[" + num3 + "]=\"" + MN_AXCONF_MACHAX_NAME[num6] + "\"");
+                                        Module_DEF.WriteChannel(nChannel, "N20080 $MC_AXCONF_CHANAX_NAME_TAB[" + nTemp + "]=\"" + MN_AXCONF_MACHAX_NAME[nValue] + "\"");
                                     }
                                 }
                             }
@@ -3556,11 +3556,11 @@ namespace ARC2MCF
                                     {
                                         a = strZeile.IndexOf("[");
                                         b = ((!strZeile.Substring(a).Contains(",")) ? strZeile.IndexOf("]") : strZeile.IndexOf(","));
-                                        num3 = int.Parse(strZeile.Substring(a + 3, b - a - 3).Trim());
-                                        if (bResult[num3])
+                                        nTemp = int.Parse(strZeile.Substring(a + 3, b - a - 3).Trim());
+                                        if (bResult[nTemp])
                                         {
                                             Console.WriteLine(strZeile);
-                                            Module_DEF.WriteChannel(num5, strZeile);
+                                            Module_DEF.WriteChannel(nChannel, strZeile);
                                         }
                                     }
                                 }
@@ -3570,11 +3570,11 @@ namespace ARC2MCF
                                     {
                                         a = strZeile.IndexOf(",AX");
                                         b = strZeile.IndexOf("]");
-                                        num3 = int.Parse(strZeile.Substring(a + 3, b - a - 3).Trim());
-                                        if (bResult[num3])
+                                        nTemp = int.Parse(strZeile.Substring(a + 3, b - a - 3).Trim());
+                                        if (bResult[nTemp])
                                         {
                                             Console.WriteLine(strZeile);
-                                            Module_DEF.WriteChannel(num5, strZeile);
+                                            Module_DEF.WriteChannel(nChannel, strZeile);
                                         }
                                     }
                                 }
@@ -3596,13 +3596,13 @@ namespace ARC2MCF
                                         }
                                     }
                                     Console.WriteLine(strZeile);
-                                    Module_DEF.WriteChannel(num5, strZeile);
+                                    Module_DEF.WriteChannel(nChannel, strZeile);
                                 }
                             }
                         }
                         checked
                         {
-                            num++;
+                            i++;
                         }
                     }
                 }
@@ -3627,8 +3627,8 @@ namespace ARC2MCF
                 }
                 // The next line gets the same trailing-word trim, here triggered by any inner
                 // space.
-                num7 = checked(num7 + 1);
-                strZeile = INIContent[num7];
+                j = checked(j + 1);
+                strZeile = INIContent[j];
                 if (strZeile.Trim().Contains(" "))
                 {
                     a = strZeile.LastIndexOf(" ");
@@ -3637,7 +3637,7 @@ namespace ARC2MCF
                     {
                         strZeile = strZeile.Substring(0, a);
                     }
-                    num3 = strZeile.Trim().Length;
+                    nTemp = strZeile.Trim().Length;
                 }
             }
             // OEM lines are appended to channel 1 after the archive content and before the closing
@@ -4019,24 +4019,24 @@ namespace ARC2MCF
             checked
             {
                 int num9 = 0;
-                int num10 = 0;
-                string[] array = OEM.NXVersionList.SelectedItem.ToString().Split(' ');
+                int nVersion = 0;
+                string[] strParts = OEM.NXVersionList.SelectedItem.ToString().Split(' ');
                 try
                 {
-                    num10 = int.Parse(array[1]);
+                    nVersion = int.Parse(strParts[1]);
                 }
                 catch (Exception)
                 {
-                    num10 = 10;
+                    nVersion = 10;
                 }
-                for (int i = 0; i < 22; i++)
+                for (i = 0; i < 22; i++)
                 {
                     if (TOOLCARRIERTYPE[i] != null)
                     {
                         Console.WriteLine("TOOLCARRIERTYPE" + i + " = " + TOOLCARRIERTYPE[i]);
                     }
                 }
-                for (int j = 0; j < 9; j++)
+                for (j = 0; j < 9; j++)
                 {
                     if (TOOLCARRIER[j] != null)
                     {
@@ -4093,51 +4093,51 @@ namespace ARC2MCF
                     }
                     if ((TOOLCARRIERTYPE[l] == "TURRET" || TOOLCARRIERTYPE[l] == "CHAIN") && l < 100)
                     {
-                        num8 = 1;
+                        nPos = 1;
                         if (nNumberOfChannels > 1)
                         {
-                            num8 = 1;
-                            while (nChannelName[num8] != 0 && num8 < 9)
+                            nPos = 1;
+                            while (nChannelName[nPos] != 0 && nPos < 9)
                             {
-                                Module_DEF.WriteChannel(nChannelName[num8], "DEF NCK STRING[32] $NX_TOOLCARRIER");
-                                Module_DEF.WriteChannel(nChannelName[num8], "DEF NCK STRING[32] $NX_TOOLCARRIERTYPE");
+                                Module_DEF.WriteChannel(nChannelName[nPos], "DEF NCK STRING[32] $NX_TOOLCARRIER");
+                                Module_DEF.WriteChannel(nChannelName[nPos], "DEF NCK STRING[32] $NX_TOOLCARRIERTYPE");
                                 if (TOOLCARRIERTYPE[l] == "TURRET")
                                 {
-                                    Module_DEF.WriteChannel(nChannelName[num8], "$NX_TOOLCARRIER=$P_CHANNO");
-                                    Module_DEF.WriteChannel(nChannelName[num8], "$NX_TOOLCARRIERTYPE=\"TURRET\"");
+                                    Module_DEF.WriteChannel(nChannelName[nPos], "$NX_TOOLCARRIER=$P_CHANNO");
+                                    Module_DEF.WriteChannel(nChannelName[nPos], "$NX_TOOLCARRIERTYPE=\"TURRET\"");
                                 }
                                 if (TOOLCARRIERTYPE[l] == "CHAIN")
                                 {
-                                    Module_DEF.WriteChannel(nChannelName[num8], "$NX_TOOLCARRIER=$P_CHANNO");
-                                    Module_DEF.WriteChannel(nChannelName[num8], "$NX_TOOLCARRIERTYPE=\"CHAIN\"");
+                                    Module_DEF.WriteChannel(nChannelName[nPos], "$NX_TOOLCARRIER=$P_CHANNO");
+                                    Module_DEF.WriteChannel(nChannelName[nPos], "$NX_TOOLCARRIERTYPE=\"CHAIN\"");
                                 }
-                                Module_DEF.WriteChannel(nChannelName[num8], "DEF NCK INT $NX_NUMBEROFSLOTS");
-                                Module_DEF.WriteChannel(nChannelName[num8], "$NX_NUMBEROFSLOTS=" + NUMBEROFSLOTS[l]);
-                                num8++;
+                                Module_DEF.WriteChannel(nChannelName[nPos], "DEF NCK INT $NX_NUMBEROFSLOTS");
+                                Module_DEF.WriteChannel(nChannelName[nPos], "$NX_NUMBEROFSLOTS=" + NUMBEROFSLOTS[l]);
+                                nPos++;
                             }
                         }
                     }
                 }
                 // M17 is appended to every channel last, so anything written to a channel after
                 // this loop would come after M17.
-                num8 = 0;
-                num8 = 0;
-                while (num8 < nChannelNumber)
+                nPos = 0;
+                nPos = 0;
+                while (nPos < nChannelNumber)
                 {
-                    Module_DEF.WriteChannel(nChannelName[num8], "M17");
-                    num8++;
+                    Module_DEF.WriteChannel(nChannelName[nPos], "M17");
+                    nPos++;
                 }
-                num7 = 0;
-                num7 = 0;
+                j = 0;
+                j = 0;
                 // SPF files of excluded channels are removed. File.Delete does nothing when the
                 // file is not there, and WriteCHANDATA skips those channels anyway.
-                while (num7 < nChannelNumber)
+                while (j < nChannelNumber)
                 {
-                    if (!cbChannel[num7 + 1].Checked)
+                    if (!cbChannel[j + 1].Checked)
                     {
-                        System.IO.File.Delete(strTargetPath.ToString() + "\\subprog\\CHANDATA_" + nChannelName[num7] + ".SPF");
+                        System.IO.File.Delete(strTargetPath.ToString() + "\\subprog\\CHANDATA_" + nChannelName[j] + ".SPF");
                     }
-                    num7++;
+                    j++;
                 }
             }
         }
