@@ -3235,7 +3235,6 @@ namespace ARC2MCF
             int nValue = 0;
             int j = 0;
             int nPos = 0;
-            string strAxisName = "";
             if (System.IO.File.Exists(strAppPath + "\\cfg\\" + strNXVersion + "\\UsedMD.txt"))
             {
                 StreamReader objReader = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\UsedMD.txt");
@@ -3260,7 +3259,6 @@ namespace ARC2MCF
                 nMDCount = strMD.Count();
                 objReader.Close();
             }
-            nGUDCount = 0;
             if (System.IO.File.Exists(strAppPath + "\\cfg\\" + strNXVersion + "\\UnusedVariables.txt"))
             {
                 StreamReader objReader = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\UnusedVariables.txt");
@@ -3328,8 +3326,6 @@ namespace ARC2MCF
                 }
             }
             objVarList.Close();
-            nUVIndex = 0;
-            nValue = 0;
             _ = Directory.GetParent(strARCFile).ToString();
             nChannel = 1;
             // Only an .arc needs the INITIAL.INI block copied into strINITIALINI.
@@ -3360,7 +3356,6 @@ namespace ARC2MCF
                 {
                     strZeile = strZeile.Substring(0, a);
                 }
-                nTemp = strZeile.Trim().Length;
             }
             // INIContent must contain a line starting with "M17", or j runs past the list end
             // and the indexer throws.
@@ -3370,8 +3365,7 @@ namespace ARC2MCF
                 // one, lines go to channel 1.
                 if (strZeile.Contains("CHANDATA("))
                 {
-                    char[] separator = new char[2] { '(', ')' };
-                    words = strZeile.Split(separator);
+                    words = strZeile.Split(new char[2] { '(', ')' });
                     nChannel = int.Parse(words[1]);
                 }
                 // Lines that do not start with N1 to N6 are treated as variable or tool data
@@ -3392,7 +3386,6 @@ namespace ARC2MCF
                                 // without a match.
                                 if (a == -1 && b == -1)
                                 {
-                                    i = checked(i + 1);
                                     break;
                                 }
                                 string value1 = ((a == -1 && b != 0) ? strZeile.Substring(0, b) : strZeile.Substring(0, a));
@@ -3415,12 +3408,12 @@ namespace ARC2MCF
                                         nValue = StrCount(strTemp, ",");
                                         if (nValue == 0)
                                         {
-                                            bIdentified = ((nGUDArrayVariables[i, 1] > int.Parse(strTemp.Trim())) ? true : false);
+                                            bIdentified = nGUDArrayVariables[i, 1] > int.Parse(strTemp.Trim());
                                         }
                                         if (nValue == 1)
                                         {
                                             b = strTemp.IndexOf(",");
-                                            bIdentified = ((nGUDArrayVariables[i, 1] > int.Parse(strTemp.Substring(0, b).Trim()) && nGUDArrayVariables[i, 2] > int.Parse(strTemp.Substring(checked(b + 1)).Trim())) ? true : false);
+                                            bIdentified = nGUDArrayVariables[i, 1] > int.Parse(strTemp.Substring(0, b).Trim()) && nGUDArrayVariables[i, 2] > int.Parse(strTemp.Substring(b + 1).Trim());
                                         }
                                         if (nValue == 2)
                                         {
@@ -3432,7 +3425,7 @@ namespace ARC2MCF
                                             Console.WriteLine(strTemp.Substring(a + 1, b - a - 1).Trim());
                                             Console.WriteLine(nGUDArrayVariables[i, 3]);
                                             Console.WriteLine(strTemp.Substring(b + 1).Trim());
-                                            bIdentified = ((nGUDArrayVariables[i, 1] > int.Parse(strTemp.Substring(0, a).Trim()) && nGUDArrayVariables[i, 2] > int.Parse(strTemp.Substring(a + 1, b - a - 1).Trim()) && nGUDArrayVariables[i, 3] > int.Parse(strTemp.Substring(b + 1).Trim())) ? true : false);
+                                            bIdentified = nGUDArrayVariables[i, 1] > int.Parse(strTemp.Substring(0, a).Trim()) && nGUDArrayVariables[i, 2] > int.Parse(strTemp.Substring(a + 1, b - a - 1).Trim()) && nGUDArrayVariables[i, 3] > int.Parse(strTemp.Substring(b + 1).Trim());
                                         }
                                     }
                                     else
@@ -3441,7 +3434,7 @@ namespace ARC2MCF
                                     }
                                 }
                             }
-                            i = checked(i + 1);
+                            i++;
                         }
                         // Any UnusedVariables.txt entry found anywhere in the line drops it, even
                         // after a GUD match above. This is a case-sensitive substring test, and
@@ -3451,12 +3444,12 @@ namespace ARC2MCF
                         {
                             if (!strZeile.Contains(strUV[nUVIndex]) && strUV[nUVIndex] != null)
                             {
-                                nUVIndex = checked(nUVIndex + 1);
+                                nUVIndex++;
                             }
                             else
                             {
                                 bIdentified = false;
-                                nUVIndex = checked(nUVIndex + 1);
+                                nUVIndex++;
                             }
                         }
                         nUVIndex = 0;
@@ -3476,7 +3469,7 @@ namespace ARC2MCF
                                 {
                                     if (MN_AXCONF_MACHAX_NAME[nValue] != strTemp)
                                     {
-                                        nValue = checked(nValue + 1);
+                                        nValue++;
                                         continue;
                                     }
                                     break;
@@ -3485,7 +3478,7 @@ namespace ARC2MCF
                                 {
                                     if (words[1] != "")
                                     {
-                                        strTemp += 1.ToString();
+                                        strTemp += 1;
                                         strZeile = words[0] + "\"" + strTemp + "\"";
                                     }
                                     else
@@ -3526,7 +3519,7 @@ namespace ARC2MCF
                                         {
                                             nTemp = strZeile.IndexOf("= ");
                                             nPos = strZeile.LastIndexOf("\"");
-                                            strAxisName = strZeile.Substring(nTemp + 2, nPos - nTemp - 2);
+                                            _ = strZeile.Substring(nTemp + 2, nPos - nTemp - 2);
                                             strZeile = strZeile.Substring(0, nPos);
                                             Module_DEF.WriteChannel(nChannel, "N10000 $MN_AXCONF_MACHAX_NAME_TAB[" + nValue + "]=\"" + MN_AXCONF_MACHAX_NAME[nValue + 1] + "\"");
                                         }
@@ -3588,8 +3581,7 @@ namespace ARC2MCF
                                     // and an empty value is written as "X".
                                     if (strZeile.Contains("N20100 $MC_DIAMETER_AX_DEF"))
                                     {
-                                        char[] separator2 = new char[3] { ' ', '=', '"' };
-                                        words = strZeile.Split(separator2, StringSplitOptions.RemoveEmptyEntries);
+                                        words = strZeile.Split(new char[3] { ' ', '=', '"' }, StringSplitOptions.RemoveEmptyEntries);
                                         if (words.Count() == 2)
                                         {
                                             strZeile = "N20100 $MC_DIAMETER_AX_DEF=\"X\"";
@@ -3637,7 +3629,6 @@ namespace ARC2MCF
                     {
                         strZeile = strZeile.Substring(0, a);
                     }
-                    nTemp = strZeile.Trim().Length;
                 }
             }
             // OEM lines are appended to channel 1 after the archive content and before the closing
@@ -4018,7 +4009,6 @@ namespace ARC2MCF
             Module_DEF.WriteChannel(1, "DEFINE _ORI_ROUGH AS 13");
             checked
             {
-                int num9 = 0;
                 int nVersion = 0;
                 string[] strParts = OEM.NXVersionList.SelectedItem.ToString().Split(' ');
                 try
@@ -4096,7 +4086,6 @@ namespace ARC2MCF
                         nPos = 1;
                         if (nNumberOfChannels > 1)
                         {
-                            nPos = 1;
                             while (nChannelName[nPos] != 0 && nPos < 9)
                             {
                                 Module_DEF.WriteChannel(nChannelName[nPos], "DEF NCK STRING[32] $NX_TOOLCARRIER");
@@ -4121,13 +4110,11 @@ namespace ARC2MCF
                 // M17 is appended to every channel last, so anything written to a channel after
                 // this loop would come after M17.
                 nPos = 0;
-                nPos = 0;
                 while (nPos < nChannelNumber)
                 {
                     Module_DEF.WriteChannel(nChannelName[nPos], "M17");
                     nPos++;
                 }
-                j = 0;
                 j = 0;
                 // SPF files of excluded channels are removed. File.Delete does nothing when the
                 // file is not there, and WriteCHANDATA skips those channels anyway.
