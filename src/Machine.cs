@@ -4150,13 +4150,13 @@ namespace ARC2MCF
         /// </summary>
         public static void FormatString()
         {
-            int num = StrCount(strZeile, "'");
-            if (num == 1 || num == 3)
+            int nQuotesNumber = StrCount(strZeile, "'");
+            if (nQuotesNumber == 1 || nQuotesNumber == 3)
             {
                 strZeile = strZeile.Substring(0, strZeile.LastIndexOf("'"));
             }
-            num = StrCount(strZeile, "\"");
-            if (num == 1 || num == 3)
+            nQuotesNumber = StrCount(strZeile, "\"");
+            if (nQuotesNumber == 1 || nQuotesNumber == 3)
             {
                 strZeile += "\"";
             }
@@ -4169,19 +4169,19 @@ namespace ARC2MCF
         public static int StrCount(string sText, string sFind)
         {
             char c = char.Parse(sFind);
-            int num = 0;
-            int num2 = 0;
+            int count = 0;
+            int i = 0;
             checked
             {
-                while (num2 < sText.Length)
+                while (i < sText.Length)
                 {
-                    if (sText[num2] == c)
+                    if (sText[i] == c)
                     {
-                        num++;
+                        count++;
                     }
-                    num2++;
+                    i++;
                 }
-                return num;
+                return count;
             }
         }
 
@@ -4191,46 +4191,46 @@ namespace ARC2MCF
         /// </summary>
         public static void CreateARCINIFile()
         {
-            int num = 0;
+            int n = 0;
             StreamReader streamReader = new StreamReader(strARCFile, Encoding.Default);
-            string text = "";
-            bool flag = false;
+            string line = "";
+            bool bM17Found = false;
             do
             {
-                text = streamReader.ReadLine();
-                if (text == null)
+                line = streamReader.ReadLine();
+                if (line == null)
                 {
                     // 'continue' in a do-while jumps to the while test, so a null line at end of
                     // file ends the loop.
                     continue;
                 }
-                if (!text.Contains("INITIAL.INI") || !text.Contains("_N_INITIAL_INI"))
+                if (!line.Contains("INITIAL.INI") || !line.Contains("_N_INITIAL_INI"))
                 {
                     continue;
                 }
                 // If a block has no M17 line, ReadLine returns null at end of file and the next
-                // call on text throws.
+                // call on line throws.
                 while (true)
                 {
-                    text = streamReader.ReadLine();
-                    if (text.Contains(" '"))
+                    line = streamReader.ReadLine();
+                    if (line.Contains(" '"))
                     {
-                        text = text.Substring(0, checked(text.IndexOf(" '"))).Trim();
+                        line = line.Substring(0, line.IndexOf(" '")).Trim();
                     }
-                    if (text.IndexOf("M17".ToUpper()) == 0)
+                    if (line.IndexOf("M17".ToUpper()) == 0)
                     {
-                        strINITIALINI.Add(text);
-                        flag = true;
+                        strINITIALINI.Add(line);
+                        bM17Found = true;
                         break;
                     }
-                    if (text != "")
+                    if (line != "")
                     {
-                        strINITIALINI.Add(text);
+                        strINITIALINI.Add(line);
                     }
-                    num = checked(num + 1);
+                    n = checked(n + 1);
                 }
             }
-            while (text != null && !flag);
+            while (line != null && !bM17Found);
             streamReader.Close();
             streamReader.Dispose();
         }
@@ -4243,24 +4243,24 @@ namespace ARC2MCF
         /// </summary>
         public static int GetChannelOfJoint(int nJointNumber)
         {
-            int num = 0;
-            int num2 = 0;
+            int nAxisNoOfChannel = 0;
+            int nChannel = 0;
             Console.WriteLine("MN_AXCONF_MACHAX_NAME[" + nJointNumber + "] = " + MN_AXCONF_MACHAX_NAME[nJointNumber]);
-            while (num2 < nChannelNumber)
+            while (nChannel < nChannelNumber)
             {
-                while (num < 32)
+                while (nAxisNoOfChannel < 32)
                 {
-                    if (MC_AXCONF_MACHAX_USED[nChannelName[num2], num] != nJointNumber && MN_AXCONF_MACHAX_NAME[nJointNumber] != null)
+                    if (MC_AXCONF_MACHAX_USED[nChannelName[nChannel], nAxisNoOfChannel] != nJointNumber && MN_AXCONF_MACHAX_NAME[nJointNumber] != null)
                     {
-                        num++;
+                        nAxisNoOfChannel++;
                     }
                     else
                     {
-                        return nChannelName[num2];
+                        return nChannelName[nChannel];
                     }
                 }
-                num2++;
-                num = 0;
+                nChannel++;
+                nAxisNoOfChannel = 0;
             }
             return 0;
         }
@@ -4272,12 +4272,12 @@ namespace ARC2MCF
         /// </summary>
         public static int GetCheckBoxOfChannel(int nChannelOfJoint)
         {
-            int num = 0;
-            while (nChannelOfJoint != nChannelName[num])
+            int nCheckBoxnumber = 0;
+            while (nChannelOfJoint != nChannelName[nCheckBoxnumber])
             {
-                num++;
+                nCheckBoxnumber++;
             }
-            return checked(num + 1);
+            return nCheckBoxnumber + 1;
         }
 
         /// <summary>
@@ -4292,7 +4292,7 @@ namespace ARC2MCF
                 Directory.CreateDirectory(Directory.GetParent(strARCFile)?.ToString() + "\\debug");
             }
             StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\debug\\KinematicVariables.log");
-            for (int i = 1; i < 32; i = checked(i + 1))
+            for (int i = 1; i < 32; i++)
             {
                 if (MN_AXCONF_MACHAX_NAME[i] != null)
                 {
