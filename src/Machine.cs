@@ -4327,100 +4327,99 @@ namespace ARC2MCF
         /// </summary>
         public static void WriteCHANDATA()
         {
-            if (lChannel1.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(1) + 1)].Checked)
+            if (lChannel1.Count() > 0 && cbChannel[nChannelName.IndexOf(1) + 1].Checked)
             {
                 StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_1.SPF");
-                foreach (string item in lChannel1)
+                foreach (string line in lChannel1)
                 {
-                    streamWriter.WriteLine(item.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
                 streamWriter.Close();
             }
-            if (lChannel2.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(2) + 1)].Checked)
+            if (lChannel2.Count() > 0 && cbChannel[nChannelName.IndexOf(2) + 1].Checked)
             {
-                StreamWriter streamWriter2 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_2.SPF");
-                foreach (string item2 in lChannel2)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_2.SPF");
+                foreach (string line in lChannel2)
                 {
-                    streamWriter2.WriteLine(item2.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter2.Close();
+                streamWriter.Close();
             }
-            if (lChannel3.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(3) + 1)].Checked)
+            if (lChannel3.Count() > 0 && cbChannel[nChannelName.IndexOf(3) + 1].Checked)
             {
-                StreamWriter streamWriter3 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_3.SPF");
-                foreach (string item3 in lChannel3)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_3.SPF");
+                foreach (string line in lChannel3)
                 {
-                    streamWriter3.WriteLine(item3.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter3.Close();
+                streamWriter.Close();
             }
-            if (lChannel4.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(4) + 1)].Checked)
+            if (lChannel4.Count() > 0 && cbChannel[nChannelName.IndexOf(4) + 1].Checked)
             {
-                StreamWriter streamWriter4 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_4.SPF");
-                foreach (string item4 in lChannel4)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_4.SPF");
+                foreach (string line in lChannel4)
                 {
-                    streamWriter4.WriteLine(item4.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter4.Close();
+                streamWriter.Close();
             }
-            if (lChannel5.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(5) + 1)].Checked)
+            if (lChannel5.Count() > 0 && cbChannel[nChannelName.IndexOf(5) + 1].Checked)
             {
-                StreamWriter streamWriter5 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_5.SPF");
-                foreach (string item5 in lChannel5)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_5.SPF");
+                foreach (string line in lChannel5)
                 {
-                    streamWriter5.WriteLine(item5.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter5.Close();
+                streamWriter.Close();
             }
-            if (lChannel6.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(6) + 1)].Checked)
+            if (lChannel6.Count() > 0 && cbChannel[nChannelName.IndexOf(6) + 1].Checked)
             {
-                StreamWriter streamWriter6 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_6.SPF");
-                foreach (string item6 in lChannel6)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_6.SPF");
+                foreach (string line in lChannel6)
                 {
-                    streamWriter6.WriteLine(item6.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter6.Close();
+                streamWriter.Close();
             }
-            if (lChannel7.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(7) + 1)].Checked)
+            if (lChannel7.Count() > 0 && cbChannel[nChannelName.IndexOf(7) + 1].Checked)
             {
-                StreamWriter streamWriter7 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_7.SPF");
-                foreach (string item7 in lChannel7)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_7.SPF");
+                foreach (string line in lChannel7)
                 {
-                    streamWriter7.WriteLine(item7.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter7.Close();
+                streamWriter.Close();
             }
-            if (lChannel8.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(8) + 1)].Checked)
+            if (lChannel8.Count() > 0 && cbChannel[nChannelName.IndexOf(8) + 1].Checked)
             {
-                StreamWriter streamWriter8 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_8.SPF");
-                foreach (string item8 in lChannel8)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_8.SPF");
+                foreach (string line in lChannel8)
                 {
-                    streamWriter8.WriteLine(item8.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter8.Close();
+                streamWriter.Close();
             }
         }
 
         /// <summary>
-        /// Adds the chosen CCF files with their full paths to both strCCFList and listBox1. num
+        /// Adds the chosen CCF files with their full paths to both strCCFList and listBox1. nFiles
         /// counts only non-empty entries, because removed files are blanked rather than taken out.
         /// </summary>
         public void BtAddCCF_Click(object sender, EventArgs e)
         {
             checked
             {
-                int num = 0;
-                int num2 = 0;
-                int num4 = 0;
-                int num5 = 0;
+                int nFiles = 0;
+                int nBackslashPos = 0;
+                int nCCFExists = 0;
+                int nFileIndex = 0;
                 for (int i = 0; i < strCCFList.Count(); i++)
                 {
                     if (strCCFList[i] != "")
                     {
-                        num++;
+                        nFiles++;
                     }
                 }
-                num5 = 0;
                 openFileDialog1.FileName = "";
                 openFileDialog1.Title = "Open";
                 openFileDialog1.Filter = "CCF File (*.CCF)|*.CCF";
@@ -4428,37 +4427,37 @@ namespace ARC2MCF
                 if (openFileDialog1.ShowDialog() == DialogResult.OK)
                 {
                     strCCFFiles = openFileDialog1.FileNames;
-                    while (num5 < strCCFFiles.Length)
+                    while (nFileIndex < strCCFFiles.Length)
                     {
                         // All output goes beside the archive, so strTargetPath is set back to the
                         // archive's folder whenever a CCF comes from elsewhere.
-                        if (tbARC_FILE.Text != "" && Directory.GetParent(strCCFFiles[num5]).ToString() != Directory.GetParent(tbARC_FILE.Text).ToString())
+                        if (tbARC_FILE.Text != "" && Directory.GetParent(strCCFFiles[nFileIndex]).ToString() != Directory.GetParent(tbARC_FILE.Text).ToString())
                         {
                             strTargetPath = Directory.GetParent(tbARC_FILE.Text).ToString();
                         }
-                        num2 = strCCFFiles[num5].IndexOf("\\");
-                        nCCFList = checked(num5 + 1);
-                        string strCCFFilename = strCCFFiles[num5].Substring(checked(num2 + 1));
-                        bool flag = false;
-                        num4 = 0;
-                        while (num4 < num)
+                        nBackslashPos = strCCFFiles[nFileIndex].IndexOf("\\");
+                        nCCFList = nFileIndex + 1;
+                        string strCCFFilename = strCCFFiles[nFileIndex].Substring(nBackslashPos + 1);
+                        bool bExists = false;
+                        nCCFExists = 0;
+                        while (nCCFExists < nFiles)
                         {
-                            if (!listBox1.Items.Contains(strCCFFiles[num5]))
+                            if (!listBox1.Items.Contains(strCCFFiles[nFileIndex]))
                             {
-                                num4 = checked(num4 + 1);
+                                nCCFExists++;
                                 continue;
                             }
                             MessageBox.Show(strCCFFilename + " still exists in list!", "ARC2MCF", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-                            flag = true;
+                            bExists = true;
                             break;
                         }
-                        if (!flag)
+                        if (!bExists)
                         {
-                            string text = strCCFFiles[num5];
-                            strCCFList.Add(text);
-                            listBox1.Items.Add(text);
+                            string path = strCCFFiles[nFileIndex];
+                            strCCFList.Add(path);
+                            listBox1.Items.Add(path);
                         }
-                        num5++;
+                        nFileIndex++;
                     }
                 }
             }
@@ -4469,16 +4468,16 @@ namespace ARC2MCF
         /// </summary>
         public void BtRemoveCFF_Click(object sender, EventArgs e)
         {
-            int num = 0;
+            int n = 0;
             checked
             {
-                while (num < strCCFList.Count)
+                while (n < strCCFList.Count)
                 {
-                    if (listBox1.SelectedItem.ToString() == strCCFList[num])
+                    if (listBox1.SelectedItem.ToString() == strCCFList[n])
                     {
-                        strCCFList[num] = "";
+                        strCCFList[n] = "";
                     }
-                    num++;
+                    n++;
                 }
                 listBox1.Items.Remove(listBox1.SelectedItem);
             }
@@ -4498,12 +4497,12 @@ namespace ARC2MCF
 
         public static void Vorbelegung()
         {
-            int num = 0;
-            while (num < 32)
+            int n = 0;
+            while (n < 32)
             {
                 checked
                 {
-                    num++;
+                    n++;
                 }
             }
         }
