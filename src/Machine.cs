@@ -4522,8 +4522,8 @@ namespace ARC2MCF
             StreamWriter streamWriter = new StreamWriter(Directory.GetParent(strSelectedFile)?.ToString() + "\\debug\\CheckInternalVariables.log");
             checked
             {
-                int num = 1;
-                int num2 = 1;
+                int nChannel = 1;
+                int n = 1;
                 streamWriter.WriteLine("nCYCLE_TIME = " + nCYCLE_TIME);
                 streamWriter.WriteLine("nIPO_TIME_RATIO = " + nIPO_TIME_RATIO);
                 streamWriter.WriteLine("nIPO_CYCLE_TIME = " + nIPO_CYCLE_TIME);
@@ -4532,66 +4532,65 @@ namespace ARC2MCF
                 streamWriter.WriteLine(" ");
                 streamWriter.WriteLine("-------------------------------------------------------------------- ");
                 streamWriter.WriteLine(" ");
-                while (num2 < 9)
+                while (n < 9)
                 {
-                    streamWriter.WriteLine("nMainspindle[" + num2 + "] = " + nMainspindle[num2]);
-                    num2++;
+                    streamWriter.WriteLine("nMainspindle[" + n + "] = " + nMainspindle[n]);
+                    n++;
                 }
                 streamWriter.WriteLine(" ");
                 streamWriter.WriteLine("-------------------------------------------------------------------- ");
                 streamWriter.WriteLine(" ");
-                num2 = 1;
-                while (num2 < 32)
+                n = 1;
+                while (n < 32)
                 {
-                    if (MN_AXCONF_MACHAX_NAME[num2] != null)
+                    if (MN_AXCONF_MACHAX_NAME[n] != null)
                     {
-                        streamWriter.WriteLine("MN_AXCONF_MACHAX_NAME[" + num2 + "] = " + MN_AXCONF_MACHAX_NAME[num2]);
-                        if (strJointType[num2] != null)
+                        streamWriter.WriteLine("MN_AXCONF_MACHAX_NAME[" + n + "] = " + MN_AXCONF_MACHAX_NAME[n]);
+                        if (strJointType[n] != null)
                         {
-                            streamWriter.WriteLine("strJointType[" + num2 + "] = " + strJointType[num2]);
+                            streamWriter.WriteLine("strJointType[" + n + "] = " + strJointType[n]);
                         }
-                        streamWriter.WriteLine("nAxisIsModulo[" + num2 + "] = " + nAxisIsModulo[num2]);
-                        streamWriter.WriteLine("nMasterChan[" + num2 + "] = " + nMasterChan[num2]);
-                        streamWriter.WriteLine("nAxisIsSpindle[" + num2 + "] = " + nAxisIsSpindle[num2]);
-                        streamWriter.WriteLine("nAxisLimitMinus[" + num2 + "] = " + nAxisLimitMinus[num2]);
-                        streamWriter.WriteLine("nAxisLimitPlus[" + num2 + "] = " + nAxisLimitPlus[num2]);
-                        streamWriter.WriteLine("nAxisLimitMinus2[" + num2 + "] = " + nAxisLimitMinus2[num2]);
-                        streamWriter.WriteLine("nAxisLimitPlus2[" + num2 + "] = " + nAxisLimitPlus2[num2]);
-                        streamWriter.WriteLine("nMaxAccel[" + num2 + "] = " + nMaxAccel[num2]);
-                        streamWriter.WriteLine("nKV[" + num2 + "] = " + nKV[num2]);
-                        streamWriter.WriteLine("nLimitFine[" + num2 + "] = " + nLimitFine[num2]);
-                        streamWriter.WriteLine("nLimitCoarse[" + num2 + "] = " + nLimitCoarse[num2]);
-                        streamWriter.WriteLine("nJerk[" + num2 + "] = " + nJerk[num2]);
-                        streamWriter.WriteLine("nJump[" + num2 + "] = " + nJump[num2]);
+                        streamWriter.WriteLine("nAxisIsModulo[" + n + "] = " + nAxisIsModulo[n]);
+                        streamWriter.WriteLine("nMasterChan[" + n + "] = " + nMasterChan[n]);
+                        streamWriter.WriteLine("nAxisIsSpindle[" + n + "] = " + nAxisIsSpindle[n]);
+                        streamWriter.WriteLine("nAxisLimitMinus[" + n + "] = " + nAxisLimitMinus[n]);
+                        streamWriter.WriteLine("nAxisLimitPlus[" + n + "] = " + nAxisLimitPlus[n]);
+                        streamWriter.WriteLine("nAxisLimitMinus2[" + n + "] = " + nAxisLimitMinus2[n]);
+                        streamWriter.WriteLine("nAxisLimitPlus2[" + n + "] = " + nAxisLimitPlus2[n]);
+                        streamWriter.WriteLine("nMaxAccel[" + n + "] = " + nMaxAccel[n]);
+                        streamWriter.WriteLine("nKV[" + n + "] = " + nKV[n]);
+                        streamWriter.WriteLine("nLimitFine[" + n + "] = " + nLimitFine[n]);
+                        streamWriter.WriteLine("nLimitCoarse[" + n + "] = " + nLimitCoarse[n]);
+                        streamWriter.WriteLine("nJerk[" + n + "] = " + nJerk[n]);
+                        streamWriter.WriteLine("nJump[" + n + "] = " + nJump[n]);
                         streamWriter.WriteLine("-------------------------------------------------------------------- ");
                     }
-                    num2++;
+                    n++;
                 }
                 streamWriter.WriteLine(" ");
                 streamWriter.WriteLine("-------------------------------------------------------------------- ");
                 streamWriter.WriteLine(" ");
-                num = 1;
-                num2 = 0;
-                while ((double)num < unchecked((double)nChannelNumber + 1.0))
+                n = 0;
+                while (nChannel < nChannelNumber + 1)
                 {
-                    while (num2 < 32)
+                    while (n < 32)
                     {
-                        streamWriter.WriteLine("MC_AXCONF_MACHAX_USED[" + num + ", " + num2 + "] = " + MC_AXCONF_MACHAX_USED[num, num2]);
-                        num2++;
+                        streamWriter.WriteLine("MC_AXCONF_MACHAX_USED[" + nChannel + ", " + n + "] = " + MC_AXCONF_MACHAX_USED[nChannel, n]);
+                        n++;
                     }
                     streamWriter.WriteLine(" ");
                     streamWriter.WriteLine("-------------------------------------------------------------------- ");
                     streamWriter.WriteLine(" ");
-                    num2 = 0;
-                    while (num2 < 32)
+                    n = 0;
+                    while (n < 32)
                     {
-                        streamWriter.WriteLine("MCS_AXIS_USAGE[" + num + ", " + num2 + "] = " + MCS_AXIS_USAGE[num, num2]);
-                        num2++;
+                        streamWriter.WriteLine("MCS_AXIS_USAGE[" + nChannel + ", " + n + "] = " + MCS_AXIS_USAGE[nChannel, n]);
+                        n++;
                     }
                     streamWriter.WriteLine("-------------------------------------------------------------------- ");
                     streamWriter.WriteLine(" ");
-                    num2 = 0;
-                    num++;
+                    n = 0;
+                    nChannel++;
                 }
                 streamWriter.Close();
                 machine.Dispose();
@@ -4627,14 +4626,14 @@ namespace ARC2MCF
         /// </summary>
         public int GetChannelIndex(int nChanno)
         {
-            int num = 0;
-            while (num < nChannelNumber)
+            int nChannel = 0;
+            while (nChannel < nChannelNumber)
             {
-                if (nChannelName[num] == nChanno)
+                if (nChannelName[nChannel] == nChanno)
                 {
-                    return checked(num + 1);
+                    return nChannel + 1;
                 }
-                num = checked(num + 1);
+                nChannel++;
             }
             return 0;
         }
@@ -4660,14 +4659,14 @@ namespace ARC2MCF
         /// </summary>
         public static int GetChannelNameFromIndex(int nIndex)
         {
-            int num = 0;
-            while (num < 9)
+            int nChannel = 0;
+            while (nChannel < 9)
             {
-                if (strChannelName[checked(nIndex - 1)] == checked(num).ToString())
+                if (strChannelName[checked(nIndex - 1)] == nChannel.ToString())
                 {
-                    return num;
+                    return nChannel;
                 }
-                num = checked(num + 1);
+                nChannel++;
             }
             return 0;
         }
@@ -4680,12 +4679,12 @@ namespace ARC2MCF
         /// </summary>
         public void EncodeXML()
         {
-            string text2;
-            string text = strMachineName + ".xml";
-            text2 = Environment.GetEnvironmentVariable("TMP");
-            if (System.IO.File.Exists(text2 + "\\" + strMachineName + ".MCF"))
+            string strTEMP;
+            string strXMLFile = strMachineName + ".xml";
+            strTEMP = Environment.GetEnvironmentVariable("TMP");
+            if (System.IO.File.Exists(strTEMP + "\\" + strMachineName + ".MCF"))
             {
-                System.IO.File.Delete(text2 + "\\" + strMachineName + ".MCF");
+                System.IO.File.Delete(strTEMP + "\\" + strMachineName + ".MCF");
             }
             strXMLCryptFile_NX = Application.StartupPath + "\\CFEncrypt_NX.exe";
             strXMLCryptFile_TX = Application.StartupPath + "\\CFEncrypt_TX.exe";
@@ -4698,7 +4697,7 @@ namespace ARC2MCF
                 {
                     Console.WriteLine("Encrypt_NX");
                     process.StartInfo.FileName = strXMLCryptFile_NX;
-                    process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + "\\" + text + "\"";
+                    process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + "\\" + strXMLFile + "\"";
                     process.StartInfo.WindowStyle = ProcessWindowStyle.Minimized;
                     process.Start();
                     process.WaitForExit();
@@ -4713,7 +4712,7 @@ namespace ARC2MCF
                 {
                     Console.WriteLine("Encrypt_TX");
                     process.StartInfo.FileName = strXMLCryptFile_TX;
-                    process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + "\\" + text + "\"";
+                    process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + "\\" + strXMLFile + "\"";
                     process.StartInfo.WindowStyle = ProcessWindowStyle.Minimized;
                     process.Start();
                     process.WaitForExit();
@@ -4744,15 +4743,15 @@ namespace ARC2MCF
         /// </summary>
         public void TidyUp()
         {
-            string text = strMachineName + ".xml";
+            string strXMLFile = strMachineName + ".xml";
             _ = Directory.GetParent(strARCFile).ToString();
-            if (System.IO.File.Exists(strTempFolder + "\\" + text))
+            if (System.IO.File.Exists(strTempFolder + "\\" + strXMLFile))
             {
-                System.IO.File.Delete(strTempFolder + "\\" + text);
+                System.IO.File.Delete(strTempFolder + "\\" + strXMLFile);
             }
-            if (System.IO.File.Exists(strTempFolder + "\\" + text))
+            if (System.IO.File.Exists(strTempFolder + "\\" + strXMLFile))
             {
-                System.IO.File.Delete(strTempFolder + "\\" + text);
+                System.IO.File.Delete(strTempFolder + "\\" + strXMLFile);
             }
             if (System.IO.File.Exists(strTempFolder + "\\" + strMachineName + ".MCF"))
             {
@@ -4772,15 +4771,15 @@ namespace ARC2MCF
         /// </summary>
         public static void btn_Click(object sender, EventArgs e)
         {
-            string[] array = sender.ToString().Split(':');
-            int num = Convert.ToInt32(array[1].Trim().Substring(2));
-            if (strJointType[num] == "1" && strJointTypeIsModulo[num] == "1" && nAxisIsSpindle[num] == 0)
+            string[] MyControlName = sender.ToString().Split(':');
+            int axControl = Convert.ToInt32(MyControlName[1].Trim().Substring(2));
+            if (strJointType[axControl] == "1" && strJointTypeIsModulo[axControl] == "1" && nAxisIsSpindle[axControl] == 0)
             {
-                AxisInformation_Modulo.AxisProperties(num);
+                AxisInformation_Modulo.AxisProperties(axControl);
             }
             else
             {
-                AxisInformation.AxisProperties(num);
+                AxisInformation.AxisProperties(axControl);
             }
         }
 
@@ -4791,20 +4790,20 @@ namespace ARC2MCF
         /// </summary>
         public void CopySourceFiles()
         {
-            string value = Directory.GetParent(tbARC_FILE.Text).ToString();
+            string strTargetPath = Directory.GetParent(tbARC_FILE.Text).ToString();
             if (Directory.Exists(strAppPath + "\\source"))
             {
                 if (strNCKVersion.Contains("02.06.57"))
                 {
-                    System.IO.File.Copy(strAppPath + "\\source\\general\\SinumerikSL_Cycles_26.cyc", value + "\\subprog\\SinumerikSL_Cycles.cyc", overwrite: true);
+                    System.IO.File.Copy(strAppPath + "\\source\\general\\SinumerikSL_Cycles_26.cyc", strTargetPath + "\\subprog\\SinumerikSL_Cycles.cyc", overwrite: true);
                 }
                 if (strNCKVersion.Contains("04.04.23"))
                 {
-                    System.IO.File.Copy(strAppPath + "\\source\\general\\SinumerikSL_Cycles_44.cyc", value + "\\subprog\\SinumerikSL_Cycles.cyc", overwrite: true);
+                    System.IO.File.Copy(strAppPath + "\\source\\general\\SinumerikSL_Cycles_44.cyc", strTargetPath + "\\subprog\\SinumerikSL_Cycles.cyc", overwrite: true);
                 }
                 if (strNCKVersion.Contains("04.07.62"))
                 {
-                    System.IO.File.Copy(strAppPath + "\\source\\general\\SinumerikSL_Cycles_47_SP2_HF1.cyc", value + "\\subprog\\SinumerikSL_Cycles_47_SP2_HF1.cyc", overwrite: true);
+                    System.IO.File.Copy(strAppPath + "\\source\\general\\SinumerikSL_Cycles_47_SP2_HF1.cyc", strTargetPath + "\\subprog\\SinumerikSL_Cycles_47_SP2_HF1.cyc", overwrite: true);
                 }
                 if (strOEMName == "BRARIVEL")
                 {
@@ -4812,44 +4811,44 @@ namespace ARC2MCF
                     {
                         if (BRARIVEL.rbRL_POS_M.Checked)
                         {
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_POS_M.SPF", value + "\\subprog\\RL_POS_M.SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_INIT.SPF", value + "\\subprog\\RL_INIT.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_POS_M.SPF", strTargetPath + "\\subprog\\RL_POS_M.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_INIT.SPF", strTargetPath + "\\subprog\\RL_INIT.SPF", overwrite: true);
                         }
                         else
                         {
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\LUETFAHR.SPF", value + "\\subprog\\LUETFAHR.SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\REITFAHR.SPF", value + "\\subprog\\REITFAHR.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\LUETFAHR.SPF", strTargetPath + "\\subprog\\LUETFAHR.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\REITFAHR.SPF", strTargetPath + "\\subprog\\REITFAHR.SPF", overwrite: true);
                         }
-                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_POS_M.SPF", value + "\\subprog\\RL_POS_M.SPF", overwrite: true);
-                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_INIT.SPF", value + "\\subprog\\RL_INIT.SPF", overwrite: true);
+                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_POS_M.SPF", strTargetPath + "\\subprog\\RL_POS_M.SPF", overwrite: true);
+                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_INIT.SPF", strTargetPath + "\\subprog\\RL_INIT.SPF", overwrite: true);
                     }
                     if (BRARIVEL.rbCTX_NTX.Checked)
                     {
                         if (BRARIVEL.cbAddMag.Checked)
                         {
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\TC_AddMag.SPF", value + "\\subprog\\" + strBRARIVEL_CTX_TC_Name + ".SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_GIVE_TOOL_MAG1.SPF", value + "\\subprog\\CSE_GIVE_TOOL_MAG1.SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_TAKE_TOOL_MAG1.SPF", value + "\\subprog\\CSE_TAKE_TOOL_MAG1.SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_GIVE_TOOL_MAG6.SPF", value + "\\subprog\\CSE_GIVE_TOOL_MAG6.SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_TAKE_TOOL_MAG6.SPF", value + "\\subprog\\CSE_TAKE_TOOL_MAG6.SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_MOUNT_TOOL.SPF", value + "\\subprog\\CSE_MOUNT_TOOL.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\TC_AddMag.SPF", strTargetPath + "\\subprog\\" + strBRARIVEL_CTX_TC_Name + ".SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_GIVE_TOOL_MAG1.SPF", strTargetPath + "\\subprog\\CSE_GIVE_TOOL_MAG1.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_TAKE_TOOL_MAG1.SPF", strTargetPath + "\\subprog\\CSE_TAKE_TOOL_MAG1.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_GIVE_TOOL_MAG6.SPF", strTargetPath + "\\subprog\\CSE_GIVE_TOOL_MAG6.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_TAKE_TOOL_MAG6.SPF", strTargetPath + "\\subprog\\CSE_TAKE_TOOL_MAG6.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_MOUNT_TOOL.SPF", strTargetPath + "\\subprog\\CSE_MOUNT_TOOL.SPF", overwrite: true);
                         }
                         else if (strBRARIVEL_CTX_TC_Name != "")
                         {
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\TC.SPF", value + "\\subprog\\" + strBRARIVEL_CTX_TC_Name + ".SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\TC.SPF", strTargetPath + "\\subprog\\" + strBRARIVEL_CTX_TC_Name + ".SPF", overwrite: true);
                         }
-                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\TC_BC_POS.SPF", value + "\\subprog\\TC_BC_POS.SPF", overwrite: true);
-                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\ActivateCurrentTool.PRG", value + "\\subprog\\ActivateCurrentTool.PRG", overwrite: true);
+                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\TC_BC_POS.SPF", strTargetPath + "\\subprog\\TC_BC_POS.SPF", overwrite: true);
+                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\ActivateCurrentTool.PRG", strTargetPath + "\\subprog\\ActivateCurrentTool.PRG", overwrite: true);
                     }
                     if (BRARIVEL.rbMonoblockTTxC.Checked || BRARIVEL.rbDuoblockHTxC.Checked || BRARIVEL.rbDuoblockTTxC.Checked)
                     {
                         if (BRARIVEL.cbLaser.Checked)
                         {
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\DM_WWMAG_LASER.SPF", value + "\\subprog\\DM_WWMAG.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\DM_WWMAG_LASER.SPF", strTargetPath + "\\subprog\\DM_WWMAG.SPF", overwrite: true);
                         }
                         else
                         {
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\DM_WWMAG_DEFAULT.SPF", value + "\\subprog\\DM_WWMAG.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\DM_WWMAG_DEFAULT.SPF", strTargetPath + "\\subprog\\DM_WWMAG.SPF", overwrite: true);
                         }
                     }
                 }
@@ -4876,7 +4875,7 @@ namespace ARC2MCF
         /// </summary>
         public void InitializeComponent()
         {
-            System.ComponentModel.ComponentResourceManager componentResourceManager = new System.ComponentModel.ComponentResourceManager(typeof(ARC2MCF.Machine));
+            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(ARC2MCF.Machine));
             gbMachineName = new System.Windows.Forms.GroupBox();
             tbMachineName = new TextBox();
             groupBox2 = new System.Windows.Forms.GroupBox();
@@ -5247,7 +5246,7 @@ namespace ARC2MCF
             Controls.Add(gbGeneralInformation);
             Controls.Add(groupBox2);
             Controls.Add(gbMachineName);
-            Icon = (System.Drawing.Icon)componentResourceManager.GetObject("$this.Icon");
+            Icon = (System.Drawing.Icon)resources.GetObject("$this.Icon");
             MaximizeBox = false;
             MaximumSize = new System.Drawing.Size(1272, 981);
             MinimizeBox = false;
