@@ -4119,13 +4119,13 @@ namespace ARC2MCF
         /// </summary>
         public static void FormatString()
         {
-            int num = StrCount(strZeile, "'");
-            if (num == 1 || num == 3)
+            int nQuotesNumber = StrCount(strZeile, "'");
+            if (nQuotesNumber == 1 || nQuotesNumber == 3)
             {
                 strZeile = strZeile.Substring(0, strZeile.LastIndexOf("'"));
             }
-            num = StrCount(strZeile, "\"");
-            if (num == 1 || num == 3)
+            nQuotesNumber = StrCount(strZeile, "\"");
+            if (nQuotesNumber == 1 || nQuotesNumber == 3)
             {
                 strZeile += "\"";
             }
@@ -4138,19 +4138,19 @@ namespace ARC2MCF
         public static int StrCount(string sText, string sFind)
         {
             char c = char.Parse(sFind);
-            int num = 0;
-            int num2 = 0;
+            int count = 0;
+            int i = 0;
             checked
             {
-                while (num2 < sText.Length)
+                while (i < sText.Length)
                 {
-                    if (sText[num2] == c)
+                    if (sText[i] == c)
                     {
-                        num++;
+                        count++;
                     }
-                    num2++;
+                    i++;
                 }
-                return num;
+                return count;
             }
         }
 
@@ -4160,46 +4160,46 @@ namespace ARC2MCF
         /// </summary>
         public static void CreateARCINIFile()
         {
-            int num = 0;
+            int n = 0;
             StreamReader streamReader = new StreamReader(strARCFile, Encoding.Default);
-            string text = "";
-            bool flag = false;
+            string line = "";
+            bool bM17Found = false;
             do
             {
-                text = streamReader.ReadLine();
-                if (text == null)
+                line = streamReader.ReadLine();
+                if (line == null)
                 {
                     // 'continue' in a do-while jumps to the while test, so a null line at end of
                     // file ends the loop.
                     continue;
                 }
-                if (!text.Contains("INITIAL.INI") || !text.Contains("_N_INITIAL_INI"))
+                if (!line.Contains("INITIAL.INI") || !line.Contains("_N_INITIAL_INI"))
                 {
                     continue;
                 }
                 // If a block has no M17 line, ReadLine returns null at end of file and the next
-                // call on text throws.
+                // call on line throws.
                 while (true)
                 {
-                    text = streamReader.ReadLine();
-                    if (text.Contains(" '"))
+                    line = streamReader.ReadLine();
+                    if (line.Contains(" '"))
                     {
-                        text = text.Substring(0, checked(text.IndexOf(" '"))).Trim();
+                        line = line.Substring(0, line.IndexOf(" '")).Trim();
                     }
-                    if (text.IndexOf("M17".ToUpper()) == 0)
+                    if (line.IndexOf("M17".ToUpper()) == 0)
                     {
-                        strINITIALINI.Add(text);
-                        flag = true;
+                        strINITIALINI.Add(line);
+                        bM17Found = true;
                         break;
                     }
-                    if (text != "")
+                    if (line != "")
                     {
-                        strINITIALINI.Add(text);
+                        strINITIALINI.Add(line);
                     }
-                    num = checked(num + 1);
+                    n = checked(n + 1);
                 }
             }
-            while (text != null && !flag);
+            while (line != null && !bM17Found);
             streamReader.Close();
             streamReader.Dispose();
         }
@@ -4212,24 +4212,24 @@ namespace ARC2MCF
         /// </summary>
         public static int GetChannelOfJoint(int nJointNumber)
         {
-            int num = 0;
-            int num2 = 0;
+            int nAxisNoOfChannel = 0;
+            int nChannel = 0;
             Console.WriteLine("MN_AXCONF_MACHAX_NAME[" + nJointNumber + "] = " + MN_AXCONF_MACHAX_NAME[nJointNumber]);
-            while (num2 < nChannelNumber)
+            while (nChannel < nChannelNumber)
             {
-                while (num < 32)
+                while (nAxisNoOfChannel < 32)
                 {
-                    if (MC_AXCONF_MACHAX_USED[nChannelName[num2], num] != nJointNumber && MN_AXCONF_MACHAX_NAME[nJointNumber] != null)
+                    if (MC_AXCONF_MACHAX_USED[nChannelName[nChannel], nAxisNoOfChannel] != nJointNumber && MN_AXCONF_MACHAX_NAME[nJointNumber] != null)
                     {
-                        num++;
+                        nAxisNoOfChannel++;
                     }
                     else
                     {
-                        return nChannelName[num2];
+                        return nChannelName[nChannel];
                     }
                 }
-                num2++;
-                num = 0;
+                nChannel++;
+                nAxisNoOfChannel = 0;
             }
             return 0;
         }
@@ -4241,12 +4241,12 @@ namespace ARC2MCF
         /// </summary>
         public static int GetCheckBoxOfChannel(int nChannelOfJoint)
         {
-            int num = 0;
-            while (nChannelOfJoint != nChannelName[num])
+            int nCheckBoxnumber = 0;
+            while (nChannelOfJoint != nChannelName[nCheckBoxnumber])
             {
-                num++;
+                nCheckBoxnumber++;
             }
-            return checked(num + 1);
+            return nCheckBoxnumber + 1;
         }
 
         /// <summary>
@@ -4261,7 +4261,7 @@ namespace ARC2MCF
                 Directory.CreateDirectory(Directory.GetParent(strARCFile)?.ToString() + "\\debug");
             }
             StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\debug\\KinematicVariables.log");
-            for (int i = 1; i < 32; i = checked(i + 1))
+            for (int i = 1; i < 32; i++)
             {
                 if (MN_AXCONF_MACHAX_NAME[i] != null)
                 {
@@ -4296,100 +4296,99 @@ namespace ARC2MCF
         /// </summary>
         public static void WriteCHANDATA()
         {
-            if (lChannel1.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(1) + 1)].Checked)
+            if (lChannel1.Count() > 0 && cbChannel[nChannelName.IndexOf(1) + 1].Checked)
             {
                 StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_1.SPF");
-                foreach (string item in lChannel1)
+                foreach (string line in lChannel1)
                 {
-                    streamWriter.WriteLine(item.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
                 streamWriter.Close();
             }
-            if (lChannel2.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(2) + 1)].Checked)
+            if (lChannel2.Count() > 0 && cbChannel[nChannelName.IndexOf(2) + 1].Checked)
             {
-                StreamWriter streamWriter2 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_2.SPF");
-                foreach (string item2 in lChannel2)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_2.SPF");
+                foreach (string line in lChannel2)
                 {
-                    streamWriter2.WriteLine(item2.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter2.Close();
+                streamWriter.Close();
             }
-            if (lChannel3.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(3) + 1)].Checked)
+            if (lChannel3.Count() > 0 && cbChannel[nChannelName.IndexOf(3) + 1].Checked)
             {
-                StreamWriter streamWriter3 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_3.SPF");
-                foreach (string item3 in lChannel3)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_3.SPF");
+                foreach (string line in lChannel3)
                 {
-                    streamWriter3.WriteLine(item3.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter3.Close();
+                streamWriter.Close();
             }
-            if (lChannel4.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(4) + 1)].Checked)
+            if (lChannel4.Count() > 0 && cbChannel[nChannelName.IndexOf(4) + 1].Checked)
             {
-                StreamWriter streamWriter4 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_4.SPF");
-                foreach (string item4 in lChannel4)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_4.SPF");
+                foreach (string line in lChannel4)
                 {
-                    streamWriter4.WriteLine(item4.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter4.Close();
+                streamWriter.Close();
             }
-            if (lChannel5.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(5) + 1)].Checked)
+            if (lChannel5.Count() > 0 && cbChannel[nChannelName.IndexOf(5) + 1].Checked)
             {
-                StreamWriter streamWriter5 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_5.SPF");
-                foreach (string item5 in lChannel5)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_5.SPF");
+                foreach (string line in lChannel5)
                 {
-                    streamWriter5.WriteLine(item5.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter5.Close();
+                streamWriter.Close();
             }
-            if (lChannel6.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(6) + 1)].Checked)
+            if (lChannel6.Count() > 0 && cbChannel[nChannelName.IndexOf(6) + 1].Checked)
             {
-                StreamWriter streamWriter6 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_6.SPF");
-                foreach (string item6 in lChannel6)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_6.SPF");
+                foreach (string line in lChannel6)
                 {
-                    streamWriter6.WriteLine(item6.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter6.Close();
+                streamWriter.Close();
             }
-            if (lChannel7.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(7) + 1)].Checked)
+            if (lChannel7.Count() > 0 && cbChannel[nChannelName.IndexOf(7) + 1].Checked)
             {
-                StreamWriter streamWriter7 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_7.SPF");
-                foreach (string item7 in lChannel7)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_7.SPF");
+                foreach (string line in lChannel7)
                 {
-                    streamWriter7.WriteLine(item7.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter7.Close();
+                streamWriter.Close();
             }
-            if (lChannel8.Count() > 0 && cbChannel[checked(nChannelName.IndexOf(8) + 1)].Checked)
+            if (lChannel8.Count() > 0 && cbChannel[nChannelName.IndexOf(8) + 1].Checked)
             {
-                StreamWriter streamWriter8 = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_8.SPF");
-                foreach (string item8 in lChannel8)
+                StreamWriter streamWriter = new StreamWriter(strTargetPath + "\\subprog\\CHANDATA_8.SPF");
+                foreach (string line in lChannel8)
                 {
-                    streamWriter8.WriteLine(item8.ToString());
+                    streamWriter.WriteLine(line.ToString());
                 }
-                streamWriter8.Close();
+                streamWriter.Close();
             }
         }
 
         /// <summary>
-        /// Adds the chosen CCF files with their full paths to both strCCFList and listBox1. num
+        /// Adds the chosen CCF files with their full paths to both strCCFList and listBox1. nFiles
         /// counts only non-empty entries, because removed files are blanked rather than taken out.
         /// </summary>
         public void BtAddCCF_Click(object sender, EventArgs e)
         {
             checked
             {
-                int num = 0;
-                int num2 = 0;
-                int num4 = 0;
-                int num5 = 0;
+                int nFiles = 0;
+                int nBackslashPos = 0;
+                int nCCFExists = 0;
+                int nFileIndex = 0;
                 for (int i = 0; i < strCCFList.Count(); i++)
                 {
                     if (strCCFList[i] != "")
                     {
-                        num++;
+                        nFiles++;
                     }
                 }
-                num5 = 0;
                 openFileDialog1.FileName = "";
                 openFileDialog1.Title = "Open";
                 openFileDialog1.Filter = "CCF File (*.CCF)|*.CCF";
@@ -4397,37 +4396,37 @@ namespace ARC2MCF
                 if (openFileDialog1.ShowDialog() == DialogResult.OK)
                 {
                     strCCFFiles = openFileDialog1.FileNames;
-                    while (num5 < strCCFFiles.Length)
+                    while (nFileIndex < strCCFFiles.Length)
                     {
                         // All output goes beside the archive, so strTargetPath is set back to the
                         // archive's folder whenever a CCF comes from elsewhere.
-                        if (tbARC_FILE.Text != "" && Directory.GetParent(strCCFFiles[num5]).ToString() != Directory.GetParent(tbARC_FILE.Text).ToString())
+                        if (tbARC_FILE.Text != "" && Directory.GetParent(strCCFFiles[nFileIndex]).ToString() != Directory.GetParent(tbARC_FILE.Text).ToString())
                         {
                             strTargetPath = Directory.GetParent(tbARC_FILE.Text).ToString();
                         }
-                        num2 = strCCFFiles[num5].IndexOf("\\");
-                        nCCFList = checked(num5 + 1);
-                        string strCCFFilename = strCCFFiles[num5].Substring(checked(num2 + 1));
-                        bool flag = false;
-                        num4 = 0;
-                        while (num4 < num)
+                        nBackslashPos = strCCFFiles[nFileIndex].IndexOf("\\");
+                        nCCFList = nFileIndex + 1;
+                        string strCCFFilename = strCCFFiles[nFileIndex].Substring(nBackslashPos + 1);
+                        bool bExists = false;
+                        nCCFExists = 0;
+                        while (nCCFExists < nFiles)
                         {
-                            if (!listBox1.Items.Contains(strCCFFiles[num5]))
+                            if (!listBox1.Items.Contains(strCCFFiles[nFileIndex]))
                             {
-                                num4 = checked(num4 + 1);
+                                nCCFExists++;
                                 continue;
                             }
                             MessageBox.Show(strCCFFilename + " still exists in list!", "ARC2MCF", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-                            flag = true;
+                            bExists = true;
                             break;
                         }
-                        if (!flag)
+                        if (!bExists)
                         {
-                            string text = strCCFFiles[num5];
-                            strCCFList.Add(text);
-                            listBox1.Items.Add(text);
+                            string path = strCCFFiles[nFileIndex];
+                            strCCFList.Add(path);
+                            listBox1.Items.Add(path);
                         }
-                        num5++;
+                        nFileIndex++;
                     }
                 }
             }
@@ -4438,16 +4437,16 @@ namespace ARC2MCF
         /// </summary>
         public void BtRemoveCFF_Click(object sender, EventArgs e)
         {
-            int num = 0;
+            int n = 0;
             checked
             {
-                while (num < strCCFList.Count)
+                while (n < strCCFList.Count)
                 {
-                    if (listBox1.SelectedItem.ToString() == strCCFList[num])
+                    if (listBox1.SelectedItem.ToString() == strCCFList[n])
                     {
-                        strCCFList[num] = "";
+                        strCCFList[n] = "";
                     }
-                    num++;
+                    n++;
                 }
                 listBox1.Items.Remove(listBox1.SelectedItem);
             }
@@ -4467,12 +4466,12 @@ namespace ARC2MCF
 
         public static void Vorbelegung()
         {
-            int num = 0;
-            while (num < 32)
+            int n = 0;
+            while (n < 32)
             {
                 checked
                 {
-                    num++;
+                    n++;
                 }
             }
         }
@@ -4492,8 +4491,8 @@ namespace ARC2MCF
             StreamWriter streamWriter = new StreamWriter(Directory.GetParent(strSelectedFile)?.ToString() + "\\debug\\CheckInternalVariables.log");
             checked
             {
-                int num = 1;
-                int num2 = 1;
+                int nChannel = 1;
+                int n = 1;
                 streamWriter.WriteLine("nCYCLE_TIME = " + nCYCLE_TIME);
                 streamWriter.WriteLine("nIPO_TIME_RATIO = " + nIPO_TIME_RATIO);
                 streamWriter.WriteLine("nIPO_CYCLE_TIME = " + nIPO_CYCLE_TIME);
@@ -4502,66 +4501,65 @@ namespace ARC2MCF
                 streamWriter.WriteLine(" ");
                 streamWriter.WriteLine("-------------------------------------------------------------------- ");
                 streamWriter.WriteLine(" ");
-                while (num2 < 9)
+                while (n < 9)
                 {
-                    streamWriter.WriteLine("nMainspindle[" + num2 + "] = " + nMainspindle[num2]);
-                    num2++;
+                    streamWriter.WriteLine("nMainspindle[" + n + "] = " + nMainspindle[n]);
+                    n++;
                 }
                 streamWriter.WriteLine(" ");
                 streamWriter.WriteLine("-------------------------------------------------------------------- ");
                 streamWriter.WriteLine(" ");
-                num2 = 1;
-                while (num2 < 32)
+                n = 1;
+                while (n < 32)
                 {
-                    if (MN_AXCONF_MACHAX_NAME[num2] != null)
+                    if (MN_AXCONF_MACHAX_NAME[n] != null)
                     {
-                        streamWriter.WriteLine("MN_AXCONF_MACHAX_NAME[" + num2 + "] = " + MN_AXCONF_MACHAX_NAME[num2]);
-                        if (strJointType[num2] != null)
+                        streamWriter.WriteLine("MN_AXCONF_MACHAX_NAME[" + n + "] = " + MN_AXCONF_MACHAX_NAME[n]);
+                        if (strJointType[n] != null)
                         {
-                            streamWriter.WriteLine("strJointType[" + num2 + "] = " + strJointType[num2]);
+                            streamWriter.WriteLine("strJointType[" + n + "] = " + strJointType[n]);
                         }
-                        streamWriter.WriteLine("nAxisIsModulo[" + num2 + "] = " + nAxisIsModulo[num2]);
-                        streamWriter.WriteLine("nMasterChan[" + num2 + "] = " + nMasterChan[num2]);
-                        streamWriter.WriteLine("nAxisIsSpindle[" + num2 + "] = " + nAxisIsSpindle[num2]);
-                        streamWriter.WriteLine("nAxisLimitMinus[" + num2 + "] = " + nAxisLimitMinus[num2]);
-                        streamWriter.WriteLine("nAxisLimitPlus[" + num2 + "] = " + nAxisLimitPlus[num2]);
-                        streamWriter.WriteLine("nAxisLimitMinus2[" + num2 + "] = " + nAxisLimitMinus2[num2]);
-                        streamWriter.WriteLine("nAxisLimitPlus2[" + num2 + "] = " + nAxisLimitPlus2[num2]);
-                        streamWriter.WriteLine("nMaxAccel[" + num2 + "] = " + nMaxAccel[num2]);
-                        streamWriter.WriteLine("nKV[" + num2 + "] = " + nKV[num2]);
-                        streamWriter.WriteLine("nLimitFine[" + num2 + "] = " + nLimitFine[num2]);
-                        streamWriter.WriteLine("nLimitCoarse[" + num2 + "] = " + nLimitCoarse[num2]);
-                        streamWriter.WriteLine("nJerk[" + num2 + "] = " + nJerk[num2]);
-                        streamWriter.WriteLine("nJump[" + num2 + "] = " + nJump[num2]);
+                        streamWriter.WriteLine("nAxisIsModulo[" + n + "] = " + nAxisIsModulo[n]);
+                        streamWriter.WriteLine("nMasterChan[" + n + "] = " + nMasterChan[n]);
+                        streamWriter.WriteLine("nAxisIsSpindle[" + n + "] = " + nAxisIsSpindle[n]);
+                        streamWriter.WriteLine("nAxisLimitMinus[" + n + "] = " + nAxisLimitMinus[n]);
+                        streamWriter.WriteLine("nAxisLimitPlus[" + n + "] = " + nAxisLimitPlus[n]);
+                        streamWriter.WriteLine("nAxisLimitMinus2[" + n + "] = " + nAxisLimitMinus2[n]);
+                        streamWriter.WriteLine("nAxisLimitPlus2[" + n + "] = " + nAxisLimitPlus2[n]);
+                        streamWriter.WriteLine("nMaxAccel[" + n + "] = " + nMaxAccel[n]);
+                        streamWriter.WriteLine("nKV[" + n + "] = " + nKV[n]);
+                        streamWriter.WriteLine("nLimitFine[" + n + "] = " + nLimitFine[n]);
+                        streamWriter.WriteLine("nLimitCoarse[" + n + "] = " + nLimitCoarse[n]);
+                        streamWriter.WriteLine("nJerk[" + n + "] = " + nJerk[n]);
+                        streamWriter.WriteLine("nJump[" + n + "] = " + nJump[n]);
                         streamWriter.WriteLine("-------------------------------------------------------------------- ");
                     }
-                    num2++;
+                    n++;
                 }
                 streamWriter.WriteLine(" ");
                 streamWriter.WriteLine("-------------------------------------------------------------------- ");
                 streamWriter.WriteLine(" ");
-                num = 1;
-                num2 = 0;
-                while ((double)num < unchecked((double)nChannelNumber + 1.0))
+                n = 0;
+                while (nChannel < nChannelNumber + 1)
                 {
-                    while (num2 < 32)
+                    while (n < 32)
                     {
-                        streamWriter.WriteLine("MC_AXCONF_MACHAX_USED[" + num + ", " + num2 + "] = " + MC_AXCONF_MACHAX_USED[num, num2]);
-                        num2++;
+                        streamWriter.WriteLine("MC_AXCONF_MACHAX_USED[" + nChannel + ", " + n + "] = " + MC_AXCONF_MACHAX_USED[nChannel, n]);
+                        n++;
                     }
                     streamWriter.WriteLine(" ");
                     streamWriter.WriteLine("-------------------------------------------------------------------- ");
                     streamWriter.WriteLine(" ");
-                    num2 = 0;
-                    while (num2 < 32)
+                    n = 0;
+                    while (n < 32)
                     {
-                        streamWriter.WriteLine("MCS_AXIS_USAGE[" + num + ", " + num2 + "] = " + MCS_AXIS_USAGE[num, num2]);
-                        num2++;
+                        streamWriter.WriteLine("MCS_AXIS_USAGE[" + nChannel + ", " + n + "] = " + MCS_AXIS_USAGE[nChannel, n]);
+                        n++;
                     }
                     streamWriter.WriteLine("-------------------------------------------------------------------- ");
                     streamWriter.WriteLine(" ");
-                    num2 = 0;
-                    num++;
+                    n = 0;
+                    nChannel++;
                 }
                 streamWriter.Close();
                 machine.Dispose();
@@ -4597,14 +4595,14 @@ namespace ARC2MCF
         /// </summary>
         public int GetChannelIndex(int nChanno)
         {
-            int num = 0;
-            while (num < nChannelNumber)
+            int nChannel = 0;
+            while (nChannel < nChannelNumber)
             {
-                if (nChannelName[num] == nChanno)
+                if (nChannelName[nChannel] == nChanno)
                 {
-                    return checked(num + 1);
+                    return nChannel + 1;
                 }
-                num = checked(num + 1);
+                nChannel++;
             }
             return 0;
         }
@@ -4630,14 +4628,14 @@ namespace ARC2MCF
         /// </summary>
         public static int GetChannelNameFromIndex(int nIndex)
         {
-            int num = 0;
-            while (num < 9)
+            int nChannel = 0;
+            while (nChannel < 9)
             {
-                if (strChannelName[checked(nIndex - 1)] == checked(num).ToString())
+                if (strChannelName[checked(nIndex - 1)] == nChannel.ToString())
                 {
-                    return num;
+                    return nChannel;
                 }
-                num = checked(num + 1);
+                nChannel++;
             }
             return 0;
         }
@@ -4650,12 +4648,12 @@ namespace ARC2MCF
         /// </summary>
         public void EncodeXML()
         {
-            string text2;
-            string text = strMachineName + ".xml";
-            text2 = Environment.GetEnvironmentVariable("TMP");
-            if (System.IO.File.Exists(text2 + "\\" + strMachineName + ".MCF"))
+            string strTEMP;
+            string strXMLFile = strMachineName + ".xml";
+            strTEMP = Environment.GetEnvironmentVariable("TMP");
+            if (System.IO.File.Exists(strTEMP + "\\" + strMachineName + ".MCF"))
             {
-                System.IO.File.Delete(text2 + "\\" + strMachineName + ".MCF");
+                System.IO.File.Delete(strTEMP + "\\" + strMachineName + ".MCF");
             }
             strXMLCryptFile_NX = Application.StartupPath + "\\CFEncrypt_NX.exe";
             strXMLCryptFile_TX = Application.StartupPath + "\\CFEncrypt_TX.exe";
@@ -4668,7 +4666,7 @@ namespace ARC2MCF
                 {
                     Console.WriteLine("Encrypt_NX");
                     process.StartInfo.FileName = strXMLCryptFile_NX;
-                    process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + "\\" + text + "\"";
+                    process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + "\\" + strXMLFile + "\"";
                     process.StartInfo.WindowStyle = ProcessWindowStyle.Minimized;
                     process.Start();
                     process.WaitForExit();
@@ -4683,7 +4681,7 @@ namespace ARC2MCF
                 {
                     Console.WriteLine("Encrypt_TX");
                     process.StartInfo.FileName = strXMLCryptFile_TX;
-                    process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + "\\" + text + "\"";
+                    process.StartInfo.Arguments = "-eMCF \"" + strTempFolder + "\\" + strXMLFile + "\"";
                     process.StartInfo.WindowStyle = ProcessWindowStyle.Minimized;
                     process.Start();
                     process.WaitForExit();
@@ -4714,15 +4712,15 @@ namespace ARC2MCF
         /// </summary>
         public void TidyUp()
         {
-            string text = strMachineName + ".xml";
+            string strXMLFile = strMachineName + ".xml";
             _ = Directory.GetParent(strARCFile).ToString();
-            if (System.IO.File.Exists(strTempFolder + "\\" + text))
+            if (System.IO.File.Exists(strTempFolder + "\\" + strXMLFile))
             {
-                System.IO.File.Delete(strTempFolder + "\\" + text);
+                System.IO.File.Delete(strTempFolder + "\\" + strXMLFile);
             }
-            if (System.IO.File.Exists(strTempFolder + "\\" + text))
+            if (System.IO.File.Exists(strTempFolder + "\\" + strXMLFile))
             {
-                System.IO.File.Delete(strTempFolder + "\\" + text);
+                System.IO.File.Delete(strTempFolder + "\\" + strXMLFile);
             }
             if (System.IO.File.Exists(strTempFolder + "\\" + strMachineName + ".MCF"))
             {
@@ -4742,15 +4740,15 @@ namespace ARC2MCF
         /// </summary>
         public static void btn_Click(object sender, EventArgs e)
         {
-            string[] array = sender.ToString().Split(':');
-            int num = Convert.ToInt32(array[1].Trim().Substring(2));
-            if (strJointType[num] == "1" && strJointTypeIsModulo[num] == "1" && nAxisIsSpindle[num] == 0)
+            string[] MyControlName = sender.ToString().Split(':');
+            int axControl = Convert.ToInt32(MyControlName[1].Trim().Substring(2));
+            if (strJointType[axControl] == "1" && strJointTypeIsModulo[axControl] == "1" && nAxisIsSpindle[axControl] == 0)
             {
-                AxisInformation_Modulo.AxisProperties(num);
+                AxisInformation_Modulo.AxisProperties(axControl);
             }
             else
             {
-                AxisInformation.AxisProperties(num);
+                AxisInformation.AxisProperties(axControl);
             }
         }
 
@@ -4761,20 +4759,20 @@ namespace ARC2MCF
         /// </summary>
         public void CopySourceFiles()
         {
-            string value = Directory.GetParent(tbARC_FILE.Text).ToString();
+            string strTargetPath = Directory.GetParent(tbARC_FILE.Text).ToString();
             if (Directory.Exists(strAppPath + "\\source"))
             {
                 if (strNCKVersion.Contains("02.06.57"))
                 {
-                    System.IO.File.Copy(strAppPath + "\\source\\general\\SinumerikSL_Cycles_26.cyc", value + "\\subprog\\SinumerikSL_Cycles.cyc", overwrite: true);
+                    System.IO.File.Copy(strAppPath + "\\source\\general\\SinumerikSL_Cycles_26.cyc", strTargetPath + "\\subprog\\SinumerikSL_Cycles.cyc", overwrite: true);
                 }
                 if (strNCKVersion.Contains("04.04.23"))
                 {
-                    System.IO.File.Copy(strAppPath + "\\source\\general\\SinumerikSL_Cycles_44.cyc", value + "\\subprog\\SinumerikSL_Cycles.cyc", overwrite: true);
+                    System.IO.File.Copy(strAppPath + "\\source\\general\\SinumerikSL_Cycles_44.cyc", strTargetPath + "\\subprog\\SinumerikSL_Cycles.cyc", overwrite: true);
                 }
                 if (strNCKVersion.Contains("04.07.62"))
                 {
-                    System.IO.File.Copy(strAppPath + "\\source\\general\\SinumerikSL_Cycles_47_SP2_HF1.cyc", value + "\\subprog\\SinumerikSL_Cycles_47_SP2_HF1.cyc", overwrite: true);
+                    System.IO.File.Copy(strAppPath + "\\source\\general\\SinumerikSL_Cycles_47_SP2_HF1.cyc", strTargetPath + "\\subprog\\SinumerikSL_Cycles_47_SP2_HF1.cyc", overwrite: true);
                 }
                 if (strOEMName == "BRARIVEL")
                 {
@@ -4782,44 +4780,44 @@ namespace ARC2MCF
                     {
                         if (BRARIVEL.rbRL_POS_M.Checked)
                         {
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_POS_M.SPF", value + "\\subprog\\RL_POS_M.SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_INIT.SPF", value + "\\subprog\\RL_INIT.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_POS_M.SPF", strTargetPath + "\\subprog\\RL_POS_M.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_INIT.SPF", strTargetPath + "\\subprog\\RL_INIT.SPF", overwrite: true);
                         }
                         else
                         {
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\LUETFAHR.SPF", value + "\\subprog\\LUETFAHR.SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\REITFAHR.SPF", value + "\\subprog\\REITFAHR.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\LUETFAHR.SPF", strTargetPath + "\\subprog\\LUETFAHR.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\REITFAHR.SPF", strTargetPath + "\\subprog\\REITFAHR.SPF", overwrite: true);
                         }
-                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_POS_M.SPF", value + "\\subprog\\RL_POS_M.SPF", overwrite: true);
-                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_INIT.SPF", value + "\\subprog\\RL_INIT.SPF", overwrite: true);
+                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_POS_M.SPF", strTargetPath + "\\subprog\\RL_POS_M.SPF", overwrite: true);
+                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\RL_INIT.SPF", strTargetPath + "\\subprog\\RL_INIT.SPF", overwrite: true);
                     }
                     if (BRARIVEL.rbCTX_NTX.Checked)
                     {
                         if (BRARIVEL.cbAddMag.Checked)
                         {
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\TC_AddMag.SPF", value + "\\subprog\\" + strBRARIVEL_CTX_TC_Name + ".SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_GIVE_TOOL_MAG1.SPF", value + "\\subprog\\CSE_GIVE_TOOL_MAG1.SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_TAKE_TOOL_MAG1.SPF", value + "\\subprog\\CSE_TAKE_TOOL_MAG1.SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_GIVE_TOOL_MAG6.SPF", value + "\\subprog\\CSE_GIVE_TOOL_MAG6.SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_TAKE_TOOL_MAG6.SPF", value + "\\subprog\\CSE_TAKE_TOOL_MAG6.SPF", overwrite: true);
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_MOUNT_TOOL.SPF", value + "\\subprog\\CSE_MOUNT_TOOL.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\TC_AddMag.SPF", strTargetPath + "\\subprog\\" + strBRARIVEL_CTX_TC_Name + ".SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_GIVE_TOOL_MAG1.SPF", strTargetPath + "\\subprog\\CSE_GIVE_TOOL_MAG1.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_TAKE_TOOL_MAG1.SPF", strTargetPath + "\\subprog\\CSE_TAKE_TOOL_MAG1.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_GIVE_TOOL_MAG6.SPF", strTargetPath + "\\subprog\\CSE_GIVE_TOOL_MAG6.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_TAKE_TOOL_MAG6.SPF", strTargetPath + "\\subprog\\CSE_TAKE_TOOL_MAG6.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\CSE_MOUNT_TOOL.SPF", strTargetPath + "\\subprog\\CSE_MOUNT_TOOL.SPF", overwrite: true);
                         }
                         else if (strBRARIVEL_CTX_TC_Name != "")
                         {
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\TC.SPF", value + "\\subprog\\" + strBRARIVEL_CTX_TC_Name + ".SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\TC.SPF", strTargetPath + "\\subprog\\" + strBRARIVEL_CTX_TC_Name + ".SPF", overwrite: true);
                         }
-                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\TC_BC_POS.SPF", value + "\\subprog\\TC_BC_POS.SPF", overwrite: true);
-                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\ActivateCurrentTool.PRG", value + "\\subprog\\ActivateCurrentTool.PRG", overwrite: true);
+                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\TC_BC_POS.SPF", strTargetPath + "\\subprog\\TC_BC_POS.SPF", overwrite: true);
+                        System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\ActivateCurrentTool.PRG", strTargetPath + "\\subprog\\ActivateCurrentTool.PRG", overwrite: true);
                     }
                     if (BRARIVEL.rbMonoblockTTxC.Checked || BRARIVEL.rbDuoblockHTxC.Checked || BRARIVEL.rbDuoblockTTxC.Checked)
                     {
                         if (BRARIVEL.cbLaser.Checked)
                         {
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\DM_WWMAG_LASER.SPF", value + "\\subprog\\DM_WWMAG.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\DM_WWMAG_LASER.SPF", strTargetPath + "\\subprog\\DM_WWMAG.SPF", overwrite: true);
                         }
                         else
                         {
-                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\DM_WWMAG_DEFAULT.SPF", value + "\\subprog\\DM_WWMAG.SPF", overwrite: true);
+                            System.IO.File.Copy(strAppPath + "\\source\\BRARIVEL\\DM_WWMAG_DEFAULT.SPF", strTargetPath + "\\subprog\\DM_WWMAG.SPF", overwrite: true);
                         }
                     }
                 }
@@ -4846,7 +4844,7 @@ namespace ARC2MCF
         /// </summary>
         public void InitializeComponent()
         {
-            System.ComponentModel.ComponentResourceManager componentResourceManager = new System.ComponentModel.ComponentResourceManager(typeof(ARC2MCF.Machine));
+            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(ARC2MCF.Machine));
             gbMachineName = new System.Windows.Forms.GroupBox();
             tbMachineName = new TextBox();
             groupBox2 = new System.Windows.Forms.GroupBox();
@@ -5217,7 +5215,7 @@ namespace ARC2MCF
             Controls.Add(gbGeneralInformation);
             Controls.Add(groupBox2);
             Controls.Add(gbMachineName);
-            Icon = (System.Drawing.Icon)componentResourceManager.GetObject("$this.Icon");
+            Icon = (System.Drawing.Icon)resources.GetObject("$this.Icon");
             MaximizeBox = false;
             MaximumSize = new System.Drawing.Size(1272, 981);
             MinimizeBox = false;
