@@ -36,7 +36,7 @@ namespace ARC2MCF
 
         public string strCurrentVersion;
 
-        public string strAppVersion = Application.ProductVersion.ToString();
+        public string strAppVersion = Application.ProductVersion;
 
         public string strInitFile;
 
@@ -79,7 +79,7 @@ namespace ARC2MCF
             MachineDlg.strNXVersion = NXVersionList.SelectedItem.ToString();
             MachineDlg.strNCKVersion = SMACPGUD_Version.SelectedItem.ToString();
 
-            Weisser w = new Weisser();
+            Weisser weisser = new Weisser();
 
             // Both files are required for the selected version before any builder dialog is
             // opened.
@@ -149,9 +149,9 @@ namespace ARC2MCF
             {
                 MachineDlg.strOEMName = "Weisser";
                 Hide();
-                w.Text = "ARC2MCF - Weisser";
-                MachineDlg.Weisser = w;
-                w.ShowDialog();
+                weisser.Text = "ARC2MCF - Weisser";
+                MachineDlg.Weisser = weisser;
+                weisser.ShowDialog();
             }
         }
 
@@ -162,15 +162,15 @@ namespace ARC2MCF
 
         public void FillNXVersionsList()
         {
-            List<string> list = new List<string>(Directory.EnumerateDirectories(StartAppPath + "\\cfg"));
+            List<string> strVersionFolders = new List<string>(Directory.EnumerateDirectories(StartAppPath + "\\cfg"));
 
             // Folders are added in reverse enumeration order, so the last folder returned becomes
             // the default selection. Each entry is the folder's own name, e.g. "...\cfg\NX12"
             // gives "NX12".
-            for (int num = list.Count; num > 0; num--)
+            for (int n = strVersionFolders.Count; n > 0; n--)
             {
-                NXVersionList.Items.Add(Path.GetFileName(list[num - 1]));
-                Console.WriteLine(list[num - 1].Substring(list[num - 1].LastIndexOf('\\') + 1));
+                NXVersionList.Items.Add(Path.GetFileName(strVersionFolders[n - 1]));
+                Console.WriteLine(strVersionFolders[n - 1].Substring(strVersionFolders[n - 1].LastIndexOf('\\') + 1));
             }
 
             if (NXVersionList.Items.Count > 0)
@@ -183,7 +183,7 @@ namespace ARC2MCF
 
             // Items are rebuilt the same way in NXVersionList_SelectedIndexChanged; the display
             // strings must match those tested in Button3_Click.
-            List<string> list = new List<string>(Directory.EnumerateFiles(StartAppPath + "\\cfg\\" + NXVersionList.SelectedItem.ToString()));
+            List<string> strCfgFiles = new List<string>(Directory.EnumerateFiles(StartAppPath + "\\cfg\\" + NXVersionList.SelectedItem.ToString()));
 
             ConfigList.Items.Clear();
             ConfigList.Items.Add("Used MD's");
@@ -220,20 +220,20 @@ namespace ARC2MCF
         {
             // Maps the chosen display text back to its file. IgnoreKeywordDEF is shared by all
             // versions, the others live in the selected version folder.
-            string text = (string)ConfigList.SelectedItem;
-            string text2 = "";
-            if (text == "Used MD's")
-                text2 = StartAppPath + "\\cfg\\" + NXVersionList.SelectedItem.ToString() + "\\UsedMD.txt";
-            if (text == "Add'l Variables (CHANDATA)")
-                text2 = StartAppPath + "\\cfg\\" + NXVersionList.SelectedItem.ToString() + "\\AdditionalVariables.txt";
-            if (text == "Add'l NC-Variables (MCF)")
-                text2 = StartAppPath + "\\cfg\\" + NXVersionList.SelectedItem.ToString() + "\\NCVariables.txt";
-            if (text == "Unused Variables")
-                text2 = StartAppPath + "\\cfg\\" + NXVersionList.SelectedItem.ToString() + "\\UnusedVariables.txt";
-            if (text == "Add'l Global NC-Variables (MCF)")
-                text2 = StartAppPath + "\\cfg\\" + NXVersionList.SelectedItem.ToString() + "\\GlobalNCVariables.txt";
-            if (text == "IgnoreKeywordDEF")
-                text2 = StartAppPath + "\\cfg\\IgnoreKeywordDEF.txt";
+            string strConfigItem = (string)ConfigList.SelectedItem;
+            string strConfigFile = "";
+            if (strConfigItem == "Used MD's")
+                strConfigFile = StartAppPath + "\\cfg\\" + NXVersionList.SelectedItem.ToString() + "\\UsedMD.txt";
+            if (strConfigItem == "Add'l Variables (CHANDATA)")
+                strConfigFile = StartAppPath + "\\cfg\\" + NXVersionList.SelectedItem.ToString() + "\\AdditionalVariables.txt";
+            if (strConfigItem == "Add'l NC-Variables (MCF)")
+                strConfigFile = StartAppPath + "\\cfg\\" + NXVersionList.SelectedItem.ToString() + "\\NCVariables.txt";
+            if (strConfigItem == "Unused Variables")
+                strConfigFile = StartAppPath + "\\cfg\\" + NXVersionList.SelectedItem.ToString() + "\\UnusedVariables.txt";
+            if (strConfigItem == "Add'l Global NC-Variables (MCF)")
+                strConfigFile = StartAppPath + "\\cfg\\" + NXVersionList.SelectedItem.ToString() + "\\GlobalNCVariables.txt";
+            if (strConfigItem == "IgnoreKeywordDEF")
+                strConfigFile = StartAppPath + "\\cfg\\IgnoreKeywordDEF.txt";
 
             // An EDITOR environment variable takes precedence. The path is quoted so folders with
             // spaces stay one argument. Otherwise the shell opens the file with its associated
@@ -241,12 +241,12 @@ namespace ARC2MCF
             if (Environment.GetEnvironmentVariable("EDITOR") != null)
             {
                 ProcessStartInfo procStartInfo = new ProcessStartInfo(Environment.GetEnvironmentVariable("EDITOR"));
-                procStartInfo.Arguments = "\"" + text2 + "\"";
+                procStartInfo.Arguments = "\"" + strConfigFile + "\"";
                 Process.Start(procStartInfo);
             }
             else
             {
-                Process.Start(text2);
+                Process.Start(strConfigFile);
             }
         }
 
