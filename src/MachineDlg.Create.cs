@@ -129,7 +129,7 @@ namespace ARC2MCF
                         // Only files with the extension ".DEF" (any case) are copied. They get
                         // uppercase names in subprog and are recorded in strGUDFiles for later
                         // steps.
-                        if (strTemp.ToString() != "" && strTemp.ToUpper().Substring(strTemp.LastIndexOf("."), 4) == ".DEF")
+                        if (strTemp != "" && strTemp.ToUpper().Substring(strTemp.LastIndexOf("."), 4) == ".DEF")
                         {
                             System.IO.File.Copy(strTemp, targetFolder + "\\" + System.IO.Path.GetFileName(strTemp).ToUpper(), true);
                             Module_DEF.strGUDFiles.Add(System.IO.Path.GetFileName(strTemp).ToUpper());
@@ -362,7 +362,7 @@ namespace ARC2MCF
         /// </summary>
         public void AssignVariables()
         {
-            int TKC = 0;
+            int nChannel = 0;
             foreach (string s in INIContent)
             {
                 char[] delimiterChars = { ' ', '[', ']', '=', '(', ')', ',', '"' };
@@ -371,7 +371,7 @@ namespace ARC2MCF
                 {
                     // A CHANDATA line holds the channel number in its second word; int.Parse
                     // throws if that word is not a number.
-                    TKC = int.Parse(words[1].Trim());
+                    nChannel = int.Parse(words[1].Trim());
                 }
                 if (s.IndexOf("N10000 $MN_AXCONF_MACHAX_NAME_TAB") == 0)//0203      ;MN_AXCONF_MACHAX_NAME_TAB
                 {
@@ -399,7 +399,7 @@ namespace ARC2MCF
                         {
                             if (MN_AXCONF_MACHAX_NAME_TAB[cnt] != null)
                             {
-                                TB.Text = MN_AXCONF_MACHAX_NAME_TAB[cnt].ToString();
+                                TB.Text = MN_AXCONF_MACHAX_NAME_TAB[cnt];
                             }
                         }
                         cbArray[cnt].Checked = true;
@@ -418,7 +418,7 @@ namespace ARC2MCF
                         {
                             if (MN_AXCONF_MACHAX_NAME_TAB[cnt] != null)
                             {
-                                lbl.Text = MN_AXCONF_MACHAX_NAME_TAB[cnt].ToString();
+                                lbl.Text = MN_AXCONF_MACHAX_NAME_TAB[cnt];
                             }
                             else
                             {
@@ -499,7 +499,7 @@ namespace ARC2MCF
                 string strChaN = "";
                 // The available channel names are shown joined by ';'. strChannelName[0] must
                 // exist here, which the channel check above ensures.
-                strChaN = strChannelName[0].ToString();
+                strChaN = strChannelName[0];
                 while (i + 1 < nChannelNumber)
                 {
                     strChaN = strChaN + ";" + strChannelName[i + 1];
@@ -532,15 +532,13 @@ namespace ARC2MCF
                                 {
                                     Console.WriteLine();
                                     cbArray[MC_AXCONF_MACHAX_USED[GetChannelNameFromIndex(n), k]].Checked = true;
-                                    string whatever = cbArray[MC_AXCONF_MACHAX_USED[GetChannelNameFromIndex(n), k]].Name;
-                                    CheckBox Checkbox = Controls.Find(whatever, true).FirstOrDefault() as CheckBox;
                                 }
                                 n++;
                             }
                             k++;
                         }
                         LabelArray[i - 100].Width = 40;
-                        LabelArray[i - 100].Text = MN_AXCONF_MACHAX_NAME[j].ToString();
+                        LabelArray[i - 100].Text = MN_AXCONF_MACHAX_NAME[j];
                         // Axis type: rotary and modulo with a spindle number gives "Spindle",
                         // rotary and modulo without one gives "InfRot", rotary but not modulo
                         // gives "Rot", and everything else gives "Linear".
