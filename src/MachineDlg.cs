@@ -137,7 +137,7 @@ namespace ARC2MCF
 
             this.MaximumSize = new Size(this.Width - 313, 200);
             Size = new Size(this.Width - 313, 200);
-            lblVersion.Text = "Version: " + Application.ProductVersion.ToString();            
+            lblVersion.Text = "Version: " + Application.ProductVersion;            
             Vorbelegung();          
         }
 
@@ -188,8 +188,8 @@ namespace ARC2MCF
                 string[] myFiles = Directory.GetFiles(strTargetPath, ".ini");
                 foreach (string file in myFiles)
                 {
-                    if (file.ToString() != "INITIAL.INI")
-                        System.IO.File.Delete(strTargetPath + "\\" + file.ToString());
+                    if (file != "INITIAL.INI")
+                        System.IO.File.Delete(strTargetPath + "\\" + file);
                 }
             }
             else
@@ -200,8 +200,8 @@ namespace ARC2MCF
                     // Dropping the last four characters assumes a three-letter extension with a
                     // dot, e.g. "machine.dsf" becomes "machine". A shorter name would make
                     // Substring throw.
-                    strBaseFileName = System.IO.Path.GetFileName(strARCFile).Substring(0, System.IO.Path.GetFileName(strARCFile).Length - 4).ToString();
-                    strBasePathFileName = strARCFile.Substring(0, strARCFile.Length - 4).ToString();
+                    strBaseFileName = System.IO.Path.GetFileName(strARCFile).Substring(0, System.IO.Path.GetFileName(strARCFile).Length - 4);
+                    strBasePathFileName = strARCFile.Substring(0, strARCFile.Length - 4);
                     // A DSF archive is treated as a zip file. It is copied to %TMP% with a .zip
                     // extension so ZipFile can open it, and the copy overwrites any earlier one
                     // with the same base name.
@@ -326,7 +326,7 @@ namespace ARC2MCF
             StreamWriter debugSW = new StreamWriter(strTargetPath.ToString() + "\\debug\\INITIAL.INI");
             foreach (String strElem in INIContent)
             {
-                debugSW.WriteLine(strElem.ToString());
+                debugSW.WriteLine(strElem);
             }
             debugSW.Close();
             debugSW.Dispose();
@@ -500,7 +500,7 @@ namespace ARC2MCF
                 cbChannel[j] = new CheckBox();
                 cbChannel[j].Name = "cbChannel" + j.ToString();
                 cbChannel[j].Parent = gbAvailableAxes;
-                cbChannel[j].Text = "Channel " + strChannelName[j - 1].ToString();
+                cbChannel[j].Text = "Channel " + strChannelName[j - 1];
                 cbChannel[j].Location = new System.Drawing.Point(Convert.ToInt32(13 * GV_Factor), Convert.ToInt32((ystart + (j * rowheight) + 2) * GV_Factor));
                 cbChannel[j].AutoSize = true;
                 cbChannel[j].Checked = true;
@@ -512,7 +512,7 @@ namespace ARC2MCF
                 
                 lblChannel[j] = new System.Windows.Forms.Label();
                 lblChannel[j].Parent = gbAvailableAxes;
-                lblChannel[j].Text = "Channel " + strChannelName[j - 1].ToString();
+                lblChannel[j].Text = "Channel " + strChannelName[j - 1];
                 lblChannel[j].Location = new System.Drawing.Point(Convert.ToInt32(13 * GV_Factor), Convert.ToInt32((zstart + (j * rowheight) + 2) * GV_Factor));
                 lblChannel[j].AutoSize = true;
 
@@ -638,17 +638,17 @@ namespace ARC2MCF
         public void axisNameChanged(object sender, System.EventArgs e)
         {
             TextBox textbox = (TextBox)sender;
-            string[] test = textbox.Name.Split(new char[] { '_' }, StringSplitOptions.RemoveEmptyEntries);
+            string[] strNameParts = textbox.Name.Split(new char[] { '_' }, StringSplitOptions.RemoveEmptyEntries);
 
             string strIDNo = "";
 
             // The third name part is channel*100 + axis. Three digits drop one leading digit and
             // four digits drop two, e.g. "105" becomes "05" and then "5".
-            if (test[2].Trim().Length == 3)
-                strIDNo = test[2].Trim().Substring(1);
+            if (strNameParts[2].Trim().Length == 3)
+                strIDNo = strNameParts[2].Trim().Substring(1);
 
-            if (test[2].Trim().Length == 4)
-                strIDNo = test[2].Trim().Substring(2);
+            if (strNameParts[2].Trim().Length == 4)
+                strIDNo = strNameParts[2].Trim().Substring(2);
 
             // Only one leading zero is removed, which is enough for a two-digit remainder.
             if (strIDNo.IndexOf("0") == 0)
@@ -664,7 +664,7 @@ namespace ARC2MCF
             }
             // A blank or non-numeric identifier makes int.Parse throw after the axis name has
             // already been updated.
-            int test2 = int.Parse(strIDNo);
+            int nAxisNo = int.Parse(strIDNo);
             int k = 1;
             while (k < 9)
             {
@@ -672,13 +672,13 @@ namespace ARC2MCF
                 {
                     // Other channels' boxes for the same axis are looked up by their row k, as
                     // CreateControls names them. Only boxes that already hold text are overwritten.
-                    TextBox textbox2 = this.Controls.Find("tb_" + k.ToString() + "_" + (k * 100 + test2).ToString(), true).FirstOrDefault() as TextBox;
-                    if (textbox2 != null)
+                    TextBox tbSameAxis = this.Controls.Find("tb_" + k.ToString() + "_" + (k * 100 + nAxisNo).ToString(), true).FirstOrDefault() as TextBox;
+                    if (tbSameAxis != null)
                     {
-                        if (textbox2.Text.Trim() != "")
+                        if (tbSameAxis.Text.Trim() != "")
                         {
-                            Console.WriteLine(textbox2.Name);
-                            textbox2.Text = textbox.Text;
+                            Console.WriteLine(tbSameAxis.Name);
+                            tbSameAxis.Text = textbox.Text;
                         }
                     }
                 }
