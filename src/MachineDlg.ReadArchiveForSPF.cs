@@ -24,7 +24,7 @@ namespace ARC2MCF
             Console.WriteLine("nChannelNumber = " + nChannelNumber);
 
             bool bIdentified = false;
-            string value1, value2;
+            string strLineName, strGUDName;
             int i = 0, j = 0;
 
             if (File.Exists(strAppPath + "\\cfg\\" + strNXVersion + "\\UsedMD.txt"))
@@ -143,13 +143,13 @@ namespace ARC2MCF
             objVarList.Close();
 
             j = 0;
-            int cc, yy = 0, zz, kk = 0;
+            int cc, nUV = 0, nChannelIndex, kk = 0;
             string strData;
             strData = Directory.GetParent(strARCFile).ToString();
 
             // This is the target channel for filtered lines. It starts at 1 and changes only when
             // a CHANDATA(n) line is met.
-            int zero = 1;
+            int nChannel = 1;
 
             // The INI content is rebuilt only when the archive is not itself the INI file.
             if (strARCFile != strARCINIFile)
@@ -193,7 +193,7 @@ namespace ARC2MCF
                     words = strZeile.Split(new char[] { '(', ')' });
                     // For example, "CHANDATA(2)" splits into "CHANDATA", "2" and "", so every
                     // following line goes to channel 2.
-                    zero = int.Parse(words[1]);
+                    nChannel = int.Parse(words[1]);
                 }
                 // Lines starting with N1 to N6 are machine data. All other lines go through the
                 // GUD variable filter in the else branch.
@@ -222,7 +222,7 @@ namespace ARC2MCF
                                     {
                                         // The archive's axis name is replaced by the name held in
                                         // MN_AXCONF_MACHAX_NAME for the same index.
-                                        Module_DEF.WriteChannel(zero, words[0].Trim() + "[" + words[1].Trim() + "]=\"" + MN_AXCONF_MACHAX_NAME[Convert.ToInt32(words[1].Trim()) + 1] + "\"");
+                                        Module_DEF.WriteChannel(nChannel, words[0].Trim() + "[" + words[1].Trim() + "]=\"" + MN_AXCONF_MACHAX_NAME[Convert.ToInt32(words[1].Trim()) + 1] + "\"");
                                     }
                                 }
                                 else
@@ -232,7 +232,7 @@ namespace ARC2MCF
                                     // written unchanged.
                                     if (bResult[Convert.ToInt32(words[1].Trim()) + 1])
                                     {
-                                        Module_DEF.WriteChannel(zero, strZeile);
+                                        Module_DEF.WriteChannel(nChannel, strZeile);
                                     }
                                 }
                             }
@@ -262,7 +262,7 @@ namespace ARC2MCF
                                     if (bResult[cc])
                                     {
                                         Console.WriteLine(strZeile);
-                                        Module_DEF.WriteChannel(zero, strZeile);
+                                        Module_DEF.WriteChannel(nChannel, strZeile);
                                     }
                                 }
                                 else
@@ -283,7 +283,7 @@ namespace ARC2MCF
                                         }
 
                                         Console.WriteLine(strZeile);
-                                        Module_DEF.WriteChannel(zero, strZeile);
+                                        Module_DEF.WriteChannel(nChannel, strZeile);
                                     }
                                 }
                             }
@@ -314,11 +314,11 @@ namespace ARC2MCF
                             {
                                 if (a == -1 && b != 0)
                                 {
-                                    value1 = strZeile.Substring(0, b);
+                                    strLineName = strZeile.Substring(0, b);
                                 }
                                 else
                                 {
-                                    value1 = strZeile.Substring(0, a);
+                                    strLineName = strZeile.Substring(0, a);
                                 }
 
                                 a = strGUDVariables[i].IndexOf("[");
@@ -326,23 +326,23 @@ namespace ARC2MCF
 
                                 if (a == -1 && b == -1)
                                 {
-                                    value2 = strGUDVariables[i].Trim();
+                                    strGUDName = strGUDVariables[i].Trim();
                                 }
                                 else
                                 {
                                     if (a == -1 && b != -1)
                                     {
-                                        value2 = strZeile.Substring(0, b);
+                                        strGUDName = strZeile.Substring(0, b);
                                     }
                                     else
                                     {
-                                        value2 = strZeile.Substring(0, a);
+                                        strGUDName = strZeile.Substring(0, a);
                                     }
                                 }
 
                                 // Comparing the full names keeps a prefix such as "VAR" from
                                 // accepting "VARX=1".
-                                if (value1 == value2)
+                                if (strLineName == strGUDName)
                                 {
                                     bIdentified = true;
                                     if (strZeile.Contains("[") && strGUDVariables[i].Contains("["))
@@ -418,17 +418,17 @@ namespace ARC2MCF
 
                     // The unused list has the last word. Any substring hit drops the line even
                     // after a positive match.
-                    while (yy < nUVCount)
+                    while (nUV < nUVCount)
                     {
-                        if (strZeile.Contains(strUV[yy]))
+                        if (strZeile.Contains(strUV[nUV]))
                         {
                             bIdentified = false;
                         }
-                        yy++;
+                        nUV++;
                     }
-                    // yy is reset here because the loop above counts it up without reinitialising
+                    // nUV is reset here because the loop above counts it up without reinitialising
                     // it.
-                    yy = 0;
+                    nUV = 0;
 
                     if (bIdentified)
                     {
@@ -464,7 +464,7 @@ namespace ARC2MCF
                                 }
                             }
                         }
-                        Module_DEF.WriteChannel(zero, strZeile);
+                        Module_DEF.WriteChannel(nChannel, strZeile);
                     }
                 }
 
@@ -919,15 +919,15 @@ namespace ARC2MCF
             Module_DEF.WriteChannel(1, "DEFINE _ORI_SEMIFIN AS 12");  // NXROUGHorientRSemiFinis
             Module_DEF.WriteChannel(1, "DEFINE _ORI_ROUGH AS 13");    // NXROUGHorientRRoughing
 
-            zz = 0;
+            nChannelIndex = 0;
 
             int nVersion = 0;
             // The version is the second space-separated word of the selection, so "NX 12" gives
             // 12. A missing or non-numeric word falls back to 10.
-            string[] strTemp1 = OEM.NXVersionList.SelectedItem.ToString().Split(new char[] { ' ' });
+            string[] strVersionWords = OEM.NXVersionList.SelectedItem.ToString().Split(new char[] { ' ' });
             try
             {
-                nVersion = int.Parse(strTemp1[1]);
+                nVersion = int.Parse(strVersionWords[1]);
             }
             catch (Exception e)
             {
@@ -1004,31 +1004,31 @@ namespace ARC2MCF
                 {
                     if ((TOOLCARRIERTYPE[cc] == "TURRET" || TOOLCARRIERTYPE[cc] == "CHAIN") && cc < 100)
                     {
-                        zz = 1;
+                        nChannelIndex = 1;
                         // On a single-channel machine no per-channel carrier block is written for
                         // these indices.
                         if (nNumberOfChannels > 1) // Multichannel machine
                         {
-                            zz = 1;
-                            while (nChannelNameList[zz] != 0 && zz < 9)
+                            nChannelIndex = 1;
+                            while (nChannelNameList[nChannelIndex] != 0 && nChannelIndex < 9)
                             {
-                                Module_DEF.WriteChannel(nChannelNameList[zz], "DEF NCK STRING[32] $NX_TOOLCARRIER");
-                                Module_DEF.WriteChannel(nChannelNameList[zz], "DEF NCK STRING[32] $NX_TOOLCARRIERTYPE");
+                                Module_DEF.WriteChannel(nChannelNameList[nChannelIndex], "DEF NCK STRING[32] $NX_TOOLCARRIER");
+                                Module_DEF.WriteChannel(nChannelNameList[nChannelIndex], "DEF NCK STRING[32] $NX_TOOLCARRIERTYPE");
                                 if (TOOLCARRIERTYPE[cc] == "TURRET")
                                 {
                                     // Multichannel carriers take their name from $P_CHANNO
                                     // unquoted, while channel 1's turret above writes it quoted.
-                                    Module_DEF.WriteChannel(nChannelNameList[zz], "$NX_TOOLCARRIER=$P_CHANNO");
-                                    Module_DEF.WriteChannel(nChannelNameList[zz], "$NX_TOOLCARRIERTYPE=\"TURRET\"");
+                                    Module_DEF.WriteChannel(nChannelNameList[nChannelIndex], "$NX_TOOLCARRIER=$P_CHANNO");
+                                    Module_DEF.WriteChannel(nChannelNameList[nChannelIndex], "$NX_TOOLCARRIERTYPE=\"TURRET\"");
                                 }
                                 if (TOOLCARRIERTYPE[cc] == "CHAIN")
                                 {
-                                    Module_DEF.WriteChannel(nChannelNameList[zz], "$NX_TOOLCARRIER=$P_CHANNO");
-                                    Module_DEF.WriteChannel(nChannelNameList[zz], "$NX_TOOLCARRIERTYPE=\"CHAIN\"");
+                                    Module_DEF.WriteChannel(nChannelNameList[nChannelIndex], "$NX_TOOLCARRIER=$P_CHANNO");
+                                    Module_DEF.WriteChannel(nChannelNameList[nChannelIndex], "$NX_TOOLCARRIERTYPE=\"CHAIN\"");
                                 }
-                                Module_DEF.WriteChannel(nChannelNameList[zz], "DEF NCK INT $NX_NUMBEROFSLOTS");
-                                Module_DEF.WriteChannel(nChannelNameList[zz], "$NX_NUMBEROFSLOTS=" + NUMBEROFSLOTS[cc]);
-                                zz++;
+                                Module_DEF.WriteChannel(nChannelNameList[nChannelIndex], "DEF NCK INT $NX_NUMBEROFSLOTS");
+                                Module_DEF.WriteChannel(nChannelNameList[nChannelIndex], "$NX_NUMBEROFSLOTS=" + NUMBEROFSLOTS[cc]);
+                                nChannelIndex++;
                             }
                         }
                     }
@@ -1037,9 +1037,9 @@ namespace ARC2MCF
 
             // M17 ends each channel subprogram, so it must come after every other WriteChannel
             // call.
-            for (zz = 0; zz < nChannelNumber; zz++)
+            for (nChannelIndex = 0; nChannelIndex < nChannelNumber; nChannelIndex++)
             {
-                Module_DEF.WriteChannel(nChannelNameList[zz], "M17");
+                Module_DEF.WriteChannel(nChannelNameList[nChannelIndex], "M17");
             }
 
             for (j = 0; j < nChannelNumber; j++)
