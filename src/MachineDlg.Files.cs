@@ -19,14 +19,14 @@ namespace ARC2MCF
         {
             // The single-quote pass runs first, so its cut decides how many double quotes are left
             // for the second pass.
-            int strQuotesNumber = StrCount(strZeile, "'");
-            if (strQuotesNumber == 1 || strQuotesNumber == 3)
+            int nQuotes = StrCount(strZeile, "'");
+            if (nQuotes == 1 || nQuotes == 3)
                 strZeile = strZeile.Substring(0, strZeile.LastIndexOf("'"));
 
             // After the cut the line can hold a different number of double quotes, so they are
             // counted again instead of reusing an earlier value.
-            strQuotesNumber = StrCount(strZeile, "\"");
-            if (strQuotesNumber == 1 || strQuotesNumber == 3)
+            nQuotes = StrCount(strZeile, "\"");
+            if (nQuotes == 1 || nQuotes == 3)
                 // Use +, because now the " is on last position of the line           
                 strZeile = strZeile + "\"";
         }
@@ -557,20 +557,20 @@ namespace ARC2MCF
             }
         }
         /// <summary>
-        /// The local nChannelNameList hides the static list of the same name. Here it is only a
+        /// The local nChannelName is only a
         /// counter from 0 to 8, compared as text with strChannelName at index nIndex-1. nIndex must
         /// be at least 1. A name of "0" and no match both return 0.
         /// </summary>
         public static int GetChannelNameFromIndex(int nIndex)
         {
-            int nChannelNameList = 0;
-            while (nChannelNameList < 9)
+            int nChannelName = 0;
+            while (nChannelName < 9)
             {
-                if (strChannelName[nIndex - 1] == nChannelNameList.ToString())
+                if (strChannelName[nIndex - 1] == nChannelName.ToString())
                 {
-                    return nChannelNameList;
+                    return nChannelName;
                 }
-                nChannelNameList++;
+                nChannelName++;
             }
             return 0;
         }
@@ -688,19 +688,19 @@ namespace ARC2MCF
             // sender.ToString() is expected to look like "Type: xxN". After the colon, the first
             // two characters are dropped and the rest is parsed as the joint index. Any other text
             // makes int.Parse throw.
-            string[] MyControlName = sender.ToString().Split(':');
-            int axControl = int.Parse(MyControlName[1].Trim().Substring(2));
+            string[] strSenderParts = sender.ToString().Split(':');
+            int nJointIndex = int.Parse(strSenderParts[1].Trim().Substring(2));
             // A non-spindle rotational or inf_rotational joint with modulo flag "1" opens the
             // modulo window. Every other joint opens the plain axis window.
-            if ((strJointType[axControl] == "rotational" || strJointType[axControl] == "inf_rotational") && strJointTypeIsModulo[axControl] == "1" && nAxisIsSpindle[axControl] == 0)
+            if ((strJointType[nJointIndex] == "rotational" || strJointType[nJointIndex] == "inf_rotational") && strJointTypeIsModulo[nJointIndex] == "1" && nAxisIsSpindle[nJointIndex] == 0)
             {
                 // Configure modulo for rotational axes and infinite axes
                 // Display of Window only possible for rotary rotational axes (rotary axes)
-                ARC2MCF.AxisInformation_Modulo.AxisProperties(axControl);
+                ARC2MCF.AxisInformation_Modulo.AxisProperties(nJointIndex);
             }
             else 
             {
-                ARC2MCF.AxisInformation.AxisProperties(axControl);
+                ARC2MCF.AxisInformation.AxisProperties(nJointIndex);
             }
         }
         /// <summary>
@@ -709,7 +709,7 @@ namespace ARC2MCF
         public void CopySourceFiles()
         {
             // The BRARIVEL dialog that OEM showed, with the user's choices.
-            BRARIVEL BRARIVEL4 = BRARIVEL;
+            BRARIVEL brarivel = BRARIVEL;
             string strTargetPath = Directory.GetParent(tbARC_FILE.Text).ToString();
             if (Directory.Exists(strAppPath + @"\source"))
             {
@@ -731,9 +731,9 @@ namespace ARC2MCF
 
                 if (strOEMName == "BRARIVEL")
                 {
-                    if (BRARIVEL4.cbSteadyRest.Checked == true)
+                    if (brarivel.cbSteadyRest.Checked == true)
                     {
-                        if (BRARIVEL4.rbRL_POS_M.Checked)
+                        if (brarivel.rbRL_POS_M.Checked)
                         {
                             File.Copy(strAppPath + @"\source\BRARIVEL\" + "RL_POS_M.SPF", strTargetPath + @"\subprog\RL_POS_M.SPF", true);
                             File.Copy(strAppPath + @"\source\BRARIVEL\" + "RL_INIT.SPF", strTargetPath + @"\subprog\RL_INIT.SPF", true);
@@ -749,9 +749,9 @@ namespace ARC2MCF
                         File.Copy(strAppPath + @"\source\BRARIVEL\" + "RL_POS_M.SPF", strTargetPath + @"\subprog\RL_POS_M.SPF", true);
                         File.Copy(strAppPath + @"\source\BRARIVEL\" + "RL_INIT.SPF", strTargetPath + @"\subprog\RL_INIT.SPF", true);
                     }
-                    if (BRARIVEL4.rbCTX_NTX.Checked)
+                    if (brarivel.rbCTX_NTX.Checked)
                     {
-                        if (BRARIVEL4.cbAddMag.Checked)
+                        if (brarivel.cbAddMag.Checked)
                         {
                             // The tool-change program is renamed to strBRARIVEL_CTX_TC_Name. If
                             // that name is empty, the file becomes ".SPF" with the AddMag option.
@@ -775,9 +775,9 @@ namespace ARC2MCF
                     }
                     // Each of these machine types ends up with exactly one DM_WWMAG.SPF. The laser
                     // variant is chosen when cbLaser is checked.
-                    if (BRARIVEL4.rbMonoblockTTxC.Checked == true || BRARIVEL4.rbDuoblockHTxC.Checked == true || BRARIVEL4.rbDuoblockTTxC.Checked == true)
+                    if (brarivel.rbMonoblockTTxC.Checked == true || brarivel.rbDuoblockHTxC.Checked == true || brarivel.rbDuoblockTTxC.Checked == true)
                     {
-                        if (BRARIVEL4.cbLaser.Checked)
+                        if (brarivel.cbLaser.Checked)
                         {
                             File.Copy(strAppPath + @"\source\BRARIVEL\" + "DM_WWMAG_LASER.SPF", strTargetPath + @"\subprog\DM_WWMAG.SPF", true);
                         }
