@@ -28,33 +28,33 @@ namespace ARC2MCF
             {
                 sCheckBoxName[i] = this.Controls.Find("cbChannel" + i, true).FirstOrDefault() as CheckBox;
                 if (sCheckBoxName[i] != null)
-                    bIsCheck[i] = (bool)sCheckBoxName[i].Checked;
+                    bIsCheck[i] = sCheckBoxName[i].Checked;
             }
             // Box names join the channel number and the full index, e.g. i = 203 gives "tb_2_203".
             // A box not on the form stays null.
             for (int i = 101; i < 32 + 100; i++)
             {
-                sTextBoxName[i] = this.Controls.Find("tb_" + Convert.ToInt32(i / 100) + "_" + i, true).FirstOrDefault() as TextBox;
+                sTextBoxName[i] = this.Controls.Find("tb_" + i / 100 + "_" + i, true).FirstOrDefault() as TextBox;
             }
             for (int i = 201; i < 32 + 200; i++)
             {
-                sTextBoxName[i] = this.Controls.Find("tb_" + Convert.ToInt32(i / 100) + "_" + i, true).FirstOrDefault() as TextBox;
+                sTextBoxName[i] = this.Controls.Find("tb_" + i / 100 + "_" + i, true).FirstOrDefault() as TextBox;
             }
             for (int i = 301; i < 32 + 300; i++)
             {
-                sTextBoxName[i] = this.Controls.Find("tb_" + Convert.ToInt32(i / 100) + "_" + i, true).FirstOrDefault() as TextBox;
+                sTextBoxName[i] = this.Controls.Find("tb_" + i / 100 + "_" + i, true).FirstOrDefault() as TextBox;
             }
             for (int i = 401; i < 32 + 400; i++)
             {
-                sTextBoxName[i] = this.Controls.Find("tb_" + Convert.ToInt32(i / 100) + "_" + i, true).FirstOrDefault() as TextBox;
+                sTextBoxName[i] = this.Controls.Find("tb_" + i / 100 + "_" + i, true).FirstOrDefault() as TextBox;
             }
             for (int i = 501; i < 32 + 500; i++)
             {
-                sTextBoxName[i] = this.Controls.Find("tb_" + Convert.ToInt32(i / 100) + "_" + i, true).FirstOrDefault() as TextBox;
+                sTextBoxName[i] = this.Controls.Find("tb_" + i / 100 + "_" + i, true).FirstOrDefault() as TextBox;
             }
             for (int i = 601; i < 32 + 600; i++)
             {
-                sTextBoxName[i] = this.Controls.Find("tb_" + Convert.ToInt32(i / 100) + "_" + i, true).FirstOrDefault() as TextBox;
+                sTextBoxName[i] = this.Controls.Find("tb_" + i / 100 + "_" + i, true).FirstOrDefault() as TextBox;
             }
             // Channel 1 takes priority: any non-empty name that differs from the stored one
             // replaces it, whatever the other channels hold.
