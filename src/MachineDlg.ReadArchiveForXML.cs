@@ -44,7 +44,6 @@ namespace ARC2MCF
 			Label mainMachineIpoCycleTime=lblIPOCycleTime;
 			Label mainMachineUnitOfMeasurement=lblMeasuringUnit;
 			Label mainMachineMotionPrecision=lblMotionPrecision;
-			Label mainMachineJerkAbility=new Label();
 			int nActual_Channel;
 			int i=0,j=0;
 			nActual_Channel=1;
@@ -66,9 +65,9 @@ namespace ARC2MCF
 				}
 				n=strZeile.Trim().Length;
 			}
-			foreach(String file in INIContent)
+			foreach(String strElem in INIContent)
 			{
-				strZeile=file.ToString();
+				strZeile=strElem.ToString();
 				theAxisData = new AxisData();
 				// If strZeile were null, words would keep the split of the previous line; the
 				// Contains call just below would throw anyway.
@@ -100,7 +99,7 @@ namespace ARC2MCF
 							{
 								// The archive index is zero-based; arrays and the axis data class
 								// are filled one-based, so index 0 becomes joint 1.
-								MN_AXCONF_MACHAX_NAME[int.Parse(words[2])+1]=words[3].ToString();
+								MN_AXCONF_MACHAX_NAME[int.Parse(words[2])+1]=words[3];
 								fillAxisDataClass((int.Parse(words[2])+1).ToString(),"jointName",words[3].Trim());
 							}
 						}
@@ -127,7 +126,7 @@ namespace ARC2MCF
 					{
 						// Any value other than 'H0' marks an incremental export; the message is
 						// only a warning and parsing goes on.
-						if(words[2].ToString()!="'H0'")
+						if(words[2]!="'H0'")
 						{
 							MessageBox.Show("This nc archive is not a complete archive, it is an incremental export of the machine tool!"
 							                ,"ARC2MCF",MessageBoxButtons.OK,MessageBoxIcon.Asterisk);
@@ -537,7 +536,7 @@ namespace ARC2MCF
 						
 						fillChannelDataClass(nActual_Channel.ToString(),"usedMachAXList",(int.Parse(words[2].Trim())+1).ToString(),int.Parse(words[3].Trim()).ToString());
 						
-						System.Console.WriteLine("MC_AXCONF_MACHAX_USED["+nActual_Channel.ToString()+", "+words[2].ToString()+"] = "+words[3].ToString());
+						System.Console.WriteLine("MC_AXCONF_MACHAX_USED["+nActual_Channel.ToString()+", "+words[2]+"] = "+words[3]);
 					}
 					catch(Exception)
 					{
@@ -806,7 +805,7 @@ namespace ARC2MCF
 			}
 
 			string[] strUnknown_MD=new string[10];
-			string MD_string="";
+			string strMessage="";
 			int nCounter=0;
 			if(nMotionPrecision==0)
 			{
@@ -826,10 +825,10 @@ namespace ARC2MCF
 			{
 				while(i<nCounter)
 				{
-					MD_string=MD_string+Environment.NewLine+strUnknown_MD[i];
+					strMessage=strMessage+Environment.NewLine+strUnknown_MD[i];
 					i=i+1;
 				}
-				MessageBox.Show("No information available about:"+MD_string);
+				MessageBox.Show("No information available about:"+strMessage);
 			}
 			writeClassContentToFile();
 		}
