@@ -70,8 +70,8 @@ namespace ARC2MCF
                     xmlow.WriteElementString("MotionPrecision", (nMotionPrecision * dScalingFactor).ToString());
                 }
 
-            string strVariable, strVarType, strExtDat, file2name, strInitialState;
-            StreamWriter file2;
+            string strVariable, strVarType, strExtDat, strINIFileName, strInitialState;
+            StreamWriter swINIFile;
 
             // The SystemVariables element is opened only if at least one of the two variable files
             // exists. Otherwise no empty element appears in the output.
@@ -81,11 +81,11 @@ namespace ARC2MCF
 
                 if (File.Exists(strAppPath + "\\cfg\\" + strNXVersion + "\\NCVariables.txt"))    //segreted local and global system vareiables
                 {
-                    StreamReader file7 = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\NCVariables.txt");
+                    StreamReader srNCVariables = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\NCVariables.txt");
                     // The first line is read before the loop, and each pass reads the next one at
                     // its end. Reading stops at a line equal to "M17" or at the end of the stream.
                     // Lines are upper-cased first, so "m17" also ends the list.
-                    strZeile = file7.ReadLine()?.ToUpper();
+                    strZeile = srNCVariables.ReadLine()?.ToUpper();
                     while (strZeile != null && strZeile != "M17")
                     {
                         // Lines that start with ";" are comments and are skipped, and so are empty
@@ -133,17 +133,17 @@ namespace ARC2MCF
                             strVariable = "";
                             strVarType = "";
                         }
-                        strZeile = file7.ReadLine()?.ToUpper();
+                        strZeile = srNCVariables.ReadLine()?.ToUpper();
                     }
-                    file7.Close();
+                    srNCVariables.Close();
                 }
 
                 if (File.Exists(strAppPath + "\\cfg\\" + strNXVersion + "\\GlobalNCVariables.txt"))
                 {
-                    StreamReader file8 = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\GlobalNCVariables.txt");
+                    StreamReader srGlobalNCVariables = new StreamReader(strAppPath + "\\cfg\\" + strNXVersion + "\\GlobalNCVariables.txt");
                     // This file is parsed the same way as NCVariables.txt. Its entries are written
                     // as GlobalVariable instead of Variable.
-                    strZeile = file8.ReadLine()?.ToUpper();
+                    strZeile = srGlobalNCVariables.ReadLine()?.ToUpper();
                     while (strZeile != null && strZeile != "M17")
                     {
                         if (strZeile.IndexOf(";") != 0 && strZeile.Length > 0)
@@ -180,9 +180,9 @@ namespace ARC2MCF
                             strVariable = "";
                             strVarType = "";
                         }
-                        strZeile = file8.ReadLine()?.ToUpper();
+                        strZeile = srGlobalNCVariables.ReadLine()?.ToUpper();
                     }
-                    file8.Close();
+                    srGlobalNCVariables.Close();
                 }
 
 
@@ -1104,15 +1104,15 @@ namespace ARC2MCF
             {
                 if (cbChannel[ch].Checked)
                 {
-                    file2name = strTargetPath.ToString() + "\\" + tbMachineName.Text + "-" + nChannelNameList[ch-1].ToString() + ".ini";
+                    strINIFileName = strTargetPath.ToString() + "\\" + tbMachineName.Text + "-" + nChannelNameList[ch-1].ToString() + ".ini";
 
-                    file2 = new StreamWriter(file2name);
+                    swINIFile = new StreamWriter(strINIFileName);
                     m = 0;
                         // The GUD file lines are written first, in their stored order, ahead of
                         // the machine-data and channel-data calls.
                         while(m < nGUD2INIFilesCount)
                         {
-                            file2.WriteLine(strGUD2INIFiles[m]);
+                            swINIFile.WriteLine(strGUD2INIFiles[m]);
                              m += 1;
                          }
 
@@ -1120,23 +1120,23 @@ namespace ARC2MCF
                         // matches none of these strings gets neither pair.
                         if (OEM.SMACPGUD_Version.SelectedItem.ToString() == "04.04.23 (NX8.5 to NX11.0)" || OEM.SMACPGUD_Version.SelectedItem.ToString() == "04.04.23 (NX9.0, NX8.5)" || OEM.SMACPGUD_Version.SelectedItem.ToString() == "02.06.57 (NX8.0)")
                         {
-                            file2.WriteLine("SMAC");
-                            file2.WriteLine("PGUD");
+                            swINIFile.WriteLine("SMAC");
+                            swINIFile.WriteLine("PGUD");
                                  
                         }
 
                         if (OEM.SMACPGUD_Version.SelectedItem.ToString() == "04.07.62 (NX11.0 and later)")
                         {
-                            file2.WriteLine("PMAC");
-                            file2.WriteLine("PGUD");
+                            swINIFile.WriteLine("PMAC");
+                            swINIFile.WriteLine("PGUD");
                         }
-                        file2.WriteLine("CHANDATA_" + nChannelNameList[ch - 1].ToString());
+                        swINIFile.WriteLine("CHANDATA_" + nChannelNameList[ch - 1].ToString());
                         // The tool-offset file for the channel is called only if it exists on the
                         // controller. The file name is built from the channel name.
-                        file2.WriteLine("IF ISFILE(\"/_N_TO_INI-" + nChannelNameList[ch-1].ToString() + "_INI\")");
-                        file2.WriteLine("   CALL \"TO_INI-" + nChannelNameList[ch-1].ToString() + "\"");
-                        file2.WriteLine("ENDIF");
-                        file2.WriteLine("");
+                        swINIFile.WriteLine("IF ISFILE(\"/_N_TO_INI-" + nChannelNameList[ch-1].ToString() + "_INI\")");
+                        swINIFile.WriteLine("   CALL \"TO_INI-" + nChannelNameList[ch-1].ToString() + "\"");
+                        swINIFile.WriteLine("ENDIF");
+                        swINIFile.WriteLine("");
                     
 
                         j = 0;
@@ -1148,25 +1148,25 @@ namespace ARC2MCF
                         {
                             if ( MN_NC_USER_CODE_CONF_NAME_TAB[ch, j] != null)
                             {
-                                file2.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + j + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[ch, j] + "\"");
-                                file2.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + (j + 1) + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[ch, j + 1] + "\"");
-                                file2.WriteLine("DEFINE " + MN_NC_USER_CODE_CONF_NAME_TAB[ch, j + 1] + " AS " + MN_NC_USER_CODE_CONF_NAME_TAB[ch, j]);
-                                file2.WriteLine("");
+                                swINIFile.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + j + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[ch, j] + "\"");
+                                swINIFile.WriteLine("N10712 $MN_NC_USER_CODE_CONF_NAME_TAB[" + (j + 1) + "]=\"" + MN_NC_USER_CODE_CONF_NAME_TAB[ch, j + 1] + "\"");
+                                swINIFile.WriteLine("DEFINE " + MN_NC_USER_CODE_CONF_NAME_TAB[ch, j + 1] + " AS " + MN_NC_USER_CODE_CONF_NAME_TAB[ch, j]);
+                                swINIFile.WriteLine("");
                             }
                             j += 2;
                         }
 
 
 
-                        file2.WriteLine("; Initial state of the machine");
+                        swINIFile.WriteLine("; Initial state of the machine");
                         strInitialState = Module_G_Gruppen.getInitialState(nChannelNameList[ch - 1]);
                     
                       
-                        file2.WriteLine(strInitialState);
-                        file2.WriteLine("");
+                        swINIFile.WriteLine(strInitialState);
+                        swINIFile.WriteLine("");
                         // RET ends the start-up file as a subroutine.
-                        file2.WriteLine("RET");
-                        file2.Close();
+                        swINIFile.WriteLine("RET");
+                        swINIFile.Close();
                 }
             }
 
