@@ -44,7 +44,7 @@ namespace ARC2MCF
         {
             StreamReader sReader = new StreamReader(MachineDlg.strARCFile, System.Text.Encoding.Default);
             int m = 0;
-            int tn = 0;
+            int nKeyword = 0;
             string strLine = "";
             bool GrobDBVar = false;
             StreamReader srIgnoreExpression;
@@ -85,18 +85,18 @@ namespace ARC2MCF
                 if (strLine != null)
                 {
                     strLine = strLine.Trim();
-                    tn = 0;
+                    nKeyword = 0;
                     // This is the same keyword removal as in SearchWriteGUDFiles, including the
                     // stop at the first empty entry.
-                    while (tn < IgnoreKeywordDEF.Count && IgnoreKeywordDEF[tn] != "")
+                    while (nKeyword < IgnoreKeywordDEF.Count && IgnoreKeywordDEF[nKeyword] != "")
                     {
-                        if (strLine.IndexOf(IgnoreKeywordDEF[tn]) != 0)
+                        if (strLine.IndexOf(IgnoreKeywordDEF[nKeyword]) != 0)
                         {
-                            strLine = strLine.Replace(" " + IgnoreKeywordDEF[tn] + " ", " ");
+                            strLine = strLine.Replace(" " + IgnoreKeywordDEF[nKeyword] + " ", " ");
                         }
 
 
-                        tn++;
+                        nKeyword++;
                     }
                     // This header match is case-sensitive, and every '.' in the name becomes '_',
                     // so "ABC.DEF" needs "_N_ABC_DEF".
@@ -129,16 +129,16 @@ namespace ARC2MCF
                                 sw.Close();
                                 break;
                             }
-                            tn = 0;
-                            while (tn < IgnoreKeywordDEF.Count && IgnoreKeywordDEF[tn] != "")
+                            nKeyword = 0;
+                            while (nKeyword < IgnoreKeywordDEF.Count && IgnoreKeywordDEF[nKeyword] != "")
                             {
-                                if (strLine.IndexOf(IgnoreKeywordDEF[tn]) != 0)
+                                if (strLine.IndexOf(IgnoreKeywordDEF[nKeyword]) != 0)
                                 {
-                                    strLine = strLine.Replace(" " + IgnoreKeywordDEF[tn] + " ", " ");
+                                    strLine = strLine.Replace(" " + IgnoreKeywordDEF[nKeyword] + " ", " ");
                                 }
 
 
-                                tn++;
+                                nKeyword++;
                             }
                             // Lines starting with ';' are copied before any end-marker test, so a
                             // commented-out M17 never closes the block.
@@ -372,19 +372,19 @@ namespace ARC2MCF
             while (!sReader.EndOfStream)
             {
                 strLine = sReader.ReadLine();
-                int tn = 0;
+                int nKeyword = 0;
                 // Keyword removal stops at the first empty entry, so a blank line in
                 // IgnoreKeywordDEF.txt disables every keyword after it. A keyword is removed only
                 // between single spaces, and not at all on a line that starts with it. Example:
                 // keyword "KW" turns "DEF NCK KW INT A" into "DEF NCK INT A".
-                while (tn < IgnoreKeywordDEF.Count && IgnoreKeywordDEF[tn] != "")
+                while (nKeyword < IgnoreKeywordDEF.Count && IgnoreKeywordDEF[nKeyword] != "")
                 {
-                    if (strLine.IndexOf(IgnoreKeywordDEF[tn]) != 0)
+                    if (strLine.IndexOf(IgnoreKeywordDEF[nKeyword]) != 0)
                     {
-                        strLine = strLine.Replace(" " + IgnoreKeywordDEF[tn] + " ", " ");
+                        strLine = strLine.Replace(" " + IgnoreKeywordDEF[nKeyword] + " ", " ");
                     }
 
-                    tn++;
+                    nKeyword++;
                 }
 
                 if (strLine != null)
@@ -677,7 +677,7 @@ namespace ARC2MCF
             string strLine;
 
             int m = 0;
-            int tn = 0;
+            int nGUD2INIFiles = 0;
 
             // Returns without building a list when there is no subprog folder beside the selected
             // file.
@@ -696,7 +696,6 @@ namespace ARC2MCF
             }
 
             string[] strDEFFiles = Directory.GetFiles(Directory.GetParent(MachineDlg.strSelectedFile) + "\\subprog\\", "*.DEF");
-            tn = 0;
             foreach (string f in strDEFFiles)
             {
                 string strDEFFile = Path.GetFileNameWithoutExtension(f);
@@ -704,12 +703,12 @@ namespace ARC2MCF
                 // there are, and strGUD2INIFiles must have room for all of them.
                 if (strDEFFile.Contains("_") == false)
                 {
-                    MachineDlg.strGUD2INIFiles[tn] = strDEFFile;
-                    tn++;
+                    MachineDlg.strGUD2INIFiles[nGUD2INIFiles] = strDEFFile;
+                    nGUD2INIFiles++;
 
                 }
             }
-            MachineDlg.nGUD2INIFilesCount = tn;
+            MachineDlg.nGUD2INIFilesCount = nGUD2INIFiles;
 
 
             m = 0;
@@ -803,11 +802,11 @@ namespace ARC2MCF
             {
                 // Lines starting with ';' are skipped. The rest keep their case and are cut only
                 // at '='.
-                if (line.ToString().IndexOf(";") != 0)
+                if (line.IndexOf(";") != 0)
                 {
                     if ((line.ToUpper().Contains("DEF ") && (-1 == line.ToUpper().IndexOf("REDEF "))))
                     {
-                        strLine = line.ToString().Substring(line.ToString().IndexOf("DEF "));
+                        strLine = line.Substring(line.IndexOf("DEF "));
                         if (strLine.Contains("=")) strLine = strLine.Substring(0, strLine.IndexOf("="));
                         result.Add(strLine);
                     }
@@ -1061,9 +1060,9 @@ namespace ARC2MCF
             bExists = VariableExistsInArray(wordsPart[0]);
             if (!bExists)
             {
-                int Count = NumberOfChar(word, ",");
+                int nCommas = NumberOfChar(word, ",");
                 Console.WriteLine(word);
-                if (Count == 0)
+                if (nCommas == 0)
                 {
                     MachineDlg.strGUDVariables[n] = wordsPart[0] + "[";
                     try
@@ -1078,7 +1077,7 @@ namespace ARC2MCF
                     n++;
                 }
 
-                if (Count == 1) ///xxx[100,12]
+                if (nCommas == 1) ///xxx[100,12]
                 {
                     MachineDlg.strGUDVariables[n] = wordsPart[0] + "[";
                     try
@@ -1103,7 +1102,7 @@ namespace ARC2MCF
                     n++;
                 }
 
-                if (Count == 2) ///xxx[100,12,2]
+                if (nCommas == 2) ///xxx[100,12,2]
                 {
                     MachineDlg.strGUDVariables[n] = wordsPart[0] + "[";
                     try
@@ -1166,9 +1165,8 @@ namespace ARC2MCF
         public static int NumberOfChar(string MyString, string Zeichen)
         {
             int n = 0;
-            string s = MyString;
-            for (int i = 0; i < s.Length; i++)
-                if (s[i].ToString() == Zeichen)
+            for (int i = 0; i < MyString.Length; i++)
+                if (MyString[i].ToString() == Zeichen)
                 {
                     n++;
                 }
