@@ -21,7 +21,7 @@ namespace ARC2MCF {
         }
 
         public void GeoAxes_Fill() {
-            string s;
+            string strJointNo;
 
             int j = 1; int id = 10;
             int count = MachineDlg.nChannelNumber;
@@ -29,7 +29,7 @@ namespace ARC2MCF {
                 if (MachineDlg.strChannelName[j - 1] != "") {
                     TabPages[j - 1] = new TabPage();
                     TabPages[j - 1].Parent = this.tabControl1;
-                    TabPages[j - 1].Text = "Channel " + MachineDlg.strChannelName[j - 1].ToString();
+                    TabPages[j - 1].Text = "Channel " + MachineDlg.strChannelName[j - 1];
 
                     for (int i = 0; i < 3; i++) {
                         lblAxes[id + 1] = new Label();
@@ -61,12 +61,12 @@ namespace ARC2MCF {
                         if (MachineDlg.nGeoAxes[MachineDlg.nChannelNameList[j - 1], i] != 0) {
                             try {
                                 if (MachineDlg.MC_AXCONF_MACHAX_USED[j, MachineDlg.nGeoAxes[MachineDlg.nChannelNameList[j - 1], i] - 1] != 0) {
-                                    s = Module_DEF.getJointNumber(MachineDlg.MN_AXCONF_MACHAX_NAME[MachineDlg.MC_AXCONF_MACHAX_USED[j, MachineDlg.nGeoAxes[MachineDlg.nChannelNameList[j - 1], i] - 1]]).ToString();
+                                    strJointNo = Module_DEF.getJointNumber(MachineDlg.MN_AXCONF_MACHAX_NAME[MachineDlg.MC_AXCONF_MACHAX_USED[j, MachineDlg.nGeoAxes[MachineDlg.nChannelNameList[j - 1], i] - 1]]).ToString();
 
                                     Console.WriteLine(MachineDlg.nGeoAxes[MachineDlg.nChannelNameList[j - 1], i]);
                                     Console.WriteLine(MachineDlg.MC_AXCONF_MACHAX_USED[j, MachineDlg.nGeoAxes[MachineDlg.nChannelNameList[j - 1], 0] - 1]);
                                     Console.WriteLine(MachineDlg.MN_AXCONF_MACHAX_NAME[MachineDlg.MC_AXCONF_MACHAX_USED[j, MachineDlg.nGeoAxes[MachineDlg.nChannelNameList[j - 1], i] - 1]].ToString());
-                                    lblAxes[id + 2].Text = MachineDlg.MN_AXCONF_MACHAX_NAME[MachineDlg.MC_AXCONF_MACHAX_USED[j, MachineDlg.nGeoAxes[MachineDlg.nChannelNameList[j - 1], i] - 1]].ToString() + " [" + s + "]";
+                                    lblAxes[id + 2].Text = MachineDlg.MN_AXCONF_MACHAX_NAME[MachineDlg.MC_AXCONF_MACHAX_USED[j, MachineDlg.nGeoAxes[MachineDlg.nChannelNameList[j - 1], i] - 1]].ToString() + " [" + strJointNo + "]";
                                 }
                                 else
                                     lblAxes[id + 2].Text = "---";

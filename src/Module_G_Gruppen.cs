@@ -16,7 +16,7 @@ namespace ARC2MCF
             // stray default.
             string state = "";
 
-            int nParameter = 0;
+            int nParameter;
 
             // choose GCODE_RESET_VALUES[0]
             nParameter = 0;
