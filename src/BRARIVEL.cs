@@ -26,8 +26,8 @@ namespace ARC2MCF
 		public void Button1_Click(System.Object sender, System.EventArgs e)
 		{
 			// Each click opens a new MachineDlg, not the shared static MachineForm.
-			MachineDlg DlgHelp = new MachineDlg();
-			DlgHelp.Show();
+			MachineDlg frmMachineDlg = new MachineDlg();
+			frmMachineDlg.Show();
 		}
 
 		public void Button2_Click(System.Object sender, System.EventArgs e)
