@@ -172,12 +172,12 @@ namespace ARC2MCF
         }
         public static void setChannelNumbersInChannelDataClass()
         {
-            foreach (var nceChannelNumber in nChannelNameList)
+            foreach (var nChannel in nChannelNameList)
             {
                 // Geometry axes and master spindle start as "" so the channel listing can pad
                 // them; usedMachAXList stays null until its first entry is added.
                 theChannelData = new ChannelData();
-                theChannelData.channelName = nceChannelNumber.ToString();
+                theChannelData.channelName = nChannel.ToString();
                 theChannelData.GeoXAxis = "";
                 theChannelData.GeoYAxis = "";
                 theChannelData.GeoZAxis = "";
