@@ -124,7 +124,6 @@ Module Module1
                 Next
             End If
             sDefVariables = Directory.GetFiles(Directory.GetParent(Machine.tbARC_FILE.Text).ToString + "\subprog\", "*.DEF")
-            c = 0
             For Each strDEF_FILE In sDefVariables
                 Dim strFilenameWithoutExt As String = System.IO.Path.GetFileNameWithoutExtension(strDEF_FILE)
                 ' Only definition files whose names contain no underscore are listed for GUD2INI.
@@ -135,7 +134,6 @@ Module Module1
                 End If
             Next
             Machine.nGUD2INIFilesCount = c
-            n = 0
             While n < sDefVariables.Count
                 Console.WriteLine(sDefVariables(n))
                 Using reader As StreamReader = New StreamReader(sDefVariables(n))
@@ -174,32 +172,26 @@ Module Module1
         ' This local list shadows the module-level strVarList, so preset lines are not mixed into
         ' the list filled from definition files.
         Dim strVarList, strPGUD As New List(Of String)
-        Dim nPGUDCount As Integer
 
         If OEM.SMACPGUD_Version.SelectedItem = "04.07.62 (NX11.0 and later)" Then
             PGUD.PGUD_040762()
-            nPGUDCount = Machine.nPGUD040762Count
             strPGUD = Machine.strPGUD_040762
         End If
         If OEM.SMACPGUD_Version.SelectedItem = "04.05.65" Then
             PGUD.PGUD_040565()
-            nPGUDCount = Machine.nPGUD040565Count
             strPGUD = Machine.strPGUD_040565
         End If
         ' Both 04.04.23 entries load the same preset.
         If OEM.SMACPGUD_Version.SelectedItem = "04.04.23 (NX8.5 to NX11.0)" Then
             PGUD.PGUD_040423()
-            nPGUDCount = Machine.nPGUD040423Count
             strPGUD = Machine.strPGUD_040423
         End If
         If OEM.SMACPGUD_Version.SelectedItem = "04.04.23 (NX9.0, NX8.5)" Then
             PGUD.PGUD_040423()
-            nPGUDCount = Machine.nPGUD040423Count
             strPGUD = Machine.strPGUD_040423
         End If
         If OEM.SMACPGUD_Version.SelectedItem = "02.06.57 (NX8.0)" Then
             PGUD.PGUD_020657()
-            nPGUDCount = Machine.nPGUD020657Count
             strPGUD = Machine.strPGUD_020657
         End If
         ' For "None" no list is added and nGUDVariables is left unchanged. A selection matching no
@@ -353,11 +345,6 @@ Module Module1
         ' full, such as "ARR[3,4]".
         While Machine.strGUDVariables(n) <> Nothing And n < 2000
             If Machine.nGUDArrayVariables(n, 3) <> Nothing Then
-                Dim strVariableAndIndexes, strX1, strY1, strZ1 As String
-                strVariableAndIndexes = Machine.strGUDVariables(n)
-                strX1 = Machine.nGUDArrayVariables(n, 1)
-                strY1 = Machine.nGUDArrayVariables(n, 2)
-                strZ1 = Machine.nGUDArrayVariables(n, 3)
                 PrintLine(21, Machine.strGUDVariables(n) + Machine.nGUDArrayVariables(n, 1).ToString + "," + Machine.nGUDArrayVariables(n, 2).ToString + "," + Machine.nGUDArrayVariables(n, 3).ToString + "]")
             Else
                 If Machine.nGUDArrayVariables(n, 2) <> Nothing Then
