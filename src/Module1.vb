@@ -109,7 +109,7 @@ Module Module1
 
     Public Sub CreateVariablesList()
         Dim strLine As String
-        Dim n As Integer = 0
+        Dim m As Integer = 0
         Dim c As Integer = 0
         Dim sDefVariables() As String
         Dim strGUDFiles As String
@@ -134,9 +134,9 @@ Module Module1
                 End If
             Next
             Machine.nGUD2INIFilesCount = c
-            While n < sDefVariables.Count
-                Console.WriteLine(sDefVariables(n))
-                Using reader As StreamReader = New StreamReader(sDefVariables(n))
+            While m < sDefVariables.Count
+                Console.WriteLine(sDefVariables(m))
+                Using reader As StreamReader = New StreamReader(sDefVariables(m))
                     strLine = reader.ReadLine()
                     While Not strLine Is Nothing
                         ' The keyword test ignores case, but the cut below looks for "DEF " in
@@ -160,7 +160,7 @@ Module Module1
                         strLine = reader.ReadLine()
                     End While
                 End Using
-                n += 1
+                m += 1
             End While
             AddVariablesToGUDList(strVarList)
             If Machine.debugMode = True Then WriteDebugGUDVariables()
@@ -336,29 +336,29 @@ Module Module1
     End Sub
 
     Public Sub WriteDebugGUDVariables()
-        Dim n As Integer = 0
+        Dim m As Integer = 0
         If Directory.Exists(Directory.GetParent(Machine.tbARC_FILE.Text).ToString + "\debug") = False Then
             Directory.CreateDirectory(Directory.GetParent(Machine.tbARC_FILE.Text).ToString + "\debug")
         End If
         FileOpen(21, Directory.GetParent(Machine.tbARC_FILE.Text).ToString + "\debug\" + "GUDVarList.log", OpenMode.Output)
         ' Stops at the first empty name or after 2000 entries. Array names are written back in
         ' full, such as "ARR[3,4]".
-        While Machine.strGUDVariables(n) <> Nothing And n < 2000
-            If Machine.nGUDArrayVariables(n, 3) <> Nothing Then
-                PrintLine(21, Machine.strGUDVariables(n) + Machine.nGUDArrayVariables(n, 1).ToString + "," + Machine.nGUDArrayVariables(n, 2).ToString + "," + Machine.nGUDArrayVariables(n, 3).ToString + "]")
+        While Machine.strGUDVariables(m) <> Nothing And m < 2000
+            If Machine.nGUDArrayVariables(m, 3) <> Nothing Then
+                PrintLine(21, Machine.strGUDVariables(m) + Machine.nGUDArrayVariables(m, 1).ToString + "," + Machine.nGUDArrayVariables(m, 2).ToString + "," + Machine.nGUDArrayVariables(m, 3).ToString + "]")
             Else
-                If Machine.nGUDArrayVariables(n, 2) <> Nothing Then
-                    PrintLine(21, Machine.strGUDVariables(n) + Machine.nGUDArrayVariables(n, 1).ToString + "," + Machine.nGUDArrayVariables(n, 2).ToString + "]")
+                If Machine.nGUDArrayVariables(m, 2) <> Nothing Then
+                    PrintLine(21, Machine.strGUDVariables(m) + Machine.nGUDArrayVariables(m, 1).ToString + "," + Machine.nGUDArrayVariables(m, 2).ToString + "]")
                 Else
-                    If Machine.nGUDArrayVariables(n, 1) <> Nothing Then
-                        PrintLine(21, Machine.strGUDVariables(n) + Machine.nGUDArrayVariables(n, 1).ToString + "]")
+                    If Machine.nGUDArrayVariables(m, 1) <> Nothing Then
+                        PrintLine(21, Machine.strGUDVariables(m) + Machine.nGUDArrayVariables(m, 1).ToString + "]")
                     Else
-                        PrintLine(21, Machine.strGUDVariables(n))
+                        PrintLine(21, Machine.strGUDVariables(m))
 
                     End If
                 End If
             End If
-            n = n + 1
+            m = m + 1
         End While
         FileClose(21)
     End Sub
@@ -380,13 +380,13 @@ Module Module1
     End Function
 
     Public Function VariableExistsInArray(word As String)
-        Dim n As Integer = 0
+        Dim m As Integer = 0
         ' The scan stops at the first empty slot, so names must be stored without gaps.
-        While Machine.strGUDVariables(n) <> ""
-            If Machine.strGUDVariables(n) = word.Trim Or Machine.strGUDVariables(n) = word.Trim + "[" Then
+        While Machine.strGUDVariables(m) <> ""
+            If Machine.strGUDVariables(m) = word.Trim Or Machine.strGUDVariables(m) = word.Trim + "[" Then
                 Return True
             End If
-            n += 1
+            m += 1
         End While
         Return False
     End Function
