@@ -109,7 +109,7 @@ Module Module1
 
     Public Sub CreateVariablesList()
         Dim strLine As String
-        Dim n As Integer = 0
+        Dim m As Integer = 0
         Dim c As Integer = 0
         Dim sDefVariables() As String
         Dim strGUDFiles As String
@@ -124,7 +124,6 @@ Module Module1
                 Next
             End If
             sDefVariables = Directory.GetFiles(Directory.GetParent(Machine.tbARC_FILE.Text).ToString + "\subprog\", "*.DEF")
-            c = 0
             For Each strDEF_FILE In sDefVariables
                 Dim strFilenameWithoutExt As String = System.IO.Path.GetFileNameWithoutExtension(strDEF_FILE)
                 ' Only definition files whose names contain no underscore are listed for GUD2INI.
@@ -135,10 +134,9 @@ Module Module1
                 End If
             Next
             Machine.nGUD2INIFilesCount = c
-            n = 0
-            While n < sDefVariables.Count
-                Console.WriteLine(sDefVariables(n))
-                Using reader As StreamReader = New StreamReader(sDefVariables(n))
+            While m < sDefVariables.Count
+                Console.WriteLine(sDefVariables(m))
+                Using reader As StreamReader = New StreamReader(sDefVariables(m))
                     strLine = reader.ReadLine()
                     While Not strLine Is Nothing
                         ' The keyword test ignores case, but the cut below looks for "DEF " in
@@ -162,7 +160,7 @@ Module Module1
                         strLine = reader.ReadLine()
                     End While
                 End Using
-                n += 1
+                m += 1
             End While
             AddVariablesToGUDList(strVarList)
             If Machine.debugMode = True Then WriteDebugGUDVariables()
@@ -174,32 +172,26 @@ Module Module1
         ' This local list shadows the module-level strVarList, so preset lines are not mixed into
         ' the list filled from definition files.
         Dim strVarList, strPGUD As New List(Of String)
-        Dim nPGUDCount As Integer
 
         If OEM.SMACPGUD_Version.SelectedItem = "04.07.62 (NX11.0 and later)" Then
             PGUD.PGUD_040762()
-            nPGUDCount = Machine.nPGUD040762Count
             strPGUD = Machine.strPGUD_040762
         End If
         If OEM.SMACPGUD_Version.SelectedItem = "04.05.65" Then
             PGUD.PGUD_040565()
-            nPGUDCount = Machine.nPGUD040565Count
             strPGUD = Machine.strPGUD_040565
         End If
         ' Both 04.04.23 entries load the same preset.
         If OEM.SMACPGUD_Version.SelectedItem = "04.04.23 (NX8.5 to NX11.0)" Then
             PGUD.PGUD_040423()
-            nPGUDCount = Machine.nPGUD040423Count
             strPGUD = Machine.strPGUD_040423
         End If
         If OEM.SMACPGUD_Version.SelectedItem = "04.04.23 (NX9.0, NX8.5)" Then
             PGUD.PGUD_040423()
-            nPGUDCount = Machine.nPGUD040423Count
             strPGUD = Machine.strPGUD_040423
         End If
         If OEM.SMACPGUD_Version.SelectedItem = "02.06.57 (NX8.0)" Then
             PGUD.PGUD_020657()
-            nPGUDCount = Machine.nPGUD020657Count
             strPGUD = Machine.strPGUD_020657
         End If
         ' For "None" no list is added and nGUDVariables is left unchanged. A selection matching no
@@ -344,34 +336,29 @@ Module Module1
     End Sub
 
     Public Sub WriteDebugGUDVariables()
-        Dim n As Integer = 0
+        Dim m As Integer = 0
         If Directory.Exists(Directory.GetParent(Machine.tbARC_FILE.Text).ToString + "\debug") = False Then
             Directory.CreateDirectory(Directory.GetParent(Machine.tbARC_FILE.Text).ToString + "\debug")
         End If
         FileOpen(21, Directory.GetParent(Machine.tbARC_FILE.Text).ToString + "\debug\" + "GUDVarList.log", OpenMode.Output)
         ' Stops at the first empty name or after 2000 entries. Array names are written back in
         ' full, such as "ARR[3,4]".
-        While Machine.strGUDVariables(n) <> Nothing And n < 2000
-            If Machine.nGUDArrayVariables(n, 3) <> Nothing Then
-                Dim strVariableAndIndexes, strX1, strY1, strZ1 As String
-                strVariableAndIndexes = Machine.strGUDVariables(n)
-                strX1 = Machine.nGUDArrayVariables(n, 1)
-                strY1 = Machine.nGUDArrayVariables(n, 2)
-                strZ1 = Machine.nGUDArrayVariables(n, 3)
-                PrintLine(21, Machine.strGUDVariables(n) + Machine.nGUDArrayVariables(n, 1).ToString + "," + Machine.nGUDArrayVariables(n, 2).ToString + "," + Machine.nGUDArrayVariables(n, 3).ToString + "]")
+        While Machine.strGUDVariables(m) <> Nothing And m < 2000
+            If Machine.nGUDArrayVariables(m, 3) <> Nothing Then
+                PrintLine(21, Machine.strGUDVariables(m) + Machine.nGUDArrayVariables(m, 1).ToString + "," + Machine.nGUDArrayVariables(m, 2).ToString + "," + Machine.nGUDArrayVariables(m, 3).ToString + "]")
             Else
-                If Machine.nGUDArrayVariables(n, 2) <> Nothing Then
-                    PrintLine(21, Machine.strGUDVariables(n) + Machine.nGUDArrayVariables(n, 1).ToString + "," + Machine.nGUDArrayVariables(n, 2).ToString + "]")
+                If Machine.nGUDArrayVariables(m, 2) <> Nothing Then
+                    PrintLine(21, Machine.strGUDVariables(m) + Machine.nGUDArrayVariables(m, 1).ToString + "," + Machine.nGUDArrayVariables(m, 2).ToString + "]")
                 Else
-                    If Machine.nGUDArrayVariables(n, 1) <> Nothing Then
-                        PrintLine(21, Machine.strGUDVariables(n) + Machine.nGUDArrayVariables(n, 1).ToString + "]")
+                    If Machine.nGUDArrayVariables(m, 1) <> Nothing Then
+                        PrintLine(21, Machine.strGUDVariables(m) + Machine.nGUDArrayVariables(m, 1).ToString + "]")
                     Else
-                        PrintLine(21, Machine.strGUDVariables(n))
+                        PrintLine(21, Machine.strGUDVariables(m))
 
                     End If
                 End If
             End If
-            n = n + 1
+            m = m + 1
         End While
         FileClose(21)
     End Sub
@@ -393,13 +380,13 @@ Module Module1
     End Function
 
     Public Function VariableExistsInArray(word As String)
-        Dim n As Integer = 0
+        Dim m As Integer = 0
         ' The scan stops at the first empty slot, so names must be stored without gaps.
-        While Machine.strGUDVariables(n) <> ""
-            If Machine.strGUDVariables(n) = word.Trim Or Machine.strGUDVariables(n) = word.Trim + "[" Then
+        While Machine.strGUDVariables(m) <> ""
+            If Machine.strGUDVariables(m) = word.Trim Or Machine.strGUDVariables(m) = word.Trim + "[" Then
                 Return True
             End If
-            n += 1
+            m += 1
         End While
         Return False
     End Function
