@@ -1589,9 +1589,9 @@ namespace ARC2MCF
                     }
                     n = strZeile.Trim().Length;
                 }
-                foreach (string strLine in INIContent)
+                foreach (string strElem in INIContent)
                 {
-                    strZeile = strLine.ToString();
+                    strZeile = strElem.ToString();
                     if (strZeile != null)
                     {
                         words = strZeile.Split(new char[] { ' ', '[', ']', '=', '(', ')', ',', '"' }, StringSplitOptions.RemoveEmptyEntries);
@@ -2146,7 +2146,7 @@ namespace ARC2MCF
                     nScalingFactor = 1.0;
                 }
                 string[] strUnknown_MD = new string[10];
-                string MD_string = "";
+                string strMessage = "";
                 int nCounter = 0;
                 if (nMotionPrecision == 0.0)
                 {
@@ -2164,10 +2164,10 @@ namespace ARC2MCF
                 {
                     while (i < nCounter)
                     {
-                        MD_string = MD_string + Environment.NewLine + strUnknown_MD[i];
+                        strMessage = strMessage + Environment.NewLine + strUnknown_MD[i];
                         i = i + 1;
                     }
-                    MessageBox.Show("No information available about:" + MD_string);
+                    MessageBox.Show("No information available about:" + strMessage);
                 }
             }
         }
@@ -3139,8 +3139,8 @@ namespace ARC2MCF
                     // holds the GUD list, the SMAC or PMAC and PGUD lines, CHANDATA_<n>, an
                     // optional TO_INI-<n> call, user code DEFINEs, the initial G-code state and
                     // RET.
-                    string file2name = strTargetPath + "\\" + tbMachineName.Text + "-" + nChannelName[ch - 1].ToString() + ".ini";
-                    StreamWriter streamWriter = new StreamWriter(file2name);
+                    string strINIFileName = strTargetPath + "\\" + tbMachineName.Text + "-" + nChannelName[ch - 1].ToString() + ".ini";
+                    StreamWriter streamWriter = new StreamWriter(strINIFileName);
                     for (int m = 0; m < nGUD2INIFilesCount; m++)
                     {
                         streamWriter.WriteLine(strGUD2INIFiles[m]);
@@ -3212,7 +3212,7 @@ namespace ARC2MCF
             int i = 0;
             int nGUDCount = 0;
             int nTemp = 0;
-            int nUVIndex = 0;
+            int nUV = 0;
             int nChannel = 0;
             int nValue = 0;
             int j = 0;
@@ -3370,11 +3370,11 @@ namespace ARC2MCF
                                 {
                                     break;
                                 }
-                                string value1 = ((a == -1 && b != 0) ? strZeile.Substring(0, b) : strZeile.Substring(0, a));
+                                string strLineName = ((a == -1 && b != 0) ? strZeile.Substring(0, b) : strZeile.Substring(0, a));
                                 a = strGUDVariables[i].IndexOf("[");
                                 b = strGUDVariables[i].IndexOf("=");
-                                string value2 = ((a == -1 && b == -1) ? strGUDVariables[i].Trim() : ((a == -1 && b != -1) ? strZeile.Substring(0, b) : strZeile.Substring(0, a)));
-                                if (value1 == value2)
+                                string strGUDName = ((a == -1 && b == -1) ? strGUDVariables[i].Trim() : ((a == -1 && b != -1) ? strZeile.Substring(0, b) : strZeile.Substring(0, a)));
+                                if (strLineName == strGUDName)
                                 {
                                     bIdentified = true;
                                     // For array variables every index in the line must be below
@@ -3422,19 +3422,19 @@ namespace ARC2MCF
                         // after a GUD match above. This is a case-sensitive substring test, and
                         // the entries were upper-cased on load, so an entry ABC also drops a line
                         // containing ABCD.
-                        while (nUVIndex < nUVCount)
+                        while (nUV < nUVCount)
                         {
-                            if (!strZeile.Contains(strUV[nUVIndex]) && strUV[nUVIndex] != null)
+                            if (!strZeile.Contains(strUV[nUV]) && strUV[nUV] != null)
                             {
-                                nUVIndex++;
+                                nUV++;
                             }
                             else
                             {
                                 bIdentified = false;
-                                nUVIndex++;
+                                nUV++;
                             }
                         }
-                        nUVIndex = 0;
+                        nUV = 0;
                         if (bIdentified)
                         {
                             FormatString();
@@ -3992,10 +3992,10 @@ namespace ARC2MCF
             checked
             {
                 int nVersion = 0;
-                string[] strParts = OEM.NXVersionList.SelectedItem.ToString().Split(' ');
+                string[] strVersionWords = OEM.NXVersionList.SelectedItem.ToString().Split(' ');
                 try
                 {
-                    nVersion = int.Parse(strParts[1]);
+                    nVersion = int.Parse(strVersionWords[1]);
                 }
                 catch (Exception)
                 {
@@ -4119,13 +4119,13 @@ namespace ARC2MCF
         /// </summary>
         public static void FormatString()
         {
-            int nQuotesNumber = StrCount(strZeile, "'");
-            if (nQuotesNumber == 1 || nQuotesNumber == 3)
+            int nQuotes = StrCount(strZeile, "'");
+            if (nQuotes == 1 || nQuotes == 3)
             {
                 strZeile = strZeile.Substring(0, strZeile.LastIndexOf("'"));
             }
-            nQuotesNumber = StrCount(strZeile, "\"");
-            if (nQuotesNumber == 1 || nQuotesNumber == 3)
+            nQuotes = StrCount(strZeile, "\"");
+            if (nQuotes == 1 || nQuotes == 3)
             {
                 strZeile += "\"";
             }
@@ -4740,15 +4740,15 @@ namespace ARC2MCF
         /// </summary>
         public static void btn_Click(object sender, EventArgs e)
         {
-            string[] MyControlName = sender.ToString().Split(':');
-            int axControl = Convert.ToInt32(MyControlName[1].Trim().Substring(2));
-            if (strJointType[axControl] == "1" && strJointTypeIsModulo[axControl] == "1" && nAxisIsSpindle[axControl] == 0)
+            string[] strSenderParts = sender.ToString().Split(':');
+            int nJointIndex = Convert.ToInt32(strSenderParts[1].Trim().Substring(2));
+            if (strJointType[nJointIndex] == "1" && strJointTypeIsModulo[nJointIndex] == "1" && nAxisIsSpindle[nJointIndex] == 0)
             {
-                AxisInformation_Modulo.AxisProperties(axControl);
+                AxisInformation_Modulo.AxisProperties(nJointIndex);
             }
             else
             {
-                AxisInformation.AxisProperties(axControl);
+                AxisInformation.AxisProperties(nJointIndex);
             }
         }
 

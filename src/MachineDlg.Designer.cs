@@ -178,7 +178,7 @@ namespace ARC2MCF
         /// </summary>
         public void InitializeComponent()
         {
-            System.ComponentModel.ComponentResourceManager componentResourceManager = new System.ComponentModel.ComponentResourceManager(typeof(ARC2MCF.MachineDlg));
+            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(ARC2MCF.MachineDlg));
             components = new System.ComponentModel.Container();
             toolTip1 = new System.Windows.Forms.ToolTip(components);
             gbMachineName = new System.Windows.Forms.GroupBox();
@@ -545,7 +545,7 @@ namespace ARC2MCF
             Controls.Add(groupBox2);
             Controls.Add(gbMachineName);
             Controls.Add(pnlOptions);
-            Icon = (System.Drawing.Icon)componentResourceManager.GetObject("$this.Icon");
+            Icon = (System.Drawing.Icon)resources.GetObject("$this.Icon");
             MaximizeBox = false;
             MaximumSize = new System.Drawing.Size(1272, 981);
             MinimizeBox = false;

@@ -557,20 +557,19 @@ namespace ARC2MCF
             }
         }
         /// <summary>
-        /// The local nChannelName is only a
-        /// counter from 0 to 8, compared as text with strChannelName at index nIndex-1. nIndex must
-        /// be at least 1. A name of "0" and no match both return 0.
+        /// nChannel is a counter from 0 to 8, compared as text with strChannelName at index nIndex-1.
+        /// nIndex must be at least 1. A name of "0" and no match both return 0.
         /// </summary>
         public static int GetChannelNameFromIndex(int nIndex)
         {
-            int nChannelName = 0;
-            while (nChannelName < 9)
+            int nChannel = 0;
+            while (nChannel < 9)
             {
-                if (strChannelName[nIndex - 1] == nChannelName.ToString())
+                if (strChannelName[nIndex - 1] == nChannel.ToString())
                 {
-                    return nChannelName;
+                    return nChannel;
                 }
-                nChannelName++;
+                nChannel++;
             }
             return 0;
         }
