@@ -20,7 +20,7 @@ namespace ARC2MCF
 			base.Dispose(disposing);
 		}
 
-		public static bool flag;
+		public static bool bCancelled;
 		public static OEM OEMForm = new OEM();
 
 		public static MachineDlg MachineForm = new MachineDlg();

@@ -32,7 +32,7 @@ namespace ARC2MCF
 
 		public void Button2_Click(System.Object sender, System.EventArgs e)
 		{
-			BRARIVEL.flag = true;
+			BRARIVEL.bCancelled = true;
 			this.Close();
 			BRARIVEL.OEMForm.Show();
 		}

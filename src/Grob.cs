@@ -134,7 +134,7 @@ namespace ARC2MCF
 		/// Set by Cancel and cleared when the dialog loads. It tells Grob_FormClosed whether to
 		/// show OEM again or close it.
 		/// </summary>
-		public static bool flag;
+		public static bool bCancelled;
 		
 		[System.Diagnostics.DebuggerStepThrough()]
 		public Grob()
@@ -159,7 +159,7 @@ namespace ARC2MCF
 		{
 			// Must be set before Close, because Close raises FormClosed at once and the handler
 			// reads the flag there.
-			flag = true;
+			bCancelled = true;
 			Close();
 			OEM.Show();
 		}
@@ -171,7 +171,7 @@ namespace ARC2MCF
 		/// </summary>
 		public void Grob_FormClosed(System.Object sender, System.Windows.Forms.FormClosedEventArgs e)
 		{
-			if (flag) {
+			if (bCancelled) {
                 OEM.Show();
 			} else {
                 OEM.BeginInvoke(new MethodInvoker(OEM.Close));
@@ -183,7 +183,7 @@ namespace ARC2MCF
 		/// </summary>
 		public void Grob_Load(System.Object sender, System.EventArgs e)
 		{
-			flag = false;
+			bCancelled = false;
 			bDBNCI_typGxxxAxx = DBNCI_typGxxxAxx.Checked;
 			bDBNCI_typGxxxBxx = DBNCI_typGxxxBxx.Checked;
 			bDBNCI_typGxxxABxx = DBNCI_typGxxxABxx.Checked;

@@ -78,7 +78,7 @@ namespace ARC2MCF
 		/// <summary>
 		/// Set only by Cancel. It tells Index_FormClosed whether to show OEM again or close it.
 		/// </summary>
-		public static bool flag;
+		public static bool bCancelled;
 		
 		[System.Diagnostics.DebuggerStepThrough()]
 		public Index()
@@ -98,7 +98,7 @@ namespace ARC2MCF
 		{
 			// Must be set before Close, because Close raises FormClosed at once and the handler
 			// reads the flag there.
-			flag = true;
+			bCancelled = true;
 			Close();
 			OEM.Show();
 		}
@@ -110,7 +110,7 @@ namespace ARC2MCF
 		/// </summary>
 		public void Index_FormClosed(System.Object sender, System.Windows.Forms.FormClosedEventArgs e)
 		{
-			if (flag) {
+			if (bCancelled) {
                 OEM.Show();
 			} else {
                 OEM.BeginInvoke(new MethodInvoker(OEM.Close));

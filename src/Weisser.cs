@@ -26,7 +26,7 @@ namespace ARC2MCF
 		/// <summary>
 		/// Set only by Cancel. It tells Weisser_FormClosed whether to show OEM again or close it.
 		/// </summary>
-		public static bool flag;
+		public static bool bCancelled;
 		
 		[System.Diagnostics.DebuggerStepThrough()]
 		public Weisser()
@@ -46,7 +46,7 @@ namespace ARC2MCF
 		{
 			// Must be set before Close, because Close raises FormClosed at once and the handler
 			// reads the flag there.
-			flag = true;
+			bCancelled = true;
 			Close();
 			OEM.Show();
 		}
@@ -58,7 +58,7 @@ namespace ARC2MCF
 		/// </summary>
 		public void Weisser_FormClosed(System.Object sender, System.Windows.Forms.FormClosedEventArgs e)
 		{
-			if (flag) {
+			if (bCancelled) {
                 OEM.Show();
 			} else {
                 OEM.BeginInvoke(new MethodInvoker(OEM.Close));
