@@ -28,7 +28,7 @@ Module Module1
     ''' Shared write position in Machine.strGUDVariables. It is never reset here, so each call to
     ''' AddVariablesToGUDList appends after the earlier entries.
     ''' </summary>
-    Public n As Integer = 0
+    Public nGUDVariableCount As Integer = 0
     Public strVarList As New List(Of String)
 
     Public Sub OpenFile(sFilename)
@@ -253,9 +253,9 @@ Module Module1
                                     words(i) = Mid(words(i), 1, InStr(words(i), ",") - 1)
                                 End If
                                 If VariableExistsInArray(words(i)) = False Then
-                                    Machine.strGUDVariables(n) = words(i)
+                                    Machine.strGUDVariables(nGUDVariableCount) = words(i)
                                     Console.WriteLine(words(i))
-                                    n += 1
+                                    nGUDVariableCount += 1
                                 End If
                             End If
                         End If
@@ -270,19 +270,19 @@ Module Module1
                         ' after words(3) are split at "," too, with ";" removed.
                         wordsPart = words(3).Split(New String() {","}, StringSplitOptions.RemoveEmptyEntries)
                         For Each newWord In wordsPart
-                            Machine.strGUDVariables(n) = newWord.Trim
-                            n += 1
+                            Machine.strGUDVariables(nGUDVariableCount) = newWord.Trim
+                            nGUDVariableCount += 1
                         Next
                         For j As Integer = 4 To words.Length - 1
                             For Each newWord In words(j).Replace(";", "").Split(New String() {","}, StringSplitOptions.RemoveEmptyEntries)
-                                Machine.strGUDVariables(n) = newWord.Trim
-                                n += 1
+                                Machine.strGUDVariables(nGUDVariableCount) = newWord.Trim
+                                nGUDVariableCount += 1
                             Next
                         Next
                     Else
                         If VariableExistsInArray(words(3)) = False Then
-                            Machine.strGUDVariables(n) = words(3).Trim
-                            n += 1
+                            Machine.strGUDVariables(nGUDVariableCount) = words(3).Trim
+                            nGUDVariableCount += 1
                         End If
                     End If
                 End If
@@ -290,7 +290,7 @@ Module Module1
             ' Restarts at the first name for the next line.
             i = 3
         Next
-        Machine.nGUDVariables = n
+        Machine.nGUDVariables = nGUDVariableCount
     End Sub
 
     ''' <summary>
@@ -302,25 +302,25 @@ Module Module1
         If Not VariableExistsInArray(wordsPart(0)) Then
             Dim c As Integer = NumberOfChar(word, ",")
             If c = 0 Then
-                Machine.strGUDVariables(n) = wordsPart(0) + "["
-                Machine.nGUDArrayVariables(n, 1) = wordsPart(1)
+                Machine.strGUDVariables(nGUDVariableCount) = wordsPart(0) + "["
+                Machine.nGUDArrayVariables(nGUDVariableCount, 1) = wordsPart(1)
                 Console.WriteLine(wordsPart(0))
-                n += 1
+                nGUDVariableCount += 1
             End If
             If c = 1 Then
-                Machine.strGUDVariables(n) = wordsPart(0) + "["
-                Machine.nGUDArrayVariables(n, 1) = wordsPart(1)
-                Machine.nGUDArrayVariables(n, 2) = wordsPart(2)
+                Machine.strGUDVariables(nGUDVariableCount) = wordsPart(0) + "["
+                Machine.nGUDArrayVariables(nGUDVariableCount, 1) = wordsPart(1)
+                Machine.nGUDArrayVariables(nGUDVariableCount, 2) = wordsPart(2)
                 Console.WriteLine(wordsPart(0))
-                n += 1
+                nGUDVariableCount += 1
             End If
             If c = 2 Then
-                Machine.strGUDVariables(n) = wordsPart(0) + "["
-                Machine.nGUDArrayVariables(n, 1) = wordsPart(1)
-                Machine.nGUDArrayVariables(n, 2) = wordsPart(2)
-                Machine.nGUDArrayVariables(n, 3) = wordsPart(3)
+                Machine.strGUDVariables(nGUDVariableCount) = wordsPart(0) + "["
+                Machine.nGUDArrayVariables(nGUDVariableCount, 1) = wordsPart(1)
+                Machine.nGUDArrayVariables(nGUDVariableCount, 2) = wordsPart(2)
+                Machine.nGUDArrayVariables(nGUDVariableCount, 3) = wordsPart(3)
                 Console.WriteLine(wordsPart(0))
-                n += 1
+                nGUDVariableCount += 1
             End If
         End If
     End Sub

@@ -32,7 +32,7 @@ namespace ARC2MCF
         /// by AddVariablesToGUDList and AddGUDArrayVariables. Nothing in this class resets it, so
         /// later calls append after earlier entries.
         /// </summary>
-        public static int n = 0;
+        public static int nGUDVariableCount = 0;
         /// <summary>
         /// These are shared scratch arrays. AddGUDArrayVariables overwrites wordsPart while
         /// AddVariablesToGUDList is still walking words.
@@ -979,9 +979,9 @@ namespace ARC2MCF
 
                                     if (!VariableExistsInArray(words[m]))
                                     {
-                                        MachineDlg.strGUDVariables[n] = words[m];
+                                        MachineDlg.strGUDVariables[nGUDVariableCount] = words[m];
                                         Console.WriteLine(words[m]);
-                                        n++;
+                                        nGUDVariableCount++;
                                     }
                                 }
 
@@ -1014,15 +1014,15 @@ namespace ARC2MCF
                                 wordsPart = words[3].Split(new Char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
                                 foreach (string strSub in wordsPart)
                                 {
-                                    MachineDlg.strGUDVariables[n] = strSub.Trim();
-                                    n++;
+                                    MachineDlg.strGUDVariables[nGUDVariableCount] = strSub.Trim();
+                                    nGUDVariableCount++;
                                 }
                                 for (int m2 = 4; m2 < words.Length; m2++)
                                 {
                                     foreach (string strSub in words[m2].Replace(";", "").Split(new Char[] { ',' }, StringSplitOptions.RemoveEmptyEntries))
                                     {
-                                        MachineDlg.strGUDVariables[n] = strSub.Trim();
-                                        n++;
+                                        MachineDlg.strGUDVariables[nGUDVariableCount] = strSub.Trim();
+                                        nGUDVariableCount++;
                                     }
                                 }
                             }
@@ -1030,8 +1030,8 @@ namespace ARC2MCF
                             {
                                 if (!VariableExistsInArray(words[3]))
                                 {
-                                    MachineDlg.strGUDVariables[n] = words[3].Trim();
-                                    n++;
+                                    MachineDlg.strGUDVariables[nGUDVariableCount] = words[3].Trim();
+                                    nGUDVariableCount++;
                                 }
 
                             }
@@ -1042,7 +1042,7 @@ namespace ARC2MCF
                 // words.Count().
                 m = 3;
             }
-            MachineDlg.nGUDVariables = n;
+            MachineDlg.nGUDVariables = nGUDVariableCount;
         }
 
         /// <summary>
@@ -1050,7 +1050,7 @@ namespace ARC2MCF
         /// 1 to 3 of nGUDArrayVariables; slot 0 is not used. The comma count gives the dimension
         /// count: "B[3,4" has one comma, so it has two sizes, 3 and 4. A size that is missing or
         /// does not parse as an integer is stored as 100. With three or more commas, nothing is
-        /// stored and n does not move.
+        /// stored and nGUDVariableCount does not move.
         /// </summary>
         public static void AddGUDArrayVariables(string word)
         {
@@ -1064,76 +1064,76 @@ namespace ARC2MCF
                 Console.WriteLine(word);
                 if (nCommas == 0)
                 {
-                    MachineDlg.strGUDVariables[n] = wordsPart[0] + "[";
+                    MachineDlg.strGUDVariables[nGUDVariableCount] = wordsPart[0] + "[";
                     try
                     {
-                        MachineDlg.nGUDArrayVariables[n, 1] = int.Parse(wordsPart[1]);
+                        MachineDlg.nGUDArrayVariables[nGUDVariableCount, 1] = int.Parse(wordsPart[1]);
                     }
                     catch (Exception)
                     {
-                        MachineDlg.nGUDArrayVariables[n, 1] = 100;
+                        MachineDlg.nGUDArrayVariables[nGUDVariableCount, 1] = 100;
                     }
                     Console.WriteLine(wordsPart[0]);
-                    n++;
+                    nGUDVariableCount++;
                 }
 
                 if (nCommas == 1) ///xxx[100,12]
                 {
-                    MachineDlg.strGUDVariables[n] = wordsPart[0] + "[";
+                    MachineDlg.strGUDVariables[nGUDVariableCount] = wordsPart[0] + "[";
                     try
                     {
-                        MachineDlg.nGUDArrayVariables[n, 1] = int.Parse(wordsPart[1]);
+                        MachineDlg.nGUDArrayVariables[nGUDVariableCount, 1] = int.Parse(wordsPart[1]);
                     }
                     catch (Exception)
                     {
-                        MachineDlg.nGUDArrayVariables[n, 1] = 100;
+                        MachineDlg.nGUDArrayVariables[nGUDVariableCount, 1] = 100;
                     }
 
                     try
                     {
-                        MachineDlg.nGUDArrayVariables[n, 2] = int.Parse(wordsPart[2]);
+                        MachineDlg.nGUDArrayVariables[nGUDVariableCount, 2] = int.Parse(wordsPart[2]);
                     }
                     catch (Exception)
                     {
-                        MachineDlg.nGUDArrayVariables[n, 2] = 100;
+                        MachineDlg.nGUDArrayVariables[nGUDVariableCount, 2] = 100;
                     }
 
                     Console.WriteLine(wordsPart[0]);
-                    n++;
+                    nGUDVariableCount++;
                 }
 
                 if (nCommas == 2) ///xxx[100,12,2]
                 {
-                    MachineDlg.strGUDVariables[n] = wordsPart[0] + "[";
+                    MachineDlg.strGUDVariables[nGUDVariableCount] = wordsPart[0] + "[";
                     try
                     {
-                        MachineDlg.nGUDArrayVariables[n, 1] = int.Parse(wordsPart[1]);
+                        MachineDlg.nGUDArrayVariables[nGUDVariableCount, 1] = int.Parse(wordsPart[1]);
                     }
                     catch (Exception)
                     {
-                        MachineDlg.nGUDArrayVariables[n, 1] = 100;
+                        MachineDlg.nGUDArrayVariables[nGUDVariableCount, 1] = 100;
                     }
 
                     try
                     {
-                        MachineDlg.nGUDArrayVariables[n, 2] = int.Parse(wordsPart[2]);
+                        MachineDlg.nGUDArrayVariables[nGUDVariableCount, 2] = int.Parse(wordsPart[2]);
                     }
                     catch (Exception)
                     {
-                        MachineDlg.nGUDArrayVariables[n, 2] = 100;
+                        MachineDlg.nGUDArrayVariables[nGUDVariableCount, 2] = 100;
                     }
 
                     try
                     {
-                        MachineDlg.nGUDArrayVariables[n, 3] = int.Parse(wordsPart[3]);
+                        MachineDlg.nGUDArrayVariables[nGUDVariableCount, 3] = int.Parse(wordsPart[3]);
                     }
                     catch (Exception)
                     {
-                        MachineDlg.nGUDArrayVariables[n, 3] = 100;
+                        MachineDlg.nGUDArrayVariables[nGUDVariableCount, 3] = 100;
                     }
 
                     Console.WriteLine(wordsPart[0]);
-                    n++;
+                    nGUDVariableCount++;
                 }
             }
         }
