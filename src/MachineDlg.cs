@@ -598,15 +598,15 @@ namespace ARC2MCF
                 }
             }
 
-            int oldheigth = 0;
+            int oldheight = 0;
             int newheight = 0;
-            oldheigth = this.gbAvailableAxes.Height;
+            oldheight = this.gbAvailableAxes.Height;
             // The group box grows to fit the lower block's channel rows. The form height changes
             // by the same difference against ydim, which keeps its other sections in place.
             newheight = zstart + nChannelNumber * rowheight + 30;
             this.gbAvailableAxes.Height = zstart + nChannelNumber * rowheight + 30;
-            this.MaximumSize = new System.Drawing.Size(xdim, ydim - (oldheigth - newheight));
-            this.Height = ydim - (oldheigth - newheight);
+            this.MaximumSize = new System.Drawing.Size(xdim, ydim - (oldheight - newheight));
+            this.Height = ydim - (oldheight - newheight);
             this.Width = xdim;
         }
 

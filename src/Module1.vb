@@ -98,10 +98,10 @@ Module Module1
         End Try
     End Sub
 
-    Public Sub Wait(ByVal milliseconds As Integer)
-        ' Each pass sleeps 1000 ms, so the argument counts seconds. DoEvents keeps the forms
+    Public Sub Wait(ByVal seconds As Integer)
+        ' Each pass sleeps 1000 ms, so the argument is in seconds. DoEvents keeps the forms
         ' responsive between sleeps.
-        For i As Integer = 1 To milliseconds
+        For i As Integer = 1 To seconds
             System.Threading.Thread.Sleep(1000)
             Application.DoEvents()
         Next
